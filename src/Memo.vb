@@ -1,0 +1,47 @@
+''' <summary>
+''' One memo. GetDocumentMemos fills it from CommentId, CommentName and Comment.
+''' </summary>
+Public Class Memo
+
+
+    ''' <summary>
+    ''' Goes through the property setters, so any logic added to them also runs here.
+    ''' </summary>
+    Sub New(ByVal id As Integer, ByVal n As String, ByVal t As String)
+        Me.Id = id
+        Me.Name = n
+        Me.Text = t
+    End Sub
+
+    Private _id As Integer
+    Public Property Id() As Integer
+        Get
+            Return _id
+        End Get
+        Set(ByVal value As Integer)
+            _id = value
+        End Set
+    End Property
+
+    Private _name As String
+    Public Property Name() As String
+        Get
+            Return _name
+        End Get
+        Set(ByVal value As String)
+            _name = value
+        End Set
+    End Property
+
+
+    Private _text As String
+    Public Property Text() As String
+        Get
+            Return _text
+        End Get
+        Set(ByVal value As String)
+            _text = value
+        End Set
+    End Property
+
+End Class

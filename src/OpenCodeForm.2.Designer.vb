@@ -1,0 +1,4 @@
+Partial Class OpenCodeForm
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,770 @@
+Imports System.Configuration
+Imports System.Drawing.Printing
+
+Public Class MemoPrintDocument : Inherits Printing.PrintDocument
+    Dim ProjectName As String
+    Dim Title As String
+    Dim Memolist As MemoList
+    Dim CurrentMemoIndex As Integer 'Index in Memolist
+
+    Dim myPrintPage As Integer
+
+    Sub New(ByVal pname As String, ByVal title As String, ByVal m As MemoList)
+        ProjectName = pname
+        Me.Title = title
+        Memolist = m
+        ' This limits the range the print dialog accepts to pages 1 to 200.
+        PrinterSettings.MinimumPage = 1
+        PrinterSettings.MaximumPage = 200
+    End Sub
+
+    Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        CurrentMemoIndex = 0
+    End Sub
+
+    Protected Overrides Sub OnPrintPage(ByVal e As Printing.PrintPageEventArgs)
+
+        Dim g As Drawing.Graphics = e.Graphics
+        Dim PrintTitle As Drawing.Font
+
+        Dim PrintText As Drawing.Font
+        Dim TextStartYpos As Single = 0
+        Dim PageSizeLines As Single = 0 'how many lines
+        Dim thisMemo As Memo
+
+        Dim printfontb As Drawing.SolidBrush
+        Dim line As Integer
+        Dim LeftMargin As Single
+
+        Dim TopMargin As Single
+        Dim sf As Drawing.StringFormat
+
+        line = 0
+        LeftMargin = e.MarginBounds.Left
+        TopMargin = e.MarginBounds.Top
+
+        PrintText = New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
+        printfontb = New Drawing.SolidBrush(Drawing.Color.Black)
+
+        PrintTitle = New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold, GraphicsUnit.Point)
+
+        ' This is a fractional count of 10 pt text lines. A margin height of 900 with a line
+        ' height of 15 gives 60.
+        PageSizeLines = e.MarginBounds.Height / PrintText.GetHeight(g)
+
+        TextStartYpos = TopMargin
+        line = 0
+        myPrintPage += 1
+
+        Dim PageRectangle As RectangleF
+        PageRectangle = New Drawing.RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width, e.MarginBounds.Height)
+
+        Dim pen As Pen
+        pen = New Pen(Drawing.Color.Black)
+
+        'Print Title
+        g.DrawString(Title, PrintTitle, printfontb, LeftMargin, TextStartYpos)
+        line = 2
+
+        sf = New Drawing.StringFormat()
+
+        Dim s As String
+        Dim charsfitted As Integer
+        Dim linesfilled As Integer
+
+        For i = CurrentMemoIndex To Memolist.Count - 1 'Print all memos
+            ' A memo needs two lines for its name and rule plus at least one text line. With fewer
+            ' than three lines left, the memo moves to the next page.
+            If line + 3 > PageSizeLines Then
+                'Start new page
+                printfontb.Dispose()
+                pen.Dispose()
+                e.HasMorePages = True
+                Exit Sub
+            End If
+
+            thisMemo = Memolist.Item(i)
+            s = Memolist.Item(i).Text ' Memo text
+
+            'Init positions
+            TextStartYpos = TopMargin + line * PrintText.GetHeight(g)
+            Dim PageRectSize As SizeF
+            ' The measuring area is one line shorter than the drawing area below. This leaves a
+            ' line of slack, so text measured as fitting is not clipped when drawn.
+            PageRectSize = New SizeF(e.MarginBounds.Width, (PageSizeLines - (line + 3)) * PrintText.GetHeight(g))
+            'area left for text of memo on page
+            PageRectangle.Height = (PageSizeLines - (line + 2)) * PrintText.GetHeight(g)
+
+            PageRectangle.Location = New PointF(LeftMargin, TextStartYpos + 2 * PrintText.GetHeight(g))
+
+            g.MeasureString(s, PrintText, PageRectSize, sf, charsfitted, linesfilled)
+
+            ' The first memo on a page (line still 2) is drawn even if it does not fit. Otherwise
+            ' an oversized memo would be pushed to a new page on every call and printing would
+            ' never end.
+            If (charsfitted < s.Length And line > 2) Then
+                'does not fit on page
+                printfontb.Dispose()
+                pen.Dispose()
+                e.HasMorePages = True
+                Exit Sub
+            End If
+            TextStartYpos = TopMargin + line * PrintText.GetHeight(g)
+            g.DrawString(thisMemo.Name, PrintTitle, printfontb, LeftMargin, TextStartYpos)
+            g.DrawLine(pen, LeftMargin, TextStartYpos + PrintText.GetHeight(g), LeftMargin + e.MarginBounds.Width, TextStartYpos + PrintText.GetHeight(g))
+            line += 2
+            TextStartYpos = TopMargin + line * PrintText.GetHeight(g)
+            ' This moves past the measured text lines plus one blank line before the next memo.
+            line += linesfilled + 1
+            e.Graphics.DrawString(s, PrintText, printfontb, PageRectangle)
+
+            ' The index survives between OnPrintPage calls, so the next page resumes at the first
+            ' memo not yet printed. OnBeginPrint resets it for each job.
+            CurrentMemoIndex += 1
+        Next
+
+        e.HasMorePages = False
+
+        printfontb.Dispose()
+        pen.Dispose()
+    End Sub
+
+End Class
+
+
+Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
+    Dim PrintLine As Integer
+    Dim PrintPageNo As Integer
+    Dim PrintColumns As New PrintColumns
+    Dim CurrentProject As Project
+    Dim DataTable As DataTable
+    Dim DataGrid As DataGrid
+
+    Sub New(ByVal p As Project, ByVal dt As DataTable, ByVal dg As DataGrid, ByVal pc As PrintColumns)
+        CurrentProject = p
+        DataTable = dt
+        DataGrid = dg
+        PrintColumns = pc
+
+        PrinterSettings.MinimumPage = 1
+        PrinterSettings.MaximumPage = 200
+    End Sub
+
+    Protected Overrides Sub OnBeginPrint(ByVal e As System.Drawing.Printing.PrintEventArgs)
+        PrintLine = 0
+        PrintPageNo = 0
+    End Sub
+
+
+    Protected Overrides Sub OnPrintPage(ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+
+        Dim g As Drawing.Graphics = e.Graphics
+
+        Dim printfont As Drawing.Font
+        Dim PrintHeading As Drawing.Font
+        Dim line As Integer = 0
+        Dim whereY As Single = 0
+        Dim NumberOfLinesPerPage As Single = 0 'how many lines
+        Dim thisColumn As PrintColumn
+        Dim left As Single
+        Dim ySpacing As Single
+        Dim printfontb As Drawing.SolidBrush
+        Dim i, currentpage, Col As Integer
+        Dim topmargin As Single
+
+        line = 0
+        left = e.MarginBounds.Left
+        topmargin = e.MarginBounds.Top
+
+        printfont = New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
+        printfontb = New Drawing.SolidBrush(Drawing.Color.Black)
+
+        PrintHeading = New Drawing.Font(printfont, Drawing.FontStyle.Bold)
+
+        'Set positions
+        CheckDocumentColumnWidths(e.Graphics, PrintHeading, printfont, DataTable, PrintColumns)
+        ' ySpacing is the width of "i" in the text font and is used as the horizontal gap between
+        ' columns.
+        ySpacing = g.MeasureString("i", printfont).Width
+
+        PrintColumns.Item(0).Pos = left
+        Dim NormalLineHeight As Single
+        NormalLineHeight = printfont.GetHeight(g)
+        For i = 1 To PrintColumns.Count - 1
+            ' Columns are packed left to right. For example, column 0 at 100 with width 50 and a
+            ' gap of 3 puts column 1 at 153.
+            PrintColumns.Item(i).Pos = (PrintColumns.Item(i - 1).Pos + PrintColumns.Item(i - 1).Width) + ySpacing
+        Next
+
+        NumberOfLinesPerPage = e.MarginBounds.Height / NormalLineHeight
+
+        ' When the range starts beyond the next page, the loop below lays out every page up to
+        ' FromPage in this one call. Rows on pages before FromPage are consumed without being
+        ' drawn, so printing starts at the right row.
+        If (PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso ((PrintPageNo + 1) < PrinterSettings.FromPage) Then
+            currentpage = PrinterSettings.FromPage
+        Else
+            currentpage = PrintPageNo
+        End If
+
+        For p As Integer = PrintPageNo To currentpage
+            whereY = topmargin
+            line = 0
+
+            PrintPageNo += 1
+
+            Dim PrintString As String
+            PrintString = "Document: " & CurrentProject.CurrentDocument.Name
+            g.DrawString(PrintString, PrintHeading, printfontb, left, whereY)
+            line = 2
+
+
+            whereY = topmargin + (line * NormalLineHeight)
+
+            ' Draw column headings
+            For Col = 0 To PrintColumns.Count - 1
+                thisColumn = PrintColumns.Item(Col)
+                g.DrawString(thisColumn.Heading, PrintHeading, printfontb, thisColumn.Pos, whereY)
+            Next
+
+            thisColumn = PrintColumns.Item(PrintColumns.Count - 1)
+            g.DrawLine(New Drawing.Pen(Drawing.Color.Black), left, whereY + NormalLineHeight, thisColumn.Pos + thisColumn.Width, whereY + NormalLineHeight)
+
+            line += 2
+            Dim sf As New Drawing.StringFormat()
+            sf.Alignment = StringAlignment.Far
+
+            While (line < NumberOfLinesPerPage) AndAlso (PrintLine <= CurrentProject.CurrentDocument.NumberOfRows - 1)
+                ' In selection mode, unselected rows are skipped. When the inner loop runs out,
+                ' PrintLine equals the row count and the page ends.
+                If (PrinterSettings.PrintRange = PrintRange.Selection) AndAlso Not (DataGrid.IsSelected(PrintLine)) Then
+                    For PrintLine = PrintLine + 1 To CurrentProject.CurrentDocument.NumberOfRows - 1
+                        If DataGrid.IsSelected(PrintLine) Then
+                            Exit For
+                        End If
+                    Next
+                    If PrintLine = CurrentProject.CurrentDocument.NumberOfRows Then
+                        Exit While
+                    End If
+                End If
+                whereY = topmargin + (line * NormalLineHeight)
+                Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
+                ' Row text is drawn only for pages at or after FromPage, or for all rows in
+                ' AllPages or Selection mode. Otherwise the row is only counted.
+                If ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb Then
+                    For Col = 0 To PrintColumns.Count - 1
+                        thisColumn = PrintColumns.Item(Col)
+
+                        If thisColumn.Align = PrintColumn.Alignment.Right Then
+                            ' For right alignment the x position is the column's right edge, and
+                            ' the Far format aligns the text to it.
+                            g.DrawString(DataTable.Rows(PrintLine).Item(thisColumn.Name), printfont, printfontb, thisColumn.Pos + thisColumn.Width, whereY, sf)
+                        Else
+                            g.DrawString(DataTable.Rows(PrintLine).Item(thisColumn.Name), printfont, printfontb, thisColumn.Pos, whereY, New Drawing.StringFormat())
+                        End If
+                    Next
+                End If
+                line = line + 1
+                PrintLine += 1
+            End While
+        Next
+
+        If PrinterSettings.PrintRange = PrintRange.SomePages Then
+            ' A page range stops after ToPage even if rows remain.
+            If (PrintPageNo + 1 <= PrinterSettings.ToPage) Then e.HasMorePages = True Else e.HasMorePages = False
+        Else
+            If PrintLine < (CurrentProject.CurrentDocument.NumberOfRows - 1) Then e.HasMorePages = True Else e.HasMorePages = False
+        End If
+
+        printfontb.Dispose()
+
+    End Sub
+
+    ''' <summary>
+    ''' Widths are reset to the heading width first, then widened to the widest cell in the table.
+    ''' Column names must exist in the table.
+    ''' </summary>
+    Private Sub CheckDocumentColumnWidths(ByVal g As Graphics, ByVal hp As Font, ByVal p As Font, ByVal table As DataTable, ByVal PrintColumns As PrintColumns)
+        Dim thisColumn As PrintColumn
+        Dim row As DataRow
+        Dim PrintColumn As PrintColumn
+        Dim textsize As SizeF
+
+        For Each thisColumn In PrintColumns
+            textsize = g.MeasureString(thisColumn.Heading, hp)
+            thisColumn.Width = textsize.Width
+        Next
+
+        For Each row In table.Rows
+            For Each PrintColumn In PrintColumns
+                PrintColumn.Width = Math.Max(PrintColumn.Width, g.MeasureString(row.Item(PrintColumn.Name), p).Width)
+            Next
+        Next
+
+    End Sub
+End Class
+
+
+Public Class LineSpacing
+    Dim _linesp As Single
+    Dim _name As String
+
+    Sub New(ByVal linesp As Single, ByVal name As String)
+        _linesp = linesp
+        _name = name
+    End Sub
+
+    Public ReadOnly Property LineSpacing() As Single
+        Get
+            Return _linesp
+        End Get
+    End Property
+
+    Public ReadOnly Property Name() As String
+        Get
+            Return _name
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Returning Name lets list controls that display items by ToString show the spacing's name.
+    ''' </summary>
+    Public Overrides Function ToString() As String
+        Return Name
+    End Function
+
+End Class
+
+''' <summary>
+''' Name must match a table column or grid column name. Heading defaults to Name and Align defaults
+''' to Left.
+''' </summary>
+Public Class PrintColumn
+    Public Name As String
+    Public Heading As String
+    Public Pos As Single
+    Public Width As Single
+    Public Align As Alignment
+
+    Enum Alignment
+        Left
+        Right
+    End Enum
+
+    Sub New(ByVal Name As String)
+        Me.Name = Name
+        Heading = Name
+        Align = PrintColumn.Alignment.Left
+    End Sub
+
+    Sub New(ByVal Name As String, ByVal Heading As String)
+        Me.Name = Name
+        Me.Heading = Heading
+        Align = PrintColumn.Alignment.Left
+    End Sub
+
+    Sub New(ByVal Name As String, ByVal Heading As String, ByVal Align As Alignment)
+        Me.Name = Name
+        Me.Heading = Heading
+        Me.Align = Align
+    End Sub
+End Class
+
+''' <summary>
+''' Item casts each element to PrintColumn, so an element of another type makes Item throw.
+''' </summary>
+Public Class PrintColumns : Inherits ArrayList
+    Property Item(ByVal index As Integer) As PrintColumn
+        Get
+            Return CType(MyBase.Item(index), PrintColumn)
+        End Get
+        Set(ByVal Value As PrintColumn)
+            MyBase.Item(index) = Value
+        End Set
+    End Property
+
+    Function Add(ByVal value As PrintColumn) As Integer
+        Return MyBase.Add(value)
+    End Function
+End Class
+
+''' <summary>
+''' Provides a fix for display the Page Setup Dialog with unit values 
+''' set in inches when the thread's locale is using metric units
+''' </summary>
+''' <remarks>
+''' For Microsoft Bug Details see 
+''' <a href="http://support.microsoft.com/default.aspx?scid=kb;en-us;308915">Microsoft KB Article 308915 (PageSetupDialog control shows metric values when using Windows 2000 regional settings)</a>
+''' and 
+''' <a href="http://support.microsoft.com/default.aspx?scid=kb;en-us;825628">Microsoft KB Article 825628 (Error message when you try to print a file after you configure the margins in the page setup dialog if the "Language for non-Unicode programs" setting is in a non-English locale in Windows XP</a>
+''' </remarks>
+Public NotInheritable Class PageSetupDialogHelper
+
+    ' no public constructor - only provide static methods
+    Private Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' This is the appSettings key that can switch the margin conversion off.
+    ''' </summary>
+    Public Const ApplyFixConfigKeyName As String = "ApplyPageSetupDialogFix"
+
+    ''' <summary>
+    ''' Retrieve a computer locale info type.
+    ''' </summary>
+    <System.Runtime.InteropServices.DllImport("Kernel32", EntryPoint:="GetLocaleInfo", CharSet:=System.Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> _
+    Private Shared Function GetLocaleInfo(ByVal lcid As Integer, ByVal lctype As Integer, ByVal lcdata As System.Text.StringBuilder, ByVal cchData As Integer) As Integer
+    End Function
+
+    ''' <summary>    
+    ''' Get the user local.
+    ''' </summary>    
+    <System.Runtime.InteropServices.DllImport("Kernel32", EntryPoint:="GetUserDefaultLCID")> _
+    Private Shared Function GetUserDefaultLCID() As Integer
+    End Function
+
+    Private Const LOCALE_IMEASURE As Integer = &HD
+
+    ''' <summary>
+    ''' Applies the PageSetupDialog fix and returns the PageSetupDialog result
+    ''' </summary>
+    Public Shared Function ShowDialog(ByVal dlg As PageSetupDialog, ByVal owner As IWin32Window) As DialogResult
+        If dlg Is Nothing Then
+            Throw New ArgumentNullException("dlg")
+        End If
+        If dlg.Document Is Nothing Then
+            Throw New InvalidOperationException("Document must be set.")
+        End If
+
+        ' save a backup of the margin settings
+        Dim oldMargin As Printing.Margins = dlg.Document.DefaultPageSettings.Margins
+
+        ' A missing key applies the fix, as does "yes" in any letter case. Any other value turns
+        ' the fix off.
+        Dim configValue As String = ConfigurationSettings.AppSettings.Item(ApplyFixConfigKeyName)
+
+        ' you can specify an application setting to turn off the fix
+        If configValue Is Nothing OrElse String.Compare(configValue, "yes", True) = 0 Then
+            ' fix the bug
+            If PageSetupDialogHelper.IsMetric Then
+                ' On a metric locale the dialog reads the stored margins as tenths of a
+                ' millimetre, so they are converted from hundredths of an inch first. A 1 inch
+                ' margin of 100 becomes 254, and the dialog then shows the same physical margin.
+                dlg.Document.DefaultPageSettings.Margins = Printing.PrinterUnitConvert.Convert(dlg.Document.DefaultPageSettings.Margins, Printing.PrinterUnit.Display, Printing.PrinterUnit.TenthsOfAMillimeter)
+            End If
+        End If
+
+        ' display page setup dialog and remember result
+        Dim result As DialogResult = dlg.ShowDialog(owner)
+
+        ' on cancel restore old behaviour
+        If result <> Windows.Forms.DialogResult.OK Then
+            dlg.Document.DefaultPageSettings.Margins = oldMargin
+        End If
+
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Applies the PageSetupDialog fix and returns the PageSetupDialog result
+    ''' </summary>
+    Public Shared Function ShowDialog(ByVal dlg As PageSetupDialog) As DialogResult
+        Return PageSetupDialogHelper.ShowDialog(dlg, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Determines if the thread's locale is metric
+    ''' </summary>
+    Public Shared ReadOnly Property IsMetric() As Boolean
+        Get
+            ' This reads the user default locale, not the current thread's culture.
+            Dim lcid As Integer = GetUserDefaultLCID()
+            Dim sb As New System.Text.StringBuilder(10)
+            Dim result As Integer = 0
+            result = GetLocaleInfo(lcid, LOCALE_IMEASURE, sb, sb.Capacity)
+
+            ' GetLocaleInfo returns 0 on failure, and the .NET region setting is used instead.
+            If result = 0 Then
+                Return System.Globalization.RegionInfo.CurrentRegion.IsMetric
+            End If
+
+            ' LOCALE_IMEASURE returns "0" for metric and "1" for US measurement.
+            Return (sb.ToString() = "0")
+            'igual à métrica
+        End Get
+    End Property
+
+End Class
+
+Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
+
+    Dim PrintLine As Integer
+    Dim PrintPageNo As Integer
+
+    Dim PrintColumns As List(Of PrintColumn)  'Contains values of columns to be printed
+    Dim Linespacing As Single = 1 'Line spacing for extra padding
+
+    ''' <summary>
+    ''' The date is taken once at construction, so every page of the job shows the same date.
+    ''' </summary>
+    Dim datenow As Date = Now
+    Dim TextStartYpos As Single
+    Dim ProjectName As String
+    Dim Title As String
+    Dim DataGrid As DataGridView
+
+    Sub New(ByVal pname As String, ByVal title As String, ByVal dg As DataGridView, ByVal printCols As List(Of PrintColumn), Optional ByVal Linespacing As Single = 1)
+        ProjectName = pname
+        Me.Title = title
+        DocumentName = title
+        DataGrid = dg
+        Me.PrintColumns = printCols
+
+        ' Search the datagrid to see if all columns that have to be printed exist
+
+        Dim cols As New List(Of PrintColumn)
+
+        Dim columnnames As New List(Of String)
+        Dim col As DataGridViewColumn
+        ' This collects the displayed columns in display order. At least one column must be
+        ' displayed, because col.Name is read before any Nothing check.
+        col = DataGrid.Columns.GetFirstColumn(DataGridViewElementStates.Displayed)
+        columnnames.Add(col.Name)
+        While True
+            col = DataGrid.Columns.GetNextColumn(col, DataGridViewElementStates.Displayed, DataGridViewElementStates.None)
+            If col Is Nothing Then
+                Exit While
+            Else
+                columnnames.Add(col.Name)
+            End If
+        End While
+
+        ' Print columns are reordered to match the grid's display order. Columns not displayed in
+        ' the grid are dropped, and a name listed twice in printCols prints twice.
+        For Each name In columnnames
+            For Each newcol In printCols
+                If newcol.Name = name Then
+                    cols.Add(newcol)
+                End If
+            Next
+        Next
+
+        Me.PrintColumns = cols
+        Me.Linespacing = Linespacing
+        PrinterSettings.MinimumPage = 1
+        PrinterSettings.MaximumPage = 200
+    End Sub
+
+    Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        PrintLine = 0
+        PrintPageNo = 0
+    End Sub
+
+    Protected Overrides Sub OnPrintPage(ByVal e As Printing.PrintPageEventArgs)
+
+        Dim g As Drawing.Graphics = e.Graphics
+        Dim PrintTitle As Drawing.Font
+
+        Dim PrintText As Drawing.Font
+        Dim LineNr As Integer = 0
+
+        Dim CurrentYpos As Single = 0 'Keeps track of current position on page
+        Dim PageSizeLines As Single = 0 'Contains how many lines per page
+        Dim thisColumn As PrintColumn
+        Dim lastColumn As PrintColumn
+
+        Dim LeftMargin As Single
+        Dim ySpacing As Single
+        Dim printfontb As Drawing.SolidBrush
+        Dim i As Integer
+        Dim TopMargin As Single
+
+
+        LineNr = 0
+        PrintPageNo += 1
+        LeftMargin = e.MarginBounds.Left
+        TopMargin = e.MarginBounds.Top
+
+        PrintText = New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
+        printfontb = New Drawing.SolidBrush(Drawing.Color.Black)
+        Dim pen As New Pen(Drawing.Color.Black)
+
+        PrintTitle = New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
+        Dim PrintColumnTitles As Drawing.Font = New Drawing.Font("Arial", 10, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
+
+        'Set column positions
+        CheckDocumentColumnWidths(e.Graphics, PrintColumnTitles, PrintText, DataGrid, Me.PrintColumns)
+        ySpacing = g.MeasureString("i", PrintText).Width
+
+        Me.PrintColumns(0).Pos = LeftMargin
+        For i = 1 To Me.PrintColumns.Count - 1
+            ' A column that would start at or past the right margin gets Pos -1 and is skipped
+            ' when drawing, since only Pos > 0 is drawn. A column that starts inside but runs past
+            ' is narrowed to end at the margin. At pos 700, width 150 and right margin 800, the
+            ' width becomes 100.
+            If Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width + ySpacing >= LeftMargin + e.MarginBounds.Width Then
+                Me.PrintColumns(i).Pos = -1
+            Else
+                Me.PrintColumns(i).Pos = (Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width) + ySpacing
+                If Me.PrintColumns(i).Pos + Me.PrintColumns(i).Width >= LeftMargin + e.MarginBounds.Width Then
+                    Me.PrintColumns(i).Width -= Me.PrintColumns(i).Pos + Me.PrintColumns(i).Width - (LeftMargin + e.MarginBounds.Width)
+                End If
+            End If
+        Next
+
+        ' Print Heading
+        Dim sf As New Drawing.StringFormat()
+
+        Dim timestring As String = Topline()
+        Dim TimeFont As New Drawing.Font(PrintText, FontStyle.Italic)
+        Dim st As New Drawing.StringFormat()
+        st.Alignment = StringAlignment.Far
+
+        ' Print Time is stated
+        TextStartYpos = TopMargin
+        g.DrawString(timestring, TimeFont, printfontb, e.MarginBounds.Right, TextStartYpos, st)
+        ' Headings or title start three time-line heights below the top margin.
+        TextStartYpos = TopMargin + 3 * TimeFont.GetHeight(g)
+
+        Dim titlechars As Integer
+        Dim titlelines As Integer
+
+        ' Print Title only on first page
+        If PrintPageNo = 1 Then
+            Dim layoutsize As New SizeF(e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - TopMargin))
+            Dim area As New RectangleF(LeftMargin, TextStartYpos, e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - CSng(TopMargin)))
+            g.MeasureString(Title, PrintTitle, layoutsize, sf, titlechars, titlelines)
+            ' Draw Title
+            e.Graphics.DrawString(Title, PrintTitle, printfontb, area)
+            TextStartYpos += (titlelines + 1) * PrintTitle.GetHeight(g)
+        End If
+
+        Dim currentpageFrom As Integer
+        If PrinterSettings.PrintRange = PrintRange.SomePages AndAlso (PrintPageNo + 1 < PrinterSettings.FromPage) Then
+            currentpageFrom = PrinterSettings.FromPage
+        Else
+            currentpageFrom = PrintPageNo
+        End If
+
+        ' Print lines in intervals printpageno - currentpage
+        For p As Integer = PrintPageNo To currentpageFrom
+
+            Dim sf2 As New Drawing.StringFormat()
+            sf2.Alignment = StringAlignment.Far
+
+            ' Draw column headings
+            CurrentYpos = TextStartYpos
+            lastColumn = Nothing
+
+            For Each thisColumn In Me.PrintColumns
+                If thisColumn.Pos > 0 Then
+                    lastColumn = thisColumn
+                    If thisColumn.Align = PrintColumn.Alignment.Right Then
+                        g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos + thisColumn.Width, CurrentYpos, sf2)
+                    Else
+                        g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos, CurrentYpos)
+                    End If
+                End If
+            Next
+
+            ' Draw line below column heads
+            g.DrawLine(pen, LeftMargin, CurrentYpos + PrintText.GetHeight(g), lastColumn.Pos + lastColumn.Width, CurrentYpos + PrintText.GetHeight(g))
+
+            ' The heading row and its rule take two lines, plus the extra spacing of one row gap.
+            ' With Linespacing 1.5 and a line height of 16, that is 32 + 8 = 40.
+            TextStartYpos += (2 * PrintText.GetHeight(g)) + ((Linespacing - 1) * PrintText.GetHeight(g))
+
+            ' Calculate lines per page
+            If Linespacing = 1 Then
+                ' This is the spacing formula below with Linespacing 1: whole text lines that fit
+                ' between the heading rule and the bottom margin.
+                PageSizeLines = CInt(Math.Floor((e.MarginBounds.Height - (TextStartYpos - TopMargin)) / PrintText.GetHeight(g)))
+            Else
+                ' The last row needs one line height rather than a full spaced line, so n rows fit
+                ' when (n - 1) * s * h + h <= available. Solving gives n <= (available + (s - 1) *
+                ' h) / (s * h). With available 800, h 16 and s 2: (800 + 16) / 32 = 25.5, floored
+                ' to 25 rows.
+                PageSizeLines = CInt(Math.Floor((e.MarginBounds.Height + (Linespacing - 1) * PrintText.GetHeight(g) - (TextStartYpos - TopMargin)) / (Linespacing * PrintText.GetHeight(g))))
+            End If
+            While (LineNr < PageSizeLines) AndAlso (PrintLine <= DataGrid.Rows.Count - 1)
+                ' Find next row to print if selection
+                If (PrinterSettings.PrintRange = PrintRange.Selection) AndAlso Not (DataGrid.Rows(PrintLine).Selected) Then
+                    For PrintLine = PrintLine + 1 To DataGrid.Rows.Count - 1
+                        If DataGrid.Rows(PrintLine).Selected Then
+                            Exit For
+                        End If
+                    Next
+                    If PrintLine = DataGrid.Rows.Count Then
+                        Exit While
+                    End If
+                End If
+                ' Rows are spaced Linespacing times the font line height from the first row
+                ' position.
+                CurrentYpos = TextStartYpos + (LineNr * PrintText.GetHeight(g) * Linespacing)
+
+                ' PrintText.GetHeight includes space below text
+
+                Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
+                If ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb Then
+                    For Each thisColumn In Me.PrintColumns
+                        ' The one-line rectangle keeps left-aligned cell text inside the column
+                        ' width and cuts off any wrapped second line.
+                        Dim area As New RectangleF(thisColumn.Pos, CurrentYpos, thisColumn.Width, PrintText.GetHeight(g))
+
+                        If thisColumn.Pos > 0 Then
+                            If thisColumn.Align = PrintColumn.Alignment.Right Then
+                                g.DrawString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value, PrintText, printfontb, thisColumn.Pos + thisColumn.Width, CurrentYpos, sf2)
+                            Else
+                                g.DrawString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value, PrintText, printfontb, area)
+                            End If
+                        End If
+                    Next
+                End If
+                LineNr += 1
+                PrintLine += 1
+            End While
+        Next
+
+        If PrinterSettings.PrintRange = PrintRange.SomePages Then
+            If (PrintPageNo + 1 <= PrinterSettings.ToPage) Then e.HasMorePages = True Else e.HasMorePages = False
+        Else
+            If PrintLine < (DataGrid.Rows.Count - 1) Then e.HasMorePages = True Else e.HasMorePages = False
+        End If
+
+        printfontb.Dispose()
+        pen.Dispose()
+
+    End Sub
+
+
+    ''' <summary>
+    ''' The header line is project name, long date and the current page number.
+    ''' </summary>
+    Private Function Topline() As String
+        Topline = "Project: " & ProjectName & "  --  " & datenow.ToLongDateString & "  --  " & PrintPageNo
+    End Function
+
+    ''' <summary>
+    ''' Widths are reset to the heading width first, then widened to the widest cell over every grid
+    ''' row.
+    ''' </summary>
+    Private Sub CheckDocumentColumnWidths(ByVal g As Graphics, ByVal hp As Font, ByVal p As Font, ByVal datagrid As DataGridView, ByVal PrintColumns As List(Of PrintColumn))
+        Dim thisColumn As PrintColumn
+        Dim row As DataGridViewRow
+        Dim PrintColumn As PrintColumn
+        Dim textsize As SizeF
+
+        For Each thisColumn In PrintColumns
+            textsize = g.MeasureString(thisColumn.Heading, hp)
+            thisColumn.Width = textsize.Width
+        Next
+
+        For Each row In datagrid.Rows
+            For Each PrintColumn In PrintColumns
+                PrintColumn.Width = Math.Max(PrintColumn.Width, g.MeasureString(row.Cells(PrintColumn.Name).Value, p).Width)
+            Next
+        Next
+
+    End Sub
+
+End Class
