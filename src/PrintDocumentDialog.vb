@@ -29,7 +29,7 @@ Public Class PrintDocumentDialog
     ''' </summary>
     Public ReadOnly Property LineSpacing() As Single
         Get
-            Return DirectCast(LineSpacingComboBox.SelectedItem, LineSpacing).Value
+            Return DirectCast(LineSpacingComboBox.SelectedItem, LineSpacing).LineSpacing
         End Get
     End Property
 

@@ -768,3 +768,192 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
     End Sub
 
 End Class
+
+''' <summary>
+''' Prints the rows of a DataTable in the given columns, matched by the table's column names, under
+''' the page header DataGridPrintDocument draws. With the print range Selection only the rows
+''' selected in the grid are printed; with SomePages only the pages from FromPage to ToPage.
+''' </summary>
+Public Class TablePrintDocument : Inherits Printing.PrintDocument
+
+    Dim PrintLine As Integer
+    Dim PrintPageNo As Integer
+    Dim PrintColumns As PrintColumns
+    Dim Linespacing As Single
+    Dim ProjectName As String
+    Dim Title As String
+    Dim Table As DataTable
+    Dim DataGrid As DataGridView
+    Dim SelectedRows As New List(Of DataRow)
+
+    Sub New(ByVal pname As String, ByVal title As String, ByVal dt As DataTable, ByVal dg As DataGridView, ByVal printCols As PrintColumns, Optional ByVal Linespacing As Single = 1)
+        ProjectName = pname
+        Me.Title = title
+        DocumentName = title
+        Table = dt
+        DataGrid = dg
+        PrintColumns = printCols
+        Me.Linespacing = Linespacing
+        PrinterSettings.MinimumPage = 1
+        PrinterSettings.MaximumPage = 200
+    End Sub
+
+    Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        PrintLine = 0
+        PrintPageNo = 0
+        ' A bound grid row shows its own table row, an unbound one the table row of its index.
+        SelectedRows.Clear()
+        For Each row As DataGridViewRow In DataGrid.SelectedRows
+            Dim view As DataRowView = TryCast(row.DataBoundItem, DataRowView)
+            SelectedRows.Add(If(view Is Nothing, Table.Rows(row.Index), view.Row))
+        Next
+    End Sub
+
+    Protected Overrides Sub OnPrintPage(ByVal e As Printing.PrintPageEventArgs)
+        Dim somePages As Boolean = PrinterSettings.PrintRange = PrintRange.SomePages
+        ' Pages before FromPage are laid out without being drawn, so printing starts at the right row.
+        While somePages AndAlso PrintPageNo + 1 < PrinterSettings.FromPage AndAlso NextLine() < Table.Rows.Count
+            PrintTablePage(e, False)
+        End While
+        PrintTablePage(e, True)
+        e.HasMorePages = NextLine() < Table.Rows.Count AndAlso Not (somePages AndAlso PrintPageNo >= PrinterSettings.ToPage)
+    End Sub
+
+    ''' <summary>
+    ''' Moves PrintLine past the rows that are not printed and returns it.
+    ''' </summary>
+    Private Function NextLine() As Integer
+        While PrinterSettings.PrintRange = PrintRange.Selection AndAlso PrintLine < Table.Rows.Count AndAlso Not SelectedRows.Contains(Table.Rows(PrintLine))
+            PrintLine += 1
+        End While
+        Return PrintLine
+    End Function
+
+    Private Sub PrintTablePage(ByVal e As Printing.PrintPageEventArgs, ByVal draw As Boolean)
+        Dim g As Drawing.Graphics = e.Graphics
+        Dim PrintText As New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
+        Dim PrintColumnTitles As New Drawing.Font("Arial", 10, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
+        Dim printfontb As New Drawing.SolidBrush(Drawing.Color.Black)
+        Dim pen As New Pen(Drawing.Color.Black)
+        Dim LineHeight As Single = PrintText.GetHeight(g)
+        Dim RightMargin As Single = e.MarginBounds.Right
+        Dim right As New Drawing.StringFormat()
+        right.Alignment = StringAlignment.Far
+
+        PrintPageNo += 1
+        Dim CurrentYpos As Single = DrawPageHeader(g, e, ProjectName, PrintPageNo, Title, draw)
+
+        ' Each column is as wide as its heading or its widest cell. A column that would start at
+        ' the right margin is left out, one that runs past it is narrowed.
+        Dim pos As Single = e.MarginBounds.Left
+        Dim ySpacing As Single = g.MeasureString("i", PrintText).Width
+        For Each col As PrintColumn In PrintColumns
+            col.Width = g.MeasureString(col.Heading, PrintColumnTitles).Width
+            For Each row As DataRow In Table.Rows
+                col.Width = Math.Max(col.Width, g.MeasureString(Convert.ToString(row(col.Name)), PrintText).Width)
+            Next
+            col.Pos = If(pos >= RightMargin, -1, pos)
+            col.Width = Math.Min(col.Width, RightMargin - pos)
+            pos += col.Width + ySpacing
+        Next
+
+        For Each col As PrintColumn In PrintColumns
+            If draw AndAlso col.Pos >= 0 Then
+                DrawCell(g, col, col.Heading, PrintColumnTitles, printfontb, CurrentYpos, LineHeight, right)
+            End If
+        Next
+        If draw Then g.DrawLine(pen, e.MarginBounds.Left, CurrentYpos + LineHeight, Math.Min(pos, RightMargin), CurrentYpos + LineHeight)
+        CurrentYpos += 2 * LineHeight
+
+        ' A row needs one line height; the space between rows grows with the line spacing.
+        While CurrentYpos + LineHeight <= e.MarginBounds.Bottom AndAlso NextLine() < Table.Rows.Count
+            For Each col As PrintColumn In PrintColumns
+                If draw AndAlso col.Pos >= 0 Then
+                    DrawCell(g, col, Convert.ToString(Table.Rows(PrintLine)(col.Name)), PrintText, printfontb, CurrentYpos, LineHeight, right)
+                End If
+            Next
+            CurrentYpos += LineHeight * Linespacing
+            PrintLine += 1
+        End While
+
+        printfontb.Dispose()
+        pen.Dispose()
+    End Sub
+
+    Private Sub DrawCell(ByVal g As Graphics, ByVal col As PrintColumn, ByVal s As String, ByVal f As Font, ByVal b As Brush, ByVal y As Single, ByVal h As Single, ByVal right As StringFormat)
+        Dim area As New RectangleF(col.Pos, y, col.Width, h)
+        If col.Align = PrintColumn.Alignment.Right Then
+            g.DrawString(s, f, b, area, right)
+        Else
+            g.DrawString(s, f, b, area)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Draws the header DataGridPrintDocument draws: project, date and page number at the top right,
+    ''' and the title on page 1 only. Returns where the page's content starts.
+    ''' </summary>
+    Friend Shared Function DrawPageHeader(ByVal g As Graphics, ByVal e As Printing.PrintPageEventArgs, ByVal ProjectName As String, ByVal PageNo As Integer, ByVal Title As String, Optional ByVal draw As Boolean = True) As Single
+        Dim TimeFont As New Drawing.Font("Arial", 10, Drawing.FontStyle.Italic, Drawing.GraphicsUnit.Point)
+        Dim PrintTitle As New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
+        Dim st As New Drawing.StringFormat()
+        st.Alignment = StringAlignment.Far
+        Dim y As Single = e.MarginBounds.Top
+        Dim topline As String = "Project: " & ProjectName & "  --  " & Now.ToLongDateString & "  --  " & PageNo
+        If draw Then g.DrawString(topline, TimeFont, Brushes.Black, e.MarginBounds.Right, y, st)
+        y += 3 * TimeFont.GetHeight(g)
+        If PageNo = 1 Then
+            Dim titlechars, titlelines As Integer
+            Dim area As New RectangleF(e.MarginBounds.Left, y, e.MarginBounds.Width, e.MarginBounds.Bottom - y)
+            g.MeasureString(Title, PrintTitle, area.Size, New Drawing.StringFormat(), titlechars, titlelines)
+            If draw Then g.DrawString(Title, PrintTitle, Brushes.Black, area)
+            y += (titlelines + 1) * PrintTitle.GetHeight(g)
+        End If
+        Return y
+    End Function
+
+End Class
+
+''' <summary>
+''' Prints one text, such as a document's description, wrapped over as many pages as it needs under
+''' the page header TablePrintDocument draws.
+''' </summary>
+Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
+
+    Dim ProjectName As String
+    Dim Title As String
+    Dim Text As String
+    Dim PrintChar As Integer
+    Dim PrintPageNo As Integer
+
+    Sub New(ByVal pname As String, ByVal title As String, ByVal text As String)
+        ProjectName = pname
+        Me.Title = title
+        DocumentName = title
+        Me.Text = If(text, "")
+    End Sub
+
+    Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        PrintChar = 0
+        PrintPageNo = 0
+    End Sub
+
+    Protected Overrides Sub OnPrintPage(ByVal e As Printing.PrintPageEventArgs)
+        Dim g As Drawing.Graphics = e.Graphics
+        Dim PrintText As New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
+        PrintPageNo += 1
+        Dim y As Single = TablePrintDocument.DrawPageHeader(g, e, ProjectName, PrintPageNo, Title)
+
+        ' Only whole lines are laid out, so the text goes on at the first character not printed.
+        Dim lines As Integer = CInt(Math.Floor((e.MarginBounds.Bottom - y) / PrintText.GetHeight(g)))
+        Dim area As New RectangleF(e.MarginBounds.Left, y, e.MarginBounds.Width, lines * PrintText.GetHeight(g))
+        Dim sf As New Drawing.StringFormat(StringFormatFlags.LineLimit)
+        Dim rest As String = Text.Substring(PrintChar)
+        Dim charsfitted, linesfilled As Integer
+        g.MeasureString(rest, PrintText, area.Size, sf, charsfitted, linesfilled)
+        g.DrawString(rest, PrintText, Brushes.Black, area, sf)
+        PrintChar += charsfitted
+        e.HasMorePages = charsfitted > 0 AndAlso PrintChar < Text.Length
+    End Sub
+
+End Class
