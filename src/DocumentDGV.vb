@@ -61,7 +61,8 @@ Public Class DocumentDGV
         Me.RowHeadersWidth = 25
         Me.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         ' RowTemplate only affects rows added after this, so call this before filling the grid.
-        Me.RowTemplate.Height = Me.Font.Height + 4
+        ' Mono draws no cell text in a row less than 5 px higher than the font.
+        Me.RowTemplate.Height = Me.Font.Height + 5
 
     End Sub
 

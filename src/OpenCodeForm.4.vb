@@ -222,9 +222,9 @@ Partial Public Class OpenCodeForm
         fontDlg.Font = DocumentDGV.Font
         ' Any result other than Cancel applies the chosen font.
         If fontDlg.ShowDialog() <> DialogResult.Cancel Then
-            ' The row height is the font height plus 4 px, so a font 16 px high gives rows 20 px
+            ' The row height is the font height plus 5 px, so a font 16 px high gives rows 21 px
             ' high. RowTemplate affects only new rows, so the loop below resizes existing ones.
-            DocumentDGV.RowTemplate.Height = fontDlg.Font.Height + 4
+            DocumentDGV.RowTemplate.Height = fontDlg.Font.Height + 5
             DocumentDGV.Font = fontDlg.Font
             DocumentTitleLabel.Font.Dispose()
             DocumentTitleLabel.Font = New Font(fontDlg.Font, FontStyle.Bold)

@@ -35,7 +35,7 @@ Public Class ResultDGV
         Me.ReadOnly = True
         Me.RowHeadersWidth = 25
         Me.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
-        Me.RowTemplate.Height = Me.Font.Height + 4
+        Me.RowTemplate.Height = Me.Font.Height + 5
         ' Once parented, Dock = Fill sizes the control to its parent.
         Me.Size = New System.Drawing.Size(698, 305)
 
