@@ -35,6 +35,7 @@ Public Class AboutBox
         info = info.Replace("%copyright%", My.Application.Info.Copyright)
         ' A lone line feed shows as one line break in the box too.
         InfoTextBox.Text = info.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+        ActiveControl = OKButton
     End Sub
 
 End Class
