@@ -80,7 +80,7 @@ Public Class DocumentInfoForm
         e.Cancel = True
     End Sub
 
-    Private Sub DocCommentsTextBox_Leave(sender As System.Object, e As System.EventArgs)
+    Private Sub DocCommentsTextBox_Leave(sender As System.Object, e As System.EventArgs) Handles DocInfoRichTextBox.Leave
         If CommentsDirty Then
             SaveComments()
         End If

@@ -420,7 +420,7 @@ Partial Public Class OpenCodeForm
                     ShowMeaningUnits()
                 End If
                 If ManageCategoriesForm IsNot Nothing Then
-                    ManageCategoriesForm.SetProject(ProjectPath)
+                    ManageCategoriesForm.SetProject(GlobalOpC.CurrentProject.ProjectPath)
                 End If
                 If CodeListForm IsNot Nothing Then
                     CodeListForm.InitProject(GlobalOpC.CurrentProject.ProjectPath)
@@ -443,7 +443,7 @@ Partial Public Class OpenCodeForm
         End If
     End Sub
 
-    Private Sub FindTextBox_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub FindTextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles FindTextBox.KeyPress
         ' Enter runs Find Next, and Handled keeps the key from reaching the text box.
         If e.KeyChar = ControlChars.Cr Then
             e.Handled = True

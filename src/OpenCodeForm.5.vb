@@ -257,7 +257,7 @@ Partial Public Class OpenCodeForm
 
     End Sub
 
-    Private Sub DocumentTitlePanel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DocumentTitlePanel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DocumentTitlePanel.Click, DocumentTitleLabel.Click
         DocumentDGV.ClearSelection()
     End Sub
 
