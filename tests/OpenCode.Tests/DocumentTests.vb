@@ -1,0 +1,122 @@
+Imports System.ComponentModel
+
+Public Class DocumentTests
+
+    <Fact>
+    Public Sub ImportedLinesShowInTheDocument()
+        Using p As New TestProject()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "  First line  ", "", New String("x"c, 70))
+            Dim lines As DataTable = LoadLines(p.ProjectPath, id)
+            Assert.Equal({"First line", "", New String("x"c, 60), New String("x"c, 10)}, lines.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Text"))).ToArray())
+            Assert.Equal(4, CInt(lines.Rows(3)("LineNo")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SplitLineBreaksAfterTheLastBreakCharacterWithinTheWidth()
+        Dim line As String = "hello world again"
+        Assert.Equal("hello", DB.splitLine(line, 10))
+        Assert.Equal("world again", line)
+        line = "one,two;three"
+        Assert.Equal("one,two;", DB.splitLine(line, 10))
+        Assert.Equal("three", line)
+        line = "abcdefghijklmno"
+        Assert.Equal("abcdefghij", DB.splitLine(line, 10))
+        Assert.Equal("klmno", line)
+        line = "fits"
+        Assert.Equal("fits", DB.splitLine(line, 10))
+        Assert.Equal("", line)
+    End Sub
+
+    <Fact>
+    Public Sub InformationAndStatisticsOfADocument()
+        Using p As New TestProject()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "coded", "", "not coded")
+            DB.NewCode(p.ProjectPath, "Care")
+            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, 1), DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            DB.UpdateDocumentComments(p.ProjectPath, id, "about care")
+
+            Dim name As String = "", file As String = "", comments As String = ""
+            Dim created As Date
+            DB.GetDocumentInfo(p.ProjectPath, id, name, file, created, comments)
+            Assert.Equal({"Interview", "Interview.txt", "about care"}, {name, file, comments})
+            Assert.Equal(Today, created.Date)
+
+            Dim lines, notBlank, coded, codes As Integer
+            DB.GetDocumentStat(p.ProjectPath, id, lines, notBlank, coded, codes)
+            Assert.Equal({3, 2, 1, 1}, {lines, notBlank, coded, codes})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenameRefusesAnEmptyOrExistingNameAndRenames()
+        Using p As New TestProject()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "One", "a")
+            ImportDocument(p.ProjectPath, "Two", "b")
+            Using form As New RenameDocumentForm()
+                form.Init(p.ProjectPath, id, "One")
+                Dim newName As TextBox = GetPrivate(form, "NewNameTextBox")
+                For Each refused As String In {"", "Two", "One"}
+                    newName.Text = refused
+                    Dim e As New CancelEventArgs()
+                    CallPrivate(form, "NewNameTextBox_Validating", newName, e)
+                    Assert.True(e.Cancel, refused)
+                Next
+                newName.Text = "Three"
+                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
+            End Using
+            Assert.Equal(id, DB.GetDocumentIdByName(p.ProjectPath, "Three"))
+            Assert.Equal(0, DB.GetDocumentIdByName(p.ProjectPath, "One"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheDocumentAndWhatOnlyItUsed()
+        Using p As New TestProject()
+            Dim gone As Integer = ImportDocument(p.ProjectPath, "Gone", "a", "b")
+            Dim kept As Integer = ImportDocument(p.ProjectPath, "Kept", "c")
+            Dim goneLine As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, gone, 1)
+            Dim keptLine As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, kept, 1)
+            DB.NewCode(p.ProjectPath, "Only")
+            DB.NewCode(p.ProjectPath, "Shared")
+            DB.AddcodeToDocLine(p.ProjectPath, goneLine, DB.GetCodeIdByName(p.ProjectPath, "Only"))
+            DB.AddcodeToDocLine(p.ProjectPath, goneLine, DB.GetCodeIdByName(p.ProjectPath, "Shared"))
+            DB.AddcodeToDocLine(p.ProjectPath, keptLine, DB.GetCodeIdByName(p.ProjectPath, "Shared"))
+            DB.AddCommentToDocLine(p.ProjectPath, goneLine, DB.NewComment(p.ProjectPath, "Memo", "text"))
+
+            DB.DeleteDocument(p.ProjectPath, gone)
+
+            Assert.Equal({"Kept"}, DB.GetDocuments(p.ProjectPath).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DocumentName"))).ToArray())
+            Assert.Equal(0, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, gone, 1))
+            Assert.Equal({"Shared"}, DB.GetCodes(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).ToArray())
+            Assert.Equal(0, DB.GetProjectComments(p.ProjectPath).Rows.Count)
+            Assert.Equal("c", CStr(LoadLines(p.ProjectPath, kept).Rows(0)("Text")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FindSelectsTheNextLineHoldingTheTextAndFindAllSelectsEach()
+        Using p As New TestProject(), form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "The care was good", "nothing", "Care again", "more care")
+            CallPrivate(form, "OpenProject", p.ProjectPath)
+            Dim combo As ToolStripComboBox = GetPrivate(form, "DocumentToolStripComboBox")
+            combo.ComboBox.SelectedIndex = 1
+            Dim grid As DataGridView = GetPrivate(form, "DocumentDGV")
+            Dim selected = Function() grid.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index).OrderBy(Function(i) i).ToArray()
+            Dim findBox As TextBox = GetPrivate(form, "FindTextBox")
+            findBox.Text = "CARE"
+
+            CallPrivate(form, "FindButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({0}, selected())
+            CallPrivate(findBox, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
+            Assert.Equal({2}, selected())
+            CallPrivate(form, "FindAllButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({0, 2, 3}, selected())
+
+            findBox.Text = "absent"
+            CallPrivate(form, "FindAllButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal("Not found.", CType(GetPrivate(form, "FindMessageLabel"), Label).Text)
+        End Using
+    End Sub
+
+End Class

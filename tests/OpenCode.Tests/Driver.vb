@@ -1,0 +1,66 @@
+Imports System.Reflection
+
+''' <summary>
+''' Reaches the program's private handlers and controls the way a user's click would, and imports
+''' text the way File > Import Textfile does.
+''' </summary>
+Public Module Driver
+
+    Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Public Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, Members).Invoke(target, args)
+    End Function
+
+    ''' <summary>A field or property of any visibility (a WithEvents control is a property).</summary>
+    Public Function GetPrivate(ByVal target As Object, ByVal name As String) As Object
+        Dim p As PropertyInfo = target.GetType().GetProperty(name, Members)
+        If p IsNot Nothing Then Return p.GetValue(target)
+        Return target.GetType().GetField(name, Members).GetValue(target)
+    End Function
+
+    ''' <summary>
+    ''' The main window set up as its Load handler does it when no project path is given; Load
+    ''' itself would take the test host's arguments for a project path.
+    ''' </summary>
+    Public Function NewMainForm() As OpenCodeForm
+        Dim form As New OpenCodeForm()
+        GlobalOpC.CurrentProject = New Project()
+        CallPrivate(form, "SetUpMenuesAndButton")
+        Dim grid As DocumentDGV = GetPrivate(form, "DocumentDGV")
+        CType(GetPrivate(form, "DocumentGridPanel"), Panel).Controls.Add(grid)
+        grid.Initialize()
+        grid.SetUpColumns()
+        form.GetType().GetField("PrintDocumentDialog", Members).SetValue(form, New PrintDocumentDialog())
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Trims and splits each line with DB.splitLine and stores the pieces through a ProgressBarForm, as
+    ''' ImportTextFile does, and returns the new document's id.
+    ''' </summary>
+    Public Function ImportDocument(ByVal projectPath As String, ByVal name As String, ParamArray lines() As String) As Integer
+        DB.NewDocument(projectPath, name, name & ".txt", "")
+        Dim id As Integer = DB.GetDocumentIdByName(projectPath, name)
+        Dim pieces As New List(Of String)
+        For Each line As String In lines
+            line = line.Trim()
+            Do
+                pieces.Add(DB.splitLine(line, 60))
+            Loop Until Len(line) = 0
+        Next
+        Using p As New ProgressBarForm()
+            DB.NewDocumentLines(projectPath, id, pieces, p)
+        End Using
+        Return id
+    End Function
+
+    ''' <summary>The document's lines as Project.SetCurrentDocument loads them.</summary>
+    Public Function LoadLines(ByVal projectPath As String, ByVal id As Integer) As DataTable
+        Dim project As New Project()
+        project.Open(projectPath)
+        project.SetCurrentDocument(id, "")
+        Return project.CurrentDocument.Lines
+    End Function
+
+End Module
