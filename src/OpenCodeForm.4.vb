@@ -226,6 +226,8 @@ Partial Public Class OpenCodeForm
             ' high. RowTemplate affects only new rows, so the loop below resizes existing ones.
             DocumentDGV.RowTemplate.Height = fontDlg.Font.Height + 5
             DocumentDGV.Font = fontDlg.Font
+            ' Mono's grid draws its cells in the cell style's own font, not the grid's.
+            DocumentDGV.DefaultCellStyle.Font = fontDlg.Font
             DocumentTitleLabel.Font.Dispose()
             DocumentTitleLabel.Font = New Font(fontDlg.Font, FontStyle.Bold)
             For Each row As DataGridViewRow In DocumentDGV.Rows
