@@ -9,7 +9,7 @@ Public Class CodeListForm
 
     ' Private Variables
     Private WithEvents MainForm As OpenCodeForm
-    Private WithEvents ManageCategoriesForm As ManageCategoriesForm
+    Friend WithEvents ManageCategoriesForm As ManageCategoriesForm
     Private ProjectPath As String = ""
 
     Private CodeDS As DataSet

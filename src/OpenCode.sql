@@ -36,7 +36,9 @@ CREATE TABLE Code (
 CREATE TABLE DocLineCode (
     DocLineId int NOT NULL REFERENCES DocLine (DocLineId) ON DELETE CASCADE,
     CodeId int NOT NULL REFERENCES Code (CodeId) ON DELETE CASCADE,
-    PRIMARY KEY (DocLineId, CodeId)
+    -- A line keeps one row a code: moving a code's lines to a code some of them already carry
+    -- (ChangeCode) leaves those rows as they are instead of failing.
+    PRIMARY KEY (DocLineId, CodeId) ON CONFLICT IGNORE
 );
 
 CREATE TABLE CoreCategory (

@@ -181,6 +181,7 @@ Partial Public Class OpenCodeForm
             DB.RemoveCodeFromDocLineCode(GlobalOpC.CurrentProject.ProjectPath, docLineId, codeId)
             CurrentDocument.Rows(DocumentDGV.ClickedCell.RowIndex)(5) = DB.GetLineCodeList(GlobalOpC.CurrentProject.ProjectPath, docLineId)
             CurrentDocument.Rows(DocumentDGV.ClickedCell.RowIndex)(6) = DB.GetLineCategoryList(GlobalOpC.CurrentProject.ProjectPath, docLineId)
+            CurrentDocument.Rows(DocumentDGV.ClickedCell.RowIndex)(7) = DB.GetLineCoreCategoryList(GlobalOpC.CurrentProject.ProjectPath, docLineId)
             UpdateCodeAndCategoryForLineNo(DocumentDGV.ClickedLineNo)
         Else
             DB.RemoveCodeFromSelection(GlobalOpC.CurrentProject.ProjectPath, Selection.GetSQLString(), codeId)
@@ -207,8 +208,11 @@ Partial Public Class OpenCodeForm
             Dim renameForm As New RenameCodeForm()
             renameForm.Init(GlobalOpC.CurrentProject.ProjectPath)
             If renameForm.ShowDialog() = DialogResult.OK Then
-                GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCodes()
-                UpdateCodeAndCategory()
+                If CurrentDocument IsNot Nothing Then
+                    GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCodes()
+                    GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCategories()
+                    UpdateCodeAndCategory()
+                End If
                 ShowCodes()
                 ShowSelectedCodes()
                 ToolStripStatusLabel1.Text = "Code renamed."

@@ -39,6 +39,7 @@ Partial Public Class OpenCodeForm
         If CodeListForm Is Nothing Then
             CodeListForm = New OpenCode.CodeListForm(Me)
             CodeListForm.Owner = Me
+            CodeListForm.ManageCategoriesForm = ManageCategoriesForm
             CodeListForm.InitProject(CurrentProject.ProjectPath)
         End If
         CodeListForm.Show()
@@ -48,7 +49,7 @@ Partial Public Class OpenCodeForm
         If ManageCategoriesForm Is Nothing Then
             ManageCategoriesForm = New OpenCode.ManageCategoriesForm(Me)
             ManageCategoriesForm.SetProject(CurrentProject.ProjectPath)
-
+            If CodeListForm IsNot Nothing Then CodeListForm.ManageCategoriesForm = ManageCategoriesForm
         End If
         ManageCategoriesForm.Show()
     End Sub

@@ -178,7 +178,8 @@ Public Class SearchByCodeForm
         If ProjectRadioButton.Checked Then
             DT = DB.GetDocumentLinesWithCode(ProjectPath, CodeSelection)
         Else
-            DT = DB.GetDomainLinesWithCode(ProjectPath, DocIdList, CodeSelection)
+            ' Bracketed, so the documents limit the whole combination and not only its last code.
+            DT = DB.GetDomainLinesWithCode(ProjectPath, DocIdList, "(" & CodeSelection & ") ")
         End If
 
         CodeLinesDS = New DataSet

@@ -166,7 +166,7 @@ Public Class Selection
                     sql &= " (DocLineId between " & Me.Item(i).StartId & " AND " & Me.Item(i).EndId & ")"
                 End If
             Next
-            Return sql
+            Return " (" & sql & ")"
         End If
     End Function
 

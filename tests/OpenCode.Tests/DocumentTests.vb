@@ -96,7 +96,8 @@ Public Class DocumentTests
 
     <Fact>
     Public Sub FindSelectsTheNextLineHoldingTheTextAndFindAllSelectsEach()
-        Using p As New TestProject(), form As OpenCodeForm = NewMainForm()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
             ImportDocument(p.ProjectPath, "Interview", "The care was good", "nothing", "Care again", "more care")
             CallPrivate(form, "OpenProject", p.ProjectPath)
             Dim combo As ToolStripComboBox = GetPrivate(form, "DocumentToolStripComboBox")

@@ -21,7 +21,8 @@ Public Module Driver
 
     ''' <summary>
     ''' The main window set up as its Load handler does it when no project path is given; Load
-    ''' itself would take the test host's arguments for a project path.
+    ''' itself would take the test host's arguments for a project path. It is not disposed: the
+    ''' grid's disposal raises its selection handler on a disposed status bar.
     ''' </summary>
     Public Function NewMainForm() As OpenCodeForm
         Dim form As New OpenCodeForm()
@@ -53,6 +54,31 @@ Public Module Driver
             DB.NewDocumentLines(projectPath, id, pieces, p)
         End Using
         Return id
+    End Function
+
+    ''' <summary>Opens the project in the main window and shows its first document.</summary>
+    Public Sub ShowFirstDocument(ByVal form As OpenCodeForm, ByVal projectPath As String)
+        CallPrivate(form, "OpenProject", projectPath)
+        CType(GetPrivate(form, "DocumentToolStripComboBox"), ToolStripComboBox).ComboBox.SelectedIndex = 1
+    End Sub
+
+    ''' <summary>Selects the grid rows of the given 0-based indexes, as clicks with Ctrl do.</summary>
+    Public Sub SelectRows(ByVal form As OpenCodeForm, ParamArray rows() As Integer)
+        Dim grid As DataGridView = GetPrivate(form, "DocumentDGV")
+        grid.ClearSelection()
+        For Each row As Integer In rows
+            grid.Rows(row).Selected = True
+        Next
+    End Sub
+
+    ''' <summary>One column of the document's lines as the main window holds them.</summary>
+    Public Function Column(ByVal form As OpenCodeForm, ByVal name As String) As String()
+        Return GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(name))).ToArray()
+    End Function
+
+    ''' <summary>The values of one column of a grid.</summary>
+    Public Function GridColumn(ByVal grid As DataGridView, ByVal name As String) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells(name).Value)).ToArray()
     End Function
 
     ''' <summary>The document's lines as Project.SetCurrentDocument loads them.</summary>

@@ -1,3 +1,6 @@
+' WinForms and Mono's printer list are not safe across threads.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A project file made from the built template the way NewProject makes it, in a folder of its own
 ''' that is removed again.

@@ -1,0 +1,194 @@
+Imports System.ComponentModel
+
+Public Class CodeTests
+
+    Private Shared Sub AssignCode(ByVal form As OpenCodeForm, ByVal code As String)
+        CType(GetPrivate(form, "CodeToolStripComboBox"), ToolStripComboBox).Text = code
+        CallPrivate(form, "AddCodeToolStripButton_Click", Nothing, EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingACodeFromTwoBlocksLeavesTheLinesOtherCodes()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b", "c", "d", "e")
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0, 1, 2, 3, 4)
+            AssignCode(form, "Other")
+            SelectRows(form, 0, 1, 3)
+            AssignCode(form, "Care")
+            Assert.Equal({"Care, Other", "Care, Other", "Other", "Care, Other", "Other"}, Column(form, "Codes"))
+
+            Dim assigned As ToolStripComboBox = GetPrivate(form, "SelectedCodesToolStripComboBox")
+            assigned.ComboBox.SelectedItem = "Care"
+            CallPrivate(form, "RemoveCodeToolStripButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"Other", "Other", "Other", "Other", "Other"}, Column(form, "Codes"))
+            Assert.Equal(0, DB.GetCodeIdByName(p.ProjectPath, "Care"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CodeNotOKRefusesAnEmptyName()
+        Dim message As String = ""
+        Assert.True(Code.CodeNotOK("   ", message))
+        Assert.Equal("The code is empty.", message)
+        Assert.False(Code.CodeNotOK("Care", message))
+    End Sub
+
+    <Fact>
+    Public Sub TheRightClickMenuAddsAndRemovesACodeOnOneLine()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            DB.NewCode(p.ProjectPath, "Care")
+            DB.NewCategory(p.ProjectPath, "Quality")
+            DB.NewCoreCategory(p.ProjectPath, "Experience")
+            Dim category As Integer = DB.GetCategoryIdByName(p.ProjectPath, "Quality")
+            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "Care"), category)
+            DB.AddCategoryToCoreCategory(p.ProjectPath, category, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
+            ShowFirstDocument(form, p.ProjectPath)
+            Dim grid As DocumentDGV = GetPrivate(form, "DocumentDGV")
+            grid.ClickedCell = grid.Rows(1).Cells(DocumentDGV.CodeColIndex)
+            grid.ClickedLineNo = 2
+
+            CallPrivate(form, "AddExistingCodeMenuItem_Click", New ToolStripMenuItem("Care"), EventArgs.Empty)
+            Assert.Equal({"", "Care"}, GridColumn(grid, "Codes"))
+            Assert.Equal({"", "Experience"}, GridColumn(grid, "CoreCategories"))
+
+            CallPrivate(form, "RemoveCodeByNameMenuItem_Click", New ToolStripMenuItem("Care"), EventArgs.Empty)
+            Assert.Equal({"", ""}, GridColumn(grid, "Codes"))
+            Assert.Equal({"", ""}, GridColumn(grid, "Categories"))
+            Assert.Equal({"", ""}, GridColumn(grid, "CoreCategories"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnAssignmentRepeatedOnALineKeepsOneRow()
+        Using p As New TestProject()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a")
+            DB.NewCode(p.ProjectPath, "Care")
+            Dim line As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, 1)
+            DB.AddcodeToDocLine(p.ProjectPath, line, DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            DB.AddcodeToDocLine(p.ProjectPath, line, DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            Assert.Equal(1, DB.GetDocLineCodes(p.ProjectPath, line).Tables(0).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheCodeListCountsPassagesAndFollowsCodeAndCategoryChanges()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "One", "a", "b", "c", "d")
+            ImportDocument(p.ProjectPath, "Two", "e")
+            DB.NewCategory(p.ProjectPath, "Quality")
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0, 1, 3)
+            AssignCode(form, "Care")
+            form.OpenCodeList()
+            form.OpenManageCategories()
+            Dim list As CodeListForm = GetPrivate(form, "CodeListForm")
+            Dim grid As DataGridView = GetPrivate(list, "ResultDGV")
+            Assert.Equal({"Care"}, GridColumn(grid, "Code"))
+            Assert.Equal({"2"}, GridColumn(grid, "Count"))
+
+            SelectRows(form, 2)
+            AssignCode(form, "Wait")
+            Assert.Equal({"Care", "Wait"}, GridColumn(grid, "Code"))
+
+            Dim manage As ManageCategoriesForm = GetPrivate(form, "ManageCategoriesForm")
+            CType(GetPrivate(manage, "CategoriesListBox"), ListBox).SelectedIndex = 0
+            CType(GetPrivate(manage, "CodesNotInCatListBox"), ListBox).SelectedIndex = 0
+            CallPrivate(manage, "AddCodeToCategoryButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"Quality", ""}, GridColumn(grid, "Categories"))
+
+            ' Only the ticked document: "One" is listed first.
+            CType(GetPrivate(list, "DocumentRadioButton"), RadioButton).Checked = True
+            Dim documents As CheckedListBox = GetPrivate(list, "DocumentCheckedListBox")
+            documents.SetItemChecked(1, True)
+            documents.SelectedIndex = 1
+            Assert.Equal(0, grid.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenameAndMergeKeepEachLinesCodes()
+        Using p As New TestProject()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
+            For Each name As String In {"Old", "New", "Other"}
+                DB.NewCode(p.ProjectPath, name)
+            Next
+            Dim line = Function(n As Integer) DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n)
+            Dim code = Function(name As String) DB.GetCodeIdByName(p.ProjectPath, name)
+            DB.AddcodeToDocLine(p.ProjectPath, line(1), code("Old"))
+            DB.AddcodeToDocLine(p.ProjectPath, line(2), code("Old"))
+            DB.AddcodeToDocLine(p.ProjectPath, line(2), code("New"))
+            DB.AddcodeToDocLine(p.ProjectPath, line(3), code("Other"))
+
+            Using form As New RenameCodeForm()
+                form.Init(p.ProjectPath)
+                CallPrivate(form, "RenameCodeForm_Load", Nothing, EventArgs.Empty)
+                Dim codes As ListBox = GetPrivate(form, "CodesListBox")
+                codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = "Other")
+                Dim newName As TextBox = GetPrivate(form, "NewCodeTextBox")
+                Dim e As New CancelEventArgs()
+                CallPrivate(form, "NewCodeTextBox_Validating", newName, e)
+                Assert.True(e.Cancel)
+                newName.Text = "Renamed"
+                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
+            End Using
+
+            ' A merge is what RenameCodeForm does once the user agrees: move the lines, drop the code.
+            DB.ChangeCode(p.ProjectPath, code("Old"), code("New"))
+            DB.DeleteCode(p.ProjectPath, code("Old"))
+
+            Assert.Equal({"New", "New", "Renamed"}, LoadLines(p.ProjectPath, id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Codes"))).ToArray())
+            Assert.Equal({"New", "Renamed"}, DB.GetCodes(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchByCodeCombinesCodesWithOrAndAndNot()
+        Using p As New TestProject()
+            ImportDocument(p.ProjectPath, "One", "a", "b", "c")
+            ImportDocument(p.ProjectPath, "Two", "d")
+            Dim one As Integer = DB.GetDocumentIdByName(p.ProjectPath, "One")
+            Dim two As Integer = DB.GetDocumentIdByName(p.ProjectPath, "Two")
+            For Each name As String In {"A", "B"}
+                DB.NewCode(p.ProjectPath, name)
+            Next
+            Dim assign = Sub(doc As Integer, n As Integer, name As String) DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, doc, n), DB.GetCodeIdByName(p.ProjectPath, name))
+            assign(one, 1, "A")
+            assign(one, 2, "A")
+            assign(one, 2, "B")
+            assign(one, 3, "B")
+            assign(two, 1, "A")
+            GlobalOpC.CurrentProject = New Project()
+
+            Using form As New SearchByCodeForm()
+                form.Show()
+                form.SetProject(p.ProjectPath)
+                Dim codes As ListBox = GetPrivate(form, "CodesListBox")
+                Dim operators As ComboBox = GetPrivate(form, "OperatorComboBox")
+                Dim grid As DataGridView = GetPrivate(form, "ResultDGV")
+                Dim search = Function(op As String) As String()
+                                 CallPrivate(form, "ClearButton_Click", Nothing, EventArgs.Empty)
+                                 codes.SelectedIndex = 0
+                                 operators.SelectedItem = op
+                                 codes.SelectedIndex = 0
+                                 Return GridColumn(grid, "Text").Where(Function(t) t <> "").ToArray()
+                             End Function
+                Assert.Equal({"Document: One", "a", "b", "c", "Document: Two", "d"}, search("OR"))
+                Assert.Equal({"Document: One", "b"}, search("AND"))
+                Assert.Equal({"Document: One", "a", "Document: Two", "d"}, search("AND NOT"))
+
+                ' Only the ticked documents: "One" is listed first.
+                CType(GetPrivate(form, "DocumentsRadioButton"), RadioButton).Checked = True
+                Dim documents As CheckedListBox = GetPrivate(form, "DocumentCheckedListBox")
+                documents.SetItemChecked(0, True)
+                documents.SelectedIndex = 0
+                Assert.Equal({"Document: One", "a", "b", "c"}, search("OR"))
+            End Using
+        End Using
+    End Sub
+
+End Class
