@@ -369,12 +369,12 @@ Partial Public Class OpenCodeForm
         Dim MeaningUnitId As Integer = 0
 
         If MUToolStripComboBox.Text.Trim.Length > 0 Then
-            MeaningUnitId = DB.GetMeaningUnitIdByText(CurrentProject.ProjectPath, MUToolStripComboBox.Text)
+            MeaningUnitId = DB.GetMeaningUnitIdByText(CurrentProject.ProjectPath, MUToolStripComboBox.Text.Trim)
             If MeaningUnitId = 0 Then
                 ' A unit is created only when none matches, then looked up again to get its new
                 ' id.
                 DB.NewMeaningUnit(CurrentProject.ProjectPath, MUToolStripComboBox.Text.Trim)
-                MeaningUnitId = DB.GetMeaningUnitIdByText(CurrentProject.ProjectPath, MUToolStripComboBox.Text)
+                MeaningUnitId = DB.GetMeaningUnitIdByText(CurrentProject.ProjectPath, MUToolStripComboBox.Text.Trim)
             End If
         End If
 
@@ -389,6 +389,7 @@ Partial Public Class OpenCodeForm
         ' The document is reloaded first, because UpdateMeaningUnitForSelection copies column 4
         ' from CurrentProject.CurrentDocument.Lines.
         CurrentProject.CurrentDocument.LoadDocument(DocumentId, CurrentProject.CurrentDocument.Name)
+        CurrentDocument = CurrentProject.CurrentDocument.Lines
         UpdateMeaningUnitForSelection()
 
         Dim dr As DataRow
@@ -476,6 +477,7 @@ Partial Public Class OpenCodeForm
                 ' The document is reloaded so the grid can show the rephrased text. The list is
                 ' refilled only while the meaning-unit strip is open.
                 CurrentProject.CurrentDocument.LoadDocument(CurrentProject.CurrentDocument.Id, CurrentProject.CurrentDocument.Name)
+                If CurrentDocument IsNot Nothing Then CurrentDocument = CurrentProject.CurrentDocument.Lines
                 UpdateMeaningUnit()
                 If OpenMUToolStripButton.Checked Then
                     ShowMeaningUnits()

@@ -69,7 +69,7 @@ Public Class RephraseMeaningUnitForm
             End If
 
             ' Check if meaning unit already exists
-            ExistingMeaningUnitId = DB.GetMeaningUnitIdByText(ProjectPath, NewMUTextBox.Text)
+            ExistingMeaningUnitId = DB.GetMeaningUnitIdByText(ProjectPath, NewMUTextBox.Text.Trim)
         End If
 
         ' Does already exist? Then is the old meaning unit? (Same selected?)

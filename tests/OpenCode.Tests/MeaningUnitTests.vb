@@ -1,0 +1,105 @@
+Public Class MeaningUnitTests
+
+    Private Shared Sub AssignMeaningUnit(ByVal form As OpenCodeForm, ByVal text As String)
+        CType(GetPrivate(form, "MUToolStripComboBox"), ToolStripComboBox).Text = text
+        CallPrivate(form, "AddMUToolStripButton_Click", Nothing, EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub AMeaningUnitGivenToLinesShowsWithItsContinuationMark()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0, 1)
+            AssignMeaningUnit(form, "Long wait ")
+            Assert.Equal({"Long wait", "|", ""}, Column(form, "MeaningUnit"))
+            Assert.Equal({"Long wait", "|", ""}, GridColumn(GetPrivate(form, "DocumentDGV"), "MeaningUnit"))
+            ' The window's own table is the reloaded one, which memo refreshes and printing read.
+            Assert.Same(GlobalOpC.CurrentProject.CurrentDocument.Lines, GetPrivate(form, "CurrentDocument"))
+
+            ' A unit that no line keeps any more leaves the project.
+            AssignMeaningUnit(form, "Short")
+            Assert.Equal({"Short"}, DB.GetMeaningUnits(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnitText"))).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MeaningUnitNotOKRefusesAnEmptyOrTooLongText()
+        Dim message As String = ""
+        Assert.True(MeaningUnit.MeaningUnitNotOK("  ", message))
+        Assert.Equal("The Meaning Unit is empty.", message)
+        Assert.False(MeaningUnit.MeaningUnitNotOK(New String("x"c, 200), message))
+        Assert.True(MeaningUnit.MeaningUnitNotOK(New String("x"c, 201), message))
+        Assert.Equal("The Meaning Unit is too long (201), maximum length is 200.", message)
+    End Sub
+
+    <Fact>
+    Public Sub RephraseMergeAndRemoveAMeaningUnit()
+        Using p As New TestProject()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
+            For Each text As String In {"First", "Second", "Third"}
+                DB.NewMeaningUnit(p.ProjectPath, text)
+            Next
+            Dim unit = Function(text As String) DB.GetMeaningUnitIdByText(p.ProjectPath, text)
+            Dim selection As New Selection()
+            For n As Integer = 1 To 3
+                Dim line As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n)
+                DB.ReplaceSelectedMeaningUnits(p.ProjectPath, id, unit({"First", "Second", "Third"}(n - 1)), "DocLineId = " & line)
+            Next
+            GlobalOpC.CurrentProject = New Project()
+
+            Using form As New RephraseMeaningUnitForm()
+                form.Init(p.ProjectPath)
+                CallPrivate(form, "RephraseMeaningUnitForm_Load", Nothing, EventArgs.Empty)
+                Dim units As ListBox = GetPrivate(form, "MeaningUnitsListBox")
+                units.SelectedIndex = units.Items.Cast(Of MeaningUnit).ToList().FindIndex(Function(u) u.Text = "First")
+                CType(GetPrivate(form, "NewMUTextBox"), TextBox).Text = "Rephrased "
+                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
+            End Using
+            ' Merging and removing are what the form does once the user agrees.
+            DB.ChangeMeaningUnit(p.ProjectPath, unit("Second"), unit("Rephrased"))
+            DB.ChangeMeaningUnit(p.ProjectPath, unit("Third"), 0)
+
+            Assert.Equal({"Rephrased", "|", ""}, LoadLines(p.ProjectPath, id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnit"))).ToArray())
+            Assert.Equal({"Rephrased"}, DB.GetMeaningUnits(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnitText"))).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheTwoListsShowEachMeaningUnitWithItsTextAndItsCodes()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "One", "a", "b")
+            ImportDocument(p.ProjectPath, "Two", "c")
+            DB.NewCategory(p.ProjectPath, "Quality")
+            DB.NewCode(p.ProjectPath, "Care")
+            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "Care"), DB.GetCategoryIdByName(p.ProjectPath, "Quality"))
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0, 1)
+            AssignMeaningUnit(form, "Unit")
+            SelectRows(form, 1)
+            CType(GetPrivate(form, "CodeToolStripComboBox"), ToolStripComboBox).Text = "Care"
+            CallPrivate(form, "AddCodeToolStripButton_Click", Nothing, EventArgs.Empty)
+
+            Using list As New MeaningUnitAndTextForm()
+                list.InitProject(p.ProjectPath)
+                Dim grid As DataGridView = GetPrivate(list, "ResultDGV")
+                Assert.Equal({"Unit", ""}, GridColumn(grid, "MeaningUnit"))
+                Assert.Equal({"a", "b"}, GridColumn(grid, "Text"))
+            End Using
+            Using list As New MeaningUnitAndCodeForm()
+                list.InitProject(p.ProjectPath)
+                Dim grid As DataGridView = GetPrivate(list, "ResultDGV")
+                Assert.Contains("Care", GridColumn(grid, "Code"))
+                Assert.Contains("Quality", GridColumn(grid, "Category"))
+
+                ' Only the ticked document "Two", which has no meaning unit.
+                CType(GetPrivate(list, "DocumentCheckedListBox"), CheckedListBox).SetItemChecked(1, True)
+                CType(GetPrivate(list, "DocumentRadioButton"), RadioButton).Checked = True
+                Assert.Equal(0, grid.Rows.Count)
+            End Using
+        End Using
+    End Sub
+
+End Class
