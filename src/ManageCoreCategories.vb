@@ -236,6 +236,8 @@ Public Class ManageCoreCategories
     End Sub
 
     Protected Overrides Sub OnClosing(e As System.ComponentModel.CancelEventArgs)
+        ' A dialog closes as usual; Mono leaves the owner disabled after a hidden dialog.
+        If Modal Then Return
         ' The close is cancelled and the window only hidden, so the same instance and its handlers
         ' stay alive for reuse; SetProject resets its state when it is shown again.
         Me.Visible = False

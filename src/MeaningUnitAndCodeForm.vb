@@ -91,6 +91,8 @@ Public Class MeaningUnitAndCodeForm
         PrintToolStripButton.Enabled = True
     End Sub
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
+        ' A dialog closes as usual; Mono leaves the owner disabled after a hidden dialog.
+        If Modal Then Return
         'Hide the window instead of closing it.
         Me.Visible = False
         ' Closing only hides the form, so the same instance can be shown again and reloaded

@@ -106,6 +106,8 @@ Public Class MeaningUnitAndTextForm
     ''' InitProject.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
+        ' A dialog closes as usual; Mono leaves the owner disabled after a hidden dialog.
+        If Modal Then Return
         Me.Visible = False
         e.Cancel = True
     End Sub

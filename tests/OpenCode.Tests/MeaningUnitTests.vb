@@ -102,4 +102,22 @@ Public Class MeaningUnitTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ClosingAListLeavesTheWindowBehindItUsable()
+        Using p As New TestProject(), behind As New Form()
+            Dim form As OpenCodeForm = NewMainForm()
+            CallPrivate(form, "OpenProject", p.ProjectPath)
+            behind.Show()
+            ' Closes the list as soon as it is up, as the user's click on its close box does.
+            Dim closer As EventHandler = Sub()
+                                             Dim list As MeaningUnitAndTextForm = Application.OpenForms.OfType(Of MeaningUnitAndTextForm).SingleOrDefault()
+                                             If list IsNot Nothing AndAlso list.Visible Then list.Close()
+                                         End Sub
+            AddHandler Application.Idle, closer
+            form.OpenMeaningUnitAndTextList()
+            RemoveHandler Application.Idle, closer
+            Assert.True(behind.Enabled)
+        End Using
+    End Sub
+
 End Class
