@@ -13,7 +13,7 @@ Public Class RenameCategoryForm
     ''' </summary>
     Public Sub Init(ByVal ProjectPath As String, ByVal CategoryId As Integer, ByVal OldCategoryName As String)
         Me.ProjectPath = ProjectPath
-        categoryId = CategoryId
+        Me.categoryId = CategoryId
 
         OldCategoryTextBox.Text = OldCategoryName
         NewcategoryTextBox.Text = OldCategoryName

@@ -128,18 +128,19 @@ Public Class CodeTests
                 form.Init(p.ProjectPath)
                 CallPrivate(form, "RenameCodeForm_Load", Nothing, EventArgs.Empty)
                 Dim codes As ListBox = GetPrivate(form, "CodesListBox")
-                codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = "Other")
                 Dim newName As TextBox = GetPrivate(form, "NewCodeTextBox")
+                codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = "Other")
                 Dim e As New CancelEventArgs()
                 CallPrivate(form, "NewCodeTextBox_Validating", newName, e)
                 Assert.True(e.Cancel)
                 newName.Text = "Renamed"
                 CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
-            End Using
 
-            ' A merge is what RenameCodeForm does once the user agrees: move the lines, drop the code.
-            DB.ChangeCode(p.ProjectPath, code("Old"), code("New"))
-            DB.DeleteCode(p.ProjectPath, code("Old"))
+                codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = "Old")
+                newName.Text = "new"
+                AnswerNextMessageBox(DialogResult.Yes)
+                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
+            End Using
 
             Assert.Equal({"New", "New", "Renamed"}, LoadLines(p.ProjectPath, id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Codes"))).ToArray())
             Assert.Equal({"New", "Renamed"}, DB.GetCodes(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).ToArray())

@@ -56,6 +56,21 @@ Public Module Driver
         Return id
     End Function
 
+    ''' <summary>
+    ''' Gives the next message box the answer a user would click, as soon as it is up.
+    ''' </summary>
+    Public Sub AnswerNextMessageBox(ByVal answer As DialogResult)
+        Dim handler As EventHandler = Nothing
+        handler = Sub()
+                      Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+                      If box IsNot Nothing Then
+                          RemoveHandler Application.Idle, handler
+                          box.DialogResult = answer
+                      End If
+                  End Sub
+        AddHandler Application.Idle, handler
+    End Sub
+
     ''' <summary>Opens the project in the main window and shows its first document.</summary>
     Public Sub ShowFirstDocument(ByVal form As OpenCodeForm, ByVal projectPath As String)
         CallPrivate(form, "OpenProject", projectPath)
