@@ -32,6 +32,8 @@ Public Module Driver
         CType(GetPrivate(form, "DocumentGridPanel"), Panel).Controls.Add(grid)
         grid.Initialize()
         grid.SetUpColumns()
+        ' The grid has its window, as on screen: making it later moves the selection.
+        Dim unused As IntPtr = grid.Handle
         form.GetType().GetField("PrintDocumentDialog", Members).SetValue(form, New PrintDocumentDialog())
         Return form
     End Function
