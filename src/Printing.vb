@@ -525,21 +525,13 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
         Dim cols As New List(Of PrintColumn)
 
         Dim columnnames As New List(Of String)
-        Dim col As DataGridViewColumn
-        ' This collects the displayed columns in display order. At least one column must be
-        ' displayed, because col.Name is read before any Nothing check.
-        col = DataGrid.Columns.GetFirstColumn(DataGridViewElementStates.Displayed)
-        columnnames.Add(col.Name)
-        While True
-            col = DataGrid.Columns.GetNextColumn(col, DataGridViewElementStates.Displayed, DataGridViewElementStates.None)
-            If col Is Nothing Then
-                Exit While
-            Else
-                columnnames.Add(col.Name)
-            End If
-        End While
+        ' This collects the visible columns in display order. Mono's grid keeps no element
+        ' states for its columns, so they are read from the columns themselves.
+        For Each col As DataGridViewColumn In DataGrid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex)
+            columnnames.Add(col.Name)
+        Next
 
-        ' Print columns are reordered to match the grid's display order. Columns not displayed in
+        ' Print columns are reordered to match the grid's display order. Columns not visible in
         ' the grid are dropped, and a name listed twice in printCols prints twice.
         For Each name In columnnames
             For Each newcol In printCols
@@ -707,16 +699,10 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
                 Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
                 If ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb Then
                     For Each thisColumn In Me.PrintColumns
-                        ' The one-line rectangle keeps left-aligned cell text inside the column
-                        ' width and cuts off any wrapped second line.
-                        Dim area As New RectangleF(thisColumn.Pos, CurrentYpos, thisColumn.Width, PrintText.GetHeight(g))
-
+                        ' The cell text is cut to the column width and drawn at a point, since
+                        ' Mono's printer graphics misplace text laid out in a rectangle.
                         If thisColumn.Pos > 0 Then
-                            If thisColumn.Align = PrintColumn.Alignment.Right Then
-                                g.DrawString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value, PrintText, printfontb, thisColumn.Pos + thisColumn.Width, CurrentYpos, sf2)
-                            Else
-                                g.DrawString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value, PrintText, printfontb, area)
-                            End If
+                            TablePrintDocument.DrawCell(g, thisColumn, Convert.ToString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value), PrintText, CurrentYpos)
                         End If
                     Next
                 End If
@@ -728,7 +714,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
         If PrinterSettings.PrintRange = PrintRange.SomePages Then
             If (PrintPageNo + 1 <= PrinterSettings.ToPage) Then e.HasMorePages = True Else e.HasMorePages = False
         Else
-            If PrintLine < (DataGrid.Rows.Count - 1) Then e.HasMorePages = True Else e.HasMorePages = False
+            If PrintLine < DataGrid.Rows.Count Then e.HasMorePages = True Else e.HasMorePages = False
         End If
 
         printfontb.Dispose()
@@ -773,6 +759,7 @@ End Class
 ''' Prints the rows of a DataTable in the given columns, matched by the table's column names, under
 ''' the page header DataGridPrintDocument draws. With the print range Selection only the rows
 ''' selected in the grid are printed; with SomePages only the pages from FromPage to ToPage.
+''' Text is drawn at points only: Mono's printer graphics misplace text laid out in a rectangle.
 ''' </summary>
 Public Class TablePrintDocument : Inherits Printing.PrintDocument
 
@@ -833,12 +820,8 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         Dim g As Drawing.Graphics = e.Graphics
         Dim PrintText As New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
         Dim PrintColumnTitles As New Drawing.Font("Arial", 10, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
-        Dim printfontb As New Drawing.SolidBrush(Drawing.Color.Black)
-        Dim pen As New Pen(Drawing.Color.Black)
         Dim LineHeight As Single = PrintText.GetHeight(g)
         Dim RightMargin As Single = e.MarginBounds.Right
-        Dim right As New Drawing.StringFormat()
-        right.Alignment = StringAlignment.Far
 
         PrintPageNo += 1
         Dim CurrentYpos As Single = DrawPageHeader(g, e, ProjectName, PrintPageNo, Title, draw)
@@ -858,35 +841,31 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         Next
 
         For Each col As PrintColumn In PrintColumns
-            If draw AndAlso col.Pos >= 0 Then
-                DrawCell(g, col, col.Heading, PrintColumnTitles, printfontb, CurrentYpos, LineHeight, right)
-            End If
+            If draw AndAlso col.Pos >= 0 Then DrawCell(g, col, col.Heading, PrintColumnTitles, CurrentYpos)
         Next
-        If draw Then g.DrawLine(pen, e.MarginBounds.Left, CurrentYpos + LineHeight, Math.Min(pos, RightMargin), CurrentYpos + LineHeight)
+        If draw Then g.DrawLine(Pens.Black, e.MarginBounds.Left, CurrentYpos + LineHeight, Math.Min(pos, RightMargin), CurrentYpos + LineHeight)
         CurrentYpos += 2 * LineHeight
 
         ' A row needs one line height; the space between rows grows with the line spacing.
         While CurrentYpos + LineHeight <= e.MarginBounds.Bottom AndAlso NextLine() < Table.Rows.Count
             For Each col As PrintColumn In PrintColumns
-                If draw AndAlso col.Pos >= 0 Then
-                    DrawCell(g, col, Convert.ToString(Table.Rows(PrintLine)(col.Name)), PrintText, printfontb, CurrentYpos, LineHeight, right)
-                End If
+                If draw AndAlso col.Pos >= 0 Then DrawCell(g, col, Convert.ToString(Table.Rows(PrintLine)(col.Name)), PrintText, CurrentYpos)
             Next
             CurrentYpos += LineHeight * Linespacing
             PrintLine += 1
         End While
-
-        printfontb.Dispose()
-        pen.Dispose()
     End Sub
 
-    Private Sub DrawCell(ByVal g As Graphics, ByVal col As PrintColumn, ByVal s As String, ByVal f As Font, ByVal b As Brush, ByVal y As Single, ByVal h As Single, ByVal right As StringFormat)
-        Dim area As New RectangleF(col.Pos, y, col.Width, h)
-        If col.Align = PrintColumn.Alignment.Right Then
-            g.DrawString(s, f, b, area, right)
-        Else
-            g.DrawString(s, f, b, area)
-        End If
+    ''' <summary>
+    ''' Draws the text cut to the column's width, against its right edge where the column says so.
+    ''' </summary>
+    Friend Shared Sub DrawCell(ByVal g As Graphics, ByVal col As PrintColumn, ByVal s As String, ByVal f As Font, ByVal y As Single)
+        While s.Length > 0 AndAlso g.MeasureString(s, f).Width > col.Width
+            s = s.Remove(s.Length - 1)
+        End While
+        Dim x As Single = col.Pos
+        If col.Align = PrintColumn.Alignment.Right Then x += col.Width - g.MeasureString(s, f).Width
+        g.DrawString(s, f, Brushes.Black, x, y)
     End Sub
 
     ''' <summary>
@@ -896,18 +875,13 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
     Friend Shared Function DrawPageHeader(ByVal g As Graphics, ByVal e As Printing.PrintPageEventArgs, ByVal ProjectName As String, ByVal PageNo As Integer, ByVal Title As String, Optional ByVal draw As Boolean = True) As Single
         Dim TimeFont As New Drawing.Font("Arial", 10, Drawing.FontStyle.Italic, Drawing.GraphicsUnit.Point)
         Dim PrintTitle As New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
-        Dim st As New Drawing.StringFormat()
-        st.Alignment = StringAlignment.Far
         Dim y As Single = e.MarginBounds.Top
         Dim topline As String = "Project: " & ProjectName & "  --  " & Now.ToLongDateString & "  --  " & PageNo
-        If draw Then g.DrawString(topline, TimeFont, Brushes.Black, e.MarginBounds.Right, y, st)
+        If draw Then g.DrawString(topline, TimeFont, Brushes.Black, e.MarginBounds.Right - g.MeasureString(topline, TimeFont).Width, y)
         y += 3 * TimeFont.GetHeight(g)
         If PageNo = 1 Then
-            Dim titlechars, titlelines As Integer
-            Dim area As New RectangleF(e.MarginBounds.Left, y, e.MarginBounds.Width, e.MarginBounds.Bottom - y)
-            g.MeasureString(Title, PrintTitle, area.Size, New Drawing.StringFormat(), titlechars, titlelines)
-            If draw Then g.DrawString(Title, PrintTitle, Brushes.Black, area)
-            y += (titlelines + 1) * PrintTitle.GetHeight(g)
+            If draw Then g.DrawString(Title, PrintTitle, Brushes.Black, e.MarginBounds.Left, y)
+            y += 2 * PrintTitle.GetHeight(g)
         End If
         Return y
     End Function
@@ -915,15 +889,16 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
 End Class
 
 ''' <summary>
-''' Prints one text, such as a document's description, wrapped over as many pages as it needs under
-''' the page header TablePrintDocument draws.
+''' Prints one text, such as a document's description, wrapped at word ends over as many pages as
+''' it needs under the page header TablePrintDocument draws.
 ''' </summary>
 Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
 
     Dim ProjectName As String
     Dim Title As String
     Dim Text As String
-    Dim PrintChar As Integer
+    Dim Lines As List(Of String)
+    Dim PrintLine As Integer
     Dim PrintPageNo As Integer
 
     Sub New(ByVal pname As String, ByVal title As String, ByVal text As String)
@@ -934,26 +909,44 @@ Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
     End Sub
 
     Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
-        PrintChar = 0
+        Lines = Nothing
+        PrintLine = 0
         PrintPageNo = 0
     End Sub
 
     Protected Overrides Sub OnPrintPage(ByVal e As Printing.PrintPageEventArgs)
         Dim g As Drawing.Graphics = e.Graphics
         Dim PrintText As New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
+        If Lines Is Nothing Then Lines = WrapLines(g, PrintText, e.MarginBounds.Width)
         PrintPageNo += 1
         Dim y As Single = TablePrintDocument.DrawPageHeader(g, e, ProjectName, PrintPageNo, Title)
-
-        ' Only whole lines are laid out, so the text goes on at the first character not printed.
-        Dim lines As Integer = CInt(Math.Floor((e.MarginBounds.Bottom - y) / PrintText.GetHeight(g)))
-        Dim area As New RectangleF(e.MarginBounds.Left, y, e.MarginBounds.Width, lines * PrintText.GetHeight(g))
-        Dim sf As New Drawing.StringFormat(StringFormatFlags.LineLimit)
-        Dim rest As String = Text.Substring(PrintChar)
-        Dim charsfitted, linesfilled As Integer
-        g.MeasureString(rest, PrintText, area.Size, sf, charsfitted, linesfilled)
-        g.DrawString(rest, PrintText, Brushes.Black, area, sf)
-        PrintChar += charsfitted
-        e.HasMorePages = charsfitted > 0 AndAlso PrintChar < Text.Length
+        Do
+            g.DrawString(Lines(PrintLine), PrintText, Brushes.Black, e.MarginBounds.Left, y)
+            y += PrintText.GetHeight(g)
+            PrintLine += 1
+        Loop While PrintLine < Lines.Count AndAlso y + PrintText.GetHeight(g) <= e.MarginBounds.Bottom
+        e.HasMorePages = PrintLine < Lines.Count
     End Sub
+
+    ''' <summary>
+    ''' Breaks each paragraph of the text into lines that fit the width; a word wider than the
+    ''' width gets a line of its own.
+    ''' </summary>
+    Private Function WrapLines(ByVal g As Graphics, ByVal f As Font, ByVal width As Single) As List(Of String)
+        Dim result As New List(Of String)
+        For Each paragraph As String In Text.Replace(vbCrLf, vbLf).Split(CChar(vbLf))
+            Dim line As String = ""
+            For Each word As String In paragraph.Split(" "c)
+                If line <> "" AndAlso g.MeasureString(line & " " & word, f).Width > width Then
+                    result.Add(line)
+                    line = word
+                Else
+                    line = If(line = "", word, line & " " & word)
+                End If
+            Next
+            result.Add(line)
+        Next
+        Return result
+    End Function
 
 End Class
