@@ -50,6 +50,26 @@ Public Class PrintingTests
     End Sub
 
     <Fact>
+    Public Sub TheDocumentPrintsTheColumnsAndSpacingChosenInThePrintDialog()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            ShowFirstDocument(form, p.ProjectPath)
+            Dim dialog As PrintDocumentDialog = GetPrivate(form, "PrintDocumentDialog")
+            For Each box As String In {"LineNoCheckBox", "TextCheckBox", "MUCheckBox", "CodesCheckBox", "CategoriesCheckBox", "CoreCategoryCheckBox", "CommentIdCheckBox"}
+                CType(GetPrivate(dialog, box), CheckBox).Checked = True
+            Next
+            dialog.DocumentRadioButton.Checked = True
+            CType(GetPrivate(dialog, "LineSpacingComboBox"), ComboBox).SelectedIndex = 2
+            CallPrivate(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(2.0F, dialog.LineSpacing)
+            ' As the main window's Print Preview builds it.
+            Dim doc As New TablePrintDocument("Project", "Document: Interview", GetPrivate(form, "CurrentDocument"), GetPrivate(form, "DocumentDGV"), dialog.GetPrintColumns(), dialog.LineSpacing)
+            Assert.Equal(1, Pages(doc))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheSelectionPrintsOnlyTheSelectedRows()
         Using form As New Form(), grid As New DataGridView()
             form.Controls.Add(grid)
