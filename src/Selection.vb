@@ -150,8 +150,9 @@ Public Class Selection
     ''' <summary>
     ''' Builds a DocLineId condition for a WHERE clause. With all rows selected it is one range from
     ''' the first start id to the last end id, and at least one block must exist. Otherwise the
-    ''' blocks are joined with OR, e.g. ids 10-12 and 15 give "(DocLineId between 10 AND 12) OR
-    ''' (DocLineId = 15)". No blocks gives "".
+    ''' blocks are joined with OR inside one pair of brackets, so the condition can follow AND,
+    ''' e.g. ids 10-12 and 15 give "((DocLineId between 10 AND 12) OR (DocLineId = 15))". No
+    ''' blocks gives "()".
     ''' </summary>
     Function GetSQLString() As String
         If _AllRowsSelected Then
