@@ -2,11 +2,6 @@ Imports System.ComponentModel
 
 Public Class CodeTests
 
-    Private Shared Sub AssignCode(ByVal form As OpenCodeForm, ByVal code As String)
-        CType(GetPrivate(form, "CodeToolStripComboBox"), ToolStripComboBox).Text = code
-        CallPrivate(form, "AddCodeToolStripButton_Click", Nothing, EventArgs.Empty)
-    End Sub
-
     <Fact>
     Public Sub RemovingACodeFromTwoBlocksLeavesTheLinesOtherCodes()
         Using p As New TestProject()

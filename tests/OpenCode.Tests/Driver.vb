@@ -88,6 +88,12 @@ Public Module Driver
         Next
     End Sub
 
+    ''' <summary>Types the code in the Assign Code box and clicks Add.</summary>
+    Public Sub AssignCode(ByVal form As OpenCodeForm, ByVal code As String)
+        CType(GetPrivate(form, "CodeToolStripComboBox"), ToolStripComboBox).Text = code
+        CallPrivate(form, "AddCodeToolStripButton_Click", Nothing, EventArgs.Empty)
+    End Sub
+
     ''' <summary>One column of the document's lines as the main window holds them.</summary>
     Public Function Column(ByVal form As OpenCodeForm, ByVal name As String) As String()
         Return GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(name))).ToArray()

@@ -79,8 +79,7 @@ Public Class MeaningUnitTests
             SelectRows(form, 0, 1)
             AssignMeaningUnit(form, "Unit")
             SelectRows(form, 1)
-            CType(GetPrivate(form, "CodeToolStripComboBox"), ToolStripComboBox).Text = "Care"
-            CallPrivate(form, "AddCodeToolStripButton_Click", Nothing, EventArgs.Empty)
+            AssignCode(form, "Care")
 
             Using list As New MeaningUnitAndTextForm()
                 list.InitProject(p.ProjectPath)
