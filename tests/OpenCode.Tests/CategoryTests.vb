@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 Public Class CategoryTests
 
     Private Shared Function Names(ByVal table As DataTable, ByVal column As String) As String()

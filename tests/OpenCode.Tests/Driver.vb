@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Reaches the program's private handlers and controls the way a user's click would, and imports
 ''' text the way File > Import Textfile does.

@@ -1,5 +1,3 @@
-Imports System.Drawing.Printing
-
 ''' <summary>
 ''' Print documents rendered through a PreviewPrintController, as the preview dialogs do; Mono needs
 ''' an installed printer for that (the CUPS-PDF printer).
