@@ -826,15 +826,18 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         PrintPageNo += 1
         Dim CurrentYpos As Single = DrawPageHeader(g, e, ProjectName, PrintPageNo, Title, draw)
 
-        ' Each column is as wide as its heading or its widest cell. A column that would start at
-        ' the right margin is left out, one that runs past it is narrowed.
+        ' Each column is as wide as its heading or its widest cell, measured once on the first
+        ' page. A column that would start at the right margin is left out, one that runs past it is
+        ' narrowed.
         Dim pos As Single = e.MarginBounds.Left
         Dim ySpacing As Single = g.MeasureString("i", PrintText).Width
         For Each col As PrintColumn In PrintColumns
-            col.Width = g.MeasureString(col.Heading, PrintColumnTitles).Width
-            For Each row As DataRow In Table.Rows
-                col.Width = Math.Max(col.Width, g.MeasureString(Convert.ToString(row(col.Name)), PrintText).Width)
-            Next
+            If PrintPageNo = 1 Then
+                col.Width = g.MeasureString(col.Heading, PrintColumnTitles).Width
+                For Each row As DataRow In Table.Rows
+                    col.Width = Math.Max(col.Width, g.MeasureString(Convert.ToString(row(col.Name)), PrintText).Width)
+                Next
+            End If
             col.Pos = If(pos >= RightMargin, -1, pos)
             col.Width = Math.Min(col.Width, RightMargin - pos)
             pos += col.Width + ySpacing
