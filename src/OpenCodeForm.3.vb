@@ -153,6 +153,8 @@ Partial Public Class OpenCodeForm
         Dim overwrite As Boolean = True
 
         ' overwrite is True, so an existing file at NewProjectPath is replaced without warning.
+        ' Mono empties a file copied onto itself before it fails; Windows fails and leaves it.
+        If System.IO.Path.GetFullPath(NewProjectPath) = System.IO.Path.GetFullPath(CurrentProject.ProjectPath) Then Throw New System.IO.IOException("The project cannot be copied onto itself.")
         System.IO.File.Copy(CurrentProject.ProjectPath, NewProjectPath, overwrite)
 
     End Sub
@@ -528,6 +530,8 @@ Partial Public Class OpenCodeForm
 
         ' Call a function in selection that check equality of selected cells
         ' and the DataGridView based on rowindex
+        ' Mono clears the grid's selection while the window is disposed, after the status strip's items.
+        If Disposing Then Exit Sub
         If Selection.CheckSelection(DocumentDGV) Then
             SelectionChanged()
             StatusStrip1.Items(0).Text = Selection.ToString

@@ -277,8 +277,12 @@ Partial Public Class OpenCodeForm
             CurrentDocument = GlobalOpC.CurrentProject.CurrentDocument.Lines
             ShowDocument()
             ' Removed only after a successful load, so the placeholder cannot be chosen again.
+            ' Mono's combo moves its selected index while the item is removed and raises this
+            ' handler again, which would load the document before the one picked.
             If DocumentToolStripComboBox.Items(0).ToString() = SELECTDOCSTRING Then
+                RemoveHandler DocumentToolStripComboBox.SelectedIndexChanged, AddressOf DocumentToolStripComboBox_SelectedIndexChanged
                 DocumentToolStripComboBox.Items.RemoveAt(0)
+                AddHandler DocumentToolStripComboBox.SelectedIndexChanged, AddressOf DocumentToolStripComboBox_SelectedIndexChanged
             End If
             ToolStripStatusLabel1.Text = "Document loaded. Ready for coding."
         End If

@@ -11,6 +11,21 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
+    Public Sub PickingTheSecondDocumentFirstShowsItsLines()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "One", "a")
+            ImportDocument(p.ProjectPath, "Two", "b", "c")
+            CallPrivate(form, "OpenProject", p.ProjectPath)
+            Dim combo As ToolStripComboBox = GetPrivate(form, "DocumentToolStripComboBox")
+            combo.ComboBox.SelectedIndex = 2
+            Assert.Equal({"b", "c"}, GridColumn(GetPrivate(form, "DocumentDGV"), "Text"))
+            Assert.Equal({"One", "Two"}, combo.Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray())
+            Assert.Equal("Two", combo.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SplitLineBreaksAfterTheLastBreakCharacterWithinTheWidth()
         Dim line As String = "hello world again"
         Assert.Equal("hello", DB.splitLine(line, 10))

@@ -19,8 +19,7 @@ Public Module Driver
 
     ''' <summary>
     ''' The main window set up as its Load handler does it when no project path is given; Load
-    ''' itself would take the test host's arguments for a project path. It is not disposed: the
-    ''' grid's disposal raises its selection handler on a disposed status bar.
+    ''' itself would take the test host's arguments for a project path.
     ''' </summary>
     Public Function NewMainForm() As OpenCodeForm
         Dim form As New OpenCodeForm()

@@ -13,6 +13,22 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub CopyProjectCopiesToAnotherFileButNotOntoItself()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "One", "a")
+            CallPrivate(form, "OpenProject", p.ProjectPath)
+            Dim copy As String = Path.Combine(p.Folder, "Copy.opcx")
+            CallPrivate(form, "CopyCurrentProject", copy)
+            Assert.Equal("a", CStr(LoadLines(copy, DB.GetDocumentIdByName(copy, "One")).Rows(0)("Text")))
+
+            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() CallPrivate(form, "CopyCurrentProject", p.ProjectPath))
+            Assert.IsType(Of IOException)(ex.InnerException)
+            Assert.Equal("a", CStr(LoadLines(p.ProjectPath, DB.GetDocumentIdByName(p.ProjectPath, "One")).Rows(0)("Text")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FileThatIsNotAProjectFails()
         Using p As New TestProject()
             Dim textFile As String = Path.Combine(p.Folder, "notes.opcx")
