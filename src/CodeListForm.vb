@@ -87,6 +87,7 @@ Public Class CodeListForm
         Dim PrevCode As String
         Dim PrevCodeId As Integer
         Dim PrevLine As Integer
+        Dim PrevDocumentId As Integer
         Dim i As Integer
         Dim Count As Integer
 
@@ -114,7 +115,7 @@ Public Class CodeListForm
                 Count = 1
             Else
                 ' Not the first row of the source dataset.
-                If PrevCode <> CStr(row.Item("Code")) OrElse PrevLine + 1 <> CType(row.Item("LineNo"), Integer) Then
+                If PrevCode <> CStr(row.Item("Code")) OrElse PrevLine + 1 <> CType(row.Item("LineNo"), Integer) OrElse PrevDocumentId <> CInt(row.Item("DocumentId")) Then
                     ' A new segment is detected
                     ' Verify whether the code has changed
                     If PrevCode <> CStr(row.Item("Code")) Then
@@ -133,6 +134,7 @@ Public Class CodeListForm
                 End If
             End If
             PrevLine = CType(row.Item("LineNo"), Integer)
+            PrevDocumentId = CInt(row.Item("DocumentId"))
         Next
 
         ' Process last record.
@@ -176,8 +178,8 @@ Public Class CodeListForm
             LoadCodeDataGrid(ProjectPath, "")
         ElseIf DocumentRadioButton.Checked = True Then
             ' Reuses the comma-separated ids built by the last document selection, for example
-            ' "3,7,12".
-            LoadCodeDataGrid(ProjectPath, DocIdList)
+            ' "3,7,12". With none checked the list stays empty: "" would load the whole project.
+            If DocIdList <> "" Then LoadCodeDataGrid(ProjectPath, DocIdList)
         End If
     End Sub
 
@@ -186,7 +188,7 @@ Public Class CodeListForm
         If ProjectRadioButton.Checked = True Then
             LoadCodeDataGrid(ProjectPath, "")
         ElseIf DocumentRadioButton.Checked = True Then
-            LoadCodeDataGrid(ProjectPath, DocIdList)
+            If DocIdList <> "" Then LoadCodeDataGrid(ProjectPath, DocIdList)
         End If
     End Sub
 

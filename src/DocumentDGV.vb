@@ -134,6 +134,14 @@ Public Class DocumentDGV
 
     End Sub
 
+    ''' <summary>
+    ''' Mono's grid selects the right-clicked line alone; Windows leaves the selection as it is, which
+    ''' the right-click menus act on.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = Windows.Forms.MouseButtons.Right Then DocumentDGV_MouseDown(Me, e) Else MyBase.OnMouseDown(e)
+    End Sub
+
     Private Sub DocumentDGV_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
 
         ' Stored for every mouse button. The right-click fields below change only on a right

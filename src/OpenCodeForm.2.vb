@@ -28,6 +28,8 @@ Partial Public Class OpenCodeForm
         DocumentDGV.Initialize() ' setup for font and new rows, which we want to do once.
 
         DocumentDGV.SetUpColumns() 'setup columns
+        ' Mono scales the boxes to its fonts after the first Resize: they are sized again.
+        MainForm_Resize(Me, EventArgs.Empty)
 
         'Setting up the default page settings for the document datagridview printing
         storedPageSettings = New PageSettings()

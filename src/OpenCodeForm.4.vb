@@ -310,6 +310,7 @@ Partial Public Class OpenCodeForm
         For rowIndex As Integer = 0 To GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows.Count - 1
             DocumentDGV.Rows(rowIndex).Cells(5).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(5)
             DocumentDGV.Rows(rowIndex).Cells(6).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(6)
+            DocumentDGV.Rows(rowIndex).Cells(7).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(7)
         Next
     End Sub
 

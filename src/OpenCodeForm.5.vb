@@ -305,7 +305,9 @@ Partial Public Class OpenCodeForm
 
         ' Width beyond 1000 px is shared equally by the three boxes. Example: width 1300 gives 300
         ' spare, so the document box is 220+100=320 and each code box is 160+100=260.
-        Dim fixedWidth As Integer = 1000
+        ' Mono's fonts make the labels and buttons wider than the 460 px left to them, so the
+        ' 1000 px are the boxes' 540 px, 2 px for rounding the thirds, the border and the others.
+        Dim fixedWidth As Integer = 542 + Me.Width - Me.ClientSize.Width + ToolStrip2.Padding.Horizontal + ToolStrip2.Items.Cast(Of ToolStripItem).Sum(Function(i) If(TypeOf i Is ToolStripComboBox, 0, i.Width) + i.Margin.Horizontal)
 
         fixedDocWidth = 220
         fixedCodeWidth = 160

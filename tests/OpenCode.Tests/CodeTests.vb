@@ -12,7 +12,12 @@ Public Class CodeTests
             AssignCode(form, "Care")
             Assert.Equal({"Care, Other", "Care, Other", "Other", "Care, Other", "Other"}, Column(form, "Codes"))
 
+            ' The toolbar at the window's default width shows the assigned codes and Remove.
+            CallPrivate(form, "MainForm_Resize", Nothing, EventArgs.Empty)
+            CType(GetPrivate(form, "ToolStrip2"), ToolStrip).PerformLayout()
             Dim assigned As ToolStripComboBox = GetPrivate(form, "SelectedCodesToolStripComboBox")
+            Dim remove As ToolStripButton = GetPrivate(form, "RemoveCodeToolStripButton")
+            Assert.Equal({ToolStripItemPlacement.Main, ToolStripItemPlacement.Main}, {assigned.Placement, remove.Placement})
             assigned.ComboBox.SelectedItem = "Care"
             CallPrivate(form, "RemoveCodeToolStripButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"Other", "Other", "Other", "Other", "Other"}, Column(form, "Codes"))
@@ -29,10 +34,10 @@ Public Class CodeTests
     End Sub
 
     <Fact>
-    Public Sub TheRightClickMenuAddsAndRemovesACodeOnOneLine()
+    Public Sub TheRightClickMenuAddsAndRemovesACodeOnEverySelectedLine()
         Using p As New TestProject()
             Dim form As OpenCodeForm = NewMainForm()
-            ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            ImportDocument(p.ProjectPath, "Interview", "a", "b", "c", "d")
             DB.NewCode(p.ProjectPath, "Care")
             DB.NewCategory(p.ProjectPath, "Quality")
             DB.NewCoreCategory(p.ProjectPath, "Experience")
@@ -41,17 +46,17 @@ Public Class CodeTests
             DB.AddCategoryToCoreCategory(p.ProjectPath, category, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
             ShowFirstDocument(form, p.ProjectPath)
             Dim grid As DocumentDGV = GetPrivate(form, "DocumentDGV")
-            grid.ClickedCell = grid.Rows(1).Cells(DocumentDGV.CodeColIndex)
-            grid.ClickedLineNo = 2
+            SelectRows(form, 0, 2, 3)
 
-            CallPrivate(form, "AddExistingCodeMenuItem_Click", New ToolStripMenuItem("Care"), EventArgs.Empty)
-            Assert.Equal({"", "Care"}, GridColumn(grid, "Codes"))
-            Assert.Equal({"", "Experience"}, GridColumn(grid, "CoreCategories"))
+            RightClick(form, 2, DocumentDGV.CodeColIndex, "Assign code to selected lines", "Care").PerformClick()
+            Assert.Equal(3, grid.SelectedRows.Count)
+            Assert.Equal({"Care", "", "Care", "Care"}, GridColumn(grid, "Codes"))
+            Assert.Equal({"Experience", "", "Experience", "Experience"}, GridColumn(grid, "CoreCategories"))
 
-            CallPrivate(form, "RemoveCodeByNameMenuItem_Click", New ToolStripMenuItem("Care"), EventArgs.Empty)
-            Assert.Equal({"", ""}, GridColumn(grid, "Codes"))
-            Assert.Equal({"", ""}, GridColumn(grid, "Categories"))
-            Assert.Equal({"", ""}, GridColumn(grid, "CoreCategories"))
+            RightClick(form, 0, DocumentDGV.CodeColIndex, "Remove code from selected lines", "Care").PerformClick()
+            Assert.Equal({"", "", "", ""}, GridColumn(grid, "Codes"))
+            Assert.Equal({"", "", "", ""}, GridColumn(grid, "Categories"))
+            Assert.Equal({"", "", "", ""}, GridColumn(grid, "CoreCategories"))
         End Using
     End Sub
 
@@ -100,6 +105,25 @@ Public Class CodeTests
             documents.SetItemChecked(1, True)
             documents.SelectedIndex = 1
             Assert.Equal(0, grid.Rows.Count)
+            ' None ticked: the list stays empty after a code change.
+            documents.SetItemChecked(1, False)
+            documents.SelectedIndex = 0
+            AssignCode(form, "Later")
+            Assert.Equal(0, grid.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheCodeListCountsLinesInTwoDocumentsAsTwoPassages()
+        Using p As New TestProject()
+            Dim one As Integer = ImportDocument(p.ProjectPath, "One", "a", "b")
+            Dim two As Integer = ImportDocument(p.ProjectPath, "Two", "c", "d", "e")
+            DB.NewCode(p.ProjectPath, "Care")
+            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, one, 2), DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, two, 3), DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            Dim list As New CodeListForm(NewMainForm())
+            list.InitProject(p.ProjectPath)
+            Assert.Equal({"2"}, GridColumn(GetPrivate(list, "ResultDGV"), "Count"))
         End Using
     End Sub
 

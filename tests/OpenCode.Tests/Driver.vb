@@ -85,6 +85,24 @@ Public Module Driver
         Next
     End Sub
 
+    ''' <summary>
+    ''' Right-clicks the grid cell as the mouse does and opens the grid's menu; returns the menu
+    ''' entry reached through the given item texts.
+    ''' </summary>
+    Public Function RightClick(ByVal form As OpenCodeForm, ByVal row As Integer, ByVal column As Integer, ParamArray path() As String) As ToolStripMenuItem
+        Dim grid As DocumentDGV = GetPrivate(form, "DocumentDGV")
+        Dim cell As Rectangle = grid.GetCellDisplayRectangle(column, row, False)
+        CallPrivate(grid, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, cell.X + 2, cell.Y + 2, 0))
+        CallPrivate(form, "DocumentContextMenuStrip_Opening", Nothing, New CancelEventArgs())
+        Dim items As ToolStripItemCollection = CType(GetPrivate(form, "DocumentContextMenuStrip"), ContextMenuStrip).Items
+        Dim item As ToolStripMenuItem = Nothing
+        For Each text As String In path
+            item = items.OfType(Of ToolStripMenuItem).Single(Function(i) i.Text = text)
+            items = item.DropDownItems
+        Next
+        Return item
+    End Function
+
     ''' <summary>Types the code in the Assign Code box and clicks Add.</summary>
     Public Sub AssignCode(ByVal form As OpenCodeForm, ByVal code As String)
         CType(GetPrivate(form, "CodeToolStripComboBox"), ToolStripComboBox).Text = code
