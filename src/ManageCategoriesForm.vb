@@ -201,6 +201,8 @@ Public Class ManageCategoriesForm
             RC.Init(ProjectPath, CurrentCategoryId, CType(CategoriesListBox.SelectedItem, String))
             If RC.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ShowCategories(CurrentCategoryId)
+                ' After a merge the category is gone: nothing is selected, as after Delete.
+                If CategoriesListBox.SelectedIndex = -1 Then CurrentCategoryId = -1 : ClearCodes()
             End If
         End If
         RaiseEvent CategoryChange()

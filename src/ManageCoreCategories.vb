@@ -228,8 +228,9 @@ Public Class ManageCoreCategories
             NewCoreForm.Init(ProjectPath, CurrentCoreCategoryId, CoreCategoriesListBox.SelectedItem)
             If NewCoreForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' CurrentCoreCategoryId is unchanged, so the renamed entry is selected again after
-                ' the reload.
+                ' the reload; after a merge it is gone: nothing is selected, as after Delete.
                 ShowCoreCategories(CurrentCoreCategoryId)
+                If CoreCategoriesListBox.SelectedIndex = -1 Then CurrentCoreCategoryId = -1 : ClearCodes()
             End If
         End If
         RaiseEvent CoreCategoryChange()

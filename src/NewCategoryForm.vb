@@ -30,9 +30,10 @@ Public Class NewCategoryForm
         Dim Category As Integer = DB.GetCategoryIdByName(ProjectPath, Me.NewCategoryTextBox.Text.Trim)
         If Category <> 0 Then
             Me.ErrorMessageLabel.Text = "Category """ & Me.NewCategoryTextBox.Text.Trim & """ already exists."
-            ' Overrides the button's OK result so the dialog stays open.
-            Me.DialogResult = Windows.Forms.DialogResult.None
         Else
+            ' The OK button has no DialogResult of its own: Mono closes the dialog as soon as such a
+            ' button is clicked, before this handler could keep it open for the message above.
+            Me.DialogResult = Windows.Forms.DialogResult.OK
             DB.NewCategory(Me.ProjectPath, Me.NewCategoryTextBox.Text.Trim)
 
             ' Id is read back by the trimmed name.

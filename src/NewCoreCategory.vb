@@ -31,9 +31,10 @@ Public Class NewCoreCategory
         Dim Category As Integer = DB.GetCoreCategoryIdByName(ProjectPath, Me.NewCoreCategoryTextBox.Text.Trim)
         If Category <> 0 Then
             Me.ErrorMessageLabel.Text = "Core Category """ & Me.NewCoreCategoryTextBox.Text.Trim & """ already exists."
-            ' Overrides the button's OK result so the dialog stays open.
-            Me.DialogResult = Windows.Forms.DialogResult.None
         Else
+            ' The OK button has no DialogResult of its own: Mono closes the dialog as soon as such a
+            ' button is clicked, before this handler could keep it open for the message above.
+            Me.DialogResult = Windows.Forms.DialogResult.OK
             Try
                 DB.NewCoreCategory(Me.ProjectPath, Me.NewCoreCategoryTextBox.Text.Trim)
             Catch ex As Exception

@@ -2,7 +2,8 @@
 ' registry here. It holds only the members that OpenCode's DB.vb calls and hands the work to SQLite
 ' through Mono.Data.Sqlite. Where DB.vb relies on the engine's behaviour, it is given here: foreign
 ' keys are enforced, a missing database file is not created, parameter names match whatever their
-' case, "?" takes the parameters in order, and "DELETE table WHERE" runs without FROM.
+' case, "?" takes the parameters in order, "DELETE table WHERE" runs without FROM, and the schema's
+' NOCASE collation, like the engine's, ignores trailing blanks as well as case.
 
 Namespace System.Data.SqlServerCe
 
@@ -11,6 +12,10 @@ Namespace System.Data.SqlServerCe
 
         Private ReadOnly _path As String
         Friend ReadOnly Inner As SqliteConnection
+
+        Shared Sub New()
+            SqliteFunction.RegisterFunction(GetType(NoCaseCollation))
+        End Sub
 
         Public Sub New(ByVal connectionString As String)
             Dim m As Match = Regex.Match(connectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
@@ -41,6 +46,16 @@ Namespace System.Data.SqlServerCe
         Public Sub Dispose() Implements IDisposable.Dispose
             Inner.Dispose()
         End Sub
+    End Class
+
+    ''' <summary>SQLite takes it for NOCASE on every connection opened after it is registered.</summary>
+    <SqliteFunction(Name:="NOCASE", FuncType:=FunctionType.Collation)>
+    Friend Class NoCaseCollation
+        Inherits SqliteFunction
+
+        Public Overrides Function Compare(ByVal param1 As String, ByVal param2 As String) As Integer
+            Return String.CompareOrdinal(param1.TrimEnd(" "c).ToLowerInvariant(), param2.TrimEnd(" "c).ToLowerInvariant())
+        End Function
     End Class
 
     Public Class SqlCeException

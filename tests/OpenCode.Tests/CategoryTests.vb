@@ -15,15 +15,6 @@ Public Class CategoryTests
     End Function
 
     <Fact>
-    Public Sub CategoryNotOKRefusesAnEmptyName()
-        Dim message As String = ""
-        Assert.True(Category.CategoryNotOK(" ", message))
-        Assert.Equal("The name is empty.", message)
-        Assert.False(Category.CategoryNotOK("Quality", message))
-        Assert.True(CoreCategory.CategoryNotOK("", message))
-    End Sub
-
-    <Fact>
     Public Sub NewRenameMergeAndDeleteOfCategoriesKeepTheirCodesRight()
         Using p As New TestProject()
             Dim form As OpenCodeForm = NewMainForm()
@@ -42,13 +33,22 @@ Public Class CategoryTests
                     CallPrivate(newForm, "OKButton_Click", Nothing, EventArgs.Empty)
                 End Using
             Next
-            Using newForm As New NewCategoryForm()
-                newForm.Init(p.ProjectPath)
-                CType(GetPrivate(newForm, "NewCategoryTextBox"), TextBox).Text = "quality "
-                newForm.DialogResult = DialogResult.OK
-                CallPrivate(newForm, "OKButton_Click", Nothing, EventArgs.Empty)
-                Assert.Equal(DialogResult.None, newForm.DialogResult)
-            End Using
+            ' An empty name is refused on leaving the box; an existing one on OK, with the dialog open.
+            Dim messages As New List(Of String)
+            WhenShown("NewCategoryForm", Sub(f)
+                                             Dim name As TextBox = GetPrivate(f, "NewCategoryTextBox")
+                                             Dim e As New CancelEventArgs()
+                                             CallPrivate(f, "NewcategoryTextBox_Validating", name, e)
+                                             messages.Add(If(e.Cancel, CType(GetPrivate(f, "ErrorMessageLabel"), Label).Text, ""))
+                                             name.Text = "quality "
+                                             ClickButton(f, "OKButton")
+                                             WhenShown("NewCategoryForm", Sub(g)
+                                                                              messages.Add(CType(GetPrivate(g, "ErrorMessageLabel"), Label).Text)
+                                                                              ClickButton(g, "CancButton")
+                                                                          End Sub)
+                                         End Sub)
+            CallPrivate(manage, "NewCategoryButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"The name is empty.", "Category ""quality"" already exists."}, messages)
             manage.SetProject(p.ProjectPath)
 
             ' C1 and C2 into Quality, C2 and C3 into Staff: several codes at once.
@@ -78,14 +78,18 @@ Public Class CategoryTests
             End Using
             Assert.Equal({"People", "Quality"}, Names(DB.GetCategories(p.ProjectPath).Tables(0), "Category"))
 
-            Using merge As New RenameCategoryForm()
-                merge.Init(p.ProjectPath, DB.GetCategoryIdByName(p.ProjectPath, "Quality"), "Quality")
-                CType(GetPrivate(merge, "NewcategoryTextBox"), TextBox).Text = "People"
-                AnswerNextMessageBox(DialogResult.Yes)
-                CallPrivate(merge, "OKButton_Click", Nothing, EventArgs.Empty)
-            End Using
+            ' Merged in the window, which then acts on no category.
+            manage.SetProject(p.ProjectPath)
+            categories.SelectedIndex = categories.Items.IndexOf("Quality")
+            WhenShown("RenameCategoryForm", Sub(f)
+                                                CType(GetPrivate(f, "NewcategoryTextBox"), TextBox).Text = "People"
+                                                AnswerNextMessageBox(DialogResult.Yes)
+                                                ClickButton(f, "OKButton")
+                                            End Sub)
+            CallPrivate(manage, "RenameCategoryButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"People"}, Names(DB.GetCategories(p.ProjectPath).Tables(0), "Category"))
             Assert.Equal({"C1", "C2"}, Names(DB.GetCodesInCategory(p.ProjectPath, DB.GetCategoryIdByName(p.ProjectPath, "People")), "Code"))
+            Assert.Equal({-1, 0, 0}, {categories.SelectedIndex, notIn.Items.Count, inCategory.Items.Count})
 
             manage.SetProject(p.ProjectPath)
             categories.SelectedIndex = 0
@@ -137,12 +141,16 @@ Public Class CategoryTests
                 CType(GetPrivate(rename, "NewCorecategoryTextBox"), TextBox).Text = "Place"
                 CallPrivate(rename, "OKButton_Click", Nothing, EventArgs.Empty)
             End Using
-            Using merge As New RenameCoreCategoryForm()
-                merge.Init(p.ProjectPath, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"), "Experience")
-                CType(GetPrivate(merge, "NewCorecategoryTextBox"), TextBox).Text = "Place"
-                AnswerNextMessageBox(DialogResult.Yes)
-                CallPrivate(merge, "OKButton_Click", Nothing, EventArgs.Empty)
-            End Using
+            ' Merged in the window, by a name that differs in case and a trailing blank.
+            manage.SetProject(p.ProjectPath)
+            cores.SelectedIndex = cores.Items.IndexOf("Experience")
+            WhenShown("RenameCoreCategoryForm", Sub(f)
+                                                    CType(GetPrivate(f, "NewCorecategoryTextBox"), TextBox).Text = "place "
+                                                    AnswerNextMessageBox(DialogResult.Yes)
+                                                    ClickButton(f, "OKButton")
+                                                End Sub)
+            CallPrivate(manage, "RenameCategoryButton_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({-1, 0, 0}, {cores.SelectedIndex, notIn.Items.Count, inCore.Items.Count})
             Dim place As Integer = DB.GetCoreCategoryIdByName(p.ProjectPath, "Place")
             Assert.Equal({"Place"}, Names(DB.GetCoreCategories(p.ProjectPath).Tables(0), "CoreCategory"))
             Assert.Equal({"Cat1"}, Names(DB.GetCategoriesInCoreCategory(p.ProjectPath, place), "Category"))

@@ -56,18 +56,29 @@ Public Module Driver
     End Function
 
     ''' <summary>
-    ''' Gives the next message box the answer a user would click, as soon as it is up.
+    ''' Runs the action on the next form of the given type to be shown, as soon as it is up, the
+    ''' way a user answers a dialog.
     ''' </summary>
-    Public Sub AnswerNextMessageBox(ByVal answer As DialogResult)
+    Public Sub WhenShown(ByVal typeName As String, ByVal act As Action(Of Form))
         Dim handler As EventHandler = Nothing
         handler = Sub()
-                      Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
-                      If box IsNot Nothing Then
+                      Dim shown As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
+                      If shown IsNot Nothing Then
                           RemoveHandler Application.Idle, handler
-                          box.DialogResult = answer
+                          act(shown)
                       End If
                   End Sub
         AddHandler Application.Idle, handler
+    End Sub
+
+    ''' <summary>Clicks the window's button of that name.</summary>
+    Public Sub ClickButton(ByVal form As Form, ByVal name As String)
+        CType(GetPrivate(form, name), Button).PerformClick()
+    End Sub
+
+    ''' <summary>Gives the next message box the answer a user would click.</summary>
+    Public Sub AnswerNextMessageBox(ByVal answer As DialogResult)
+        WhenShown("MessageBoxForm", Sub(box) box.DialogResult = answer)
     End Sub
 
     ''' <summary>Opens the project in the main window and shows its first document.</summary>
