@@ -94,11 +94,12 @@ Partial Public Class OpenCodeForm
 
             ' Change page settings
             Dim doc As New PrintDocument()
-            ' The dialog returns a result that is not used here.
             doc.DefaultPageSettings = storedPageSettings
             Dim dlg As New System.Windows.Forms.PageSetupDialog()
             dlg.Document = doc
             Dim result As DialogResult = PageSetupDialogHelper.ShowDialog(dlg, Me)
+            ' After its Printer... button Mono's dialog keeps the changes in page settings of its own.
+            If result = DialogResult.OK Then storedPageSettings = dlg.PageSettings
         Catch ex As System.Exception
             ' Errors are traced and shown, not rethrown, so a failing page setup leaves the main
             ' form usable.

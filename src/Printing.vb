@@ -19,6 +19,7 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
     End Sub
 
     Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        UseLandscapeSheet(Me)
         CurrentMemoIndex = 0
     End Sub
 
@@ -50,7 +51,7 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
 
         ' This is a fractional count of 10 pt text lines. A margin height of 900 with a line
         ' height of 15 gives 60.
-        PageSizeLines = e.MarginBounds.Height / PrintText.GetHeight(g)
+        PageSizeLines = e.MarginBounds.Height / PrintText.GetHeight(100)
 
         TextStartYpos = TopMargin
         line = 0
@@ -63,7 +64,7 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
         pen = New Pen(Drawing.Color.Black)
 
         'Print Title
-        g.DrawString(Title, PrintTitle, printfontb, LeftMargin, TextStartYpos)
+        DrawPrintedText(Me, g, Sub() g.DrawString(Title, PrintTitle, printfontb, LeftMargin, TextStartYpos))
         line = 2
 
         sf = New Drawing.StringFormat()
@@ -87,15 +88,15 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
             s = Memolist.Item(i).Text ' Memo text
 
             'Init positions
-            TextStartYpos = TopMargin + line * PrintText.GetHeight(g)
+            TextStartYpos = TopMargin + line * PrintText.GetHeight(100)
             Dim PageRectSize As SizeF
             ' The measuring area is one line shorter than the drawing area below. This leaves a
             ' line of slack, so text measured as fitting is not clipped when drawn.
-            PageRectSize = New SizeF(e.MarginBounds.Width, (PageSizeLines - (line + 3)) * PrintText.GetHeight(g))
+            PageRectSize = New SizeF(e.MarginBounds.Width, (PageSizeLines - (line + 3)) * PrintText.GetHeight(100))
             'area left for text of memo on page
-            PageRectangle.Height = (PageSizeLines - (line + 2)) * PrintText.GetHeight(g)
+            PageRectangle.Height = (PageSizeLines - (line + 2)) * PrintText.GetHeight(100)
 
-            PageRectangle.Location = New PointF(LeftMargin, TextStartYpos + 2 * PrintText.GetHeight(g))
+            PageRectangle.Location = New PointF(LeftMargin, TextStartYpos + 2 * PrintText.GetHeight(100))
 
             g.MeasureString(s, PrintText, PageRectSize, sf, charsfitted, linesfilled)
 
@@ -109,14 +110,14 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
                 e.HasMorePages = True
                 Exit Sub
             End If
-            TextStartYpos = TopMargin + line * PrintText.GetHeight(g)
-            g.DrawString(thisMemo.Name, PrintTitle, printfontb, LeftMargin, TextStartYpos)
-            g.DrawLine(pen, LeftMargin, TextStartYpos + PrintText.GetHeight(g), LeftMargin + e.MarginBounds.Width, TextStartYpos + PrintText.GetHeight(g))
+            TextStartYpos = TopMargin + line * PrintText.GetHeight(100)
+            DrawPrintedText(Me, g, Sub() g.DrawString(thisMemo.Name, PrintTitle, printfontb, LeftMargin, TextStartYpos))
+            g.DrawLine(pen, LeftMargin, TextStartYpos + PrintText.GetHeight(100), LeftMargin + e.MarginBounds.Width, TextStartYpos + PrintText.GetHeight(100))
             line += 2
-            TextStartYpos = TopMargin + line * PrintText.GetHeight(g)
+            TextStartYpos = TopMargin + line * PrintText.GetHeight(100)
             ' This moves past the measured text lines plus one blank line before the next memo.
             line += linesfilled + 1
-            e.Graphics.DrawString(s, PrintText, printfontb, PageRectangle)
+            DrawPrintedText(Me, g, Sub() g.DrawString(s, PrintText, printfontb, PageRectangle))
 
             ' The index survives between OnPrintPage calls, so the next page resumes at the first
             ' memo not yet printed. OnBeginPrint resets it for each job.
@@ -189,7 +190,7 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
 
         PrintColumns.Item(0).Pos = left
         Dim NormalLineHeight As Single
-        NormalLineHeight = printfont.GetHeight(g)
+        NormalLineHeight = printfont.GetHeight(100)
         For i = 1 To PrintColumns.Count - 1
             ' Columns are packed left to right. For example, column 0 at 100 with width 50 and a
             ' gap of 3 puts column 1 at 153.
@@ -455,11 +456,13 @@ Public NotInheritable Class PageSetupDialogHelper
         End If
 
         ' display page setup dialog and remember result
+        ' Mono's dialog lets go of its document after its Printer... button.
+        Dim doc As Printing.PrintDocument = dlg.Document
         Dim result As DialogResult = dlg.ShowDialog(owner)
 
         ' on cancel restore old behaviour
         If result <> Windows.Forms.DialogResult.OK Then
-            dlg.Document.DefaultPageSettings.Margins = oldMargin
+            doc.DefaultPageSettings.Margins = oldMargin
         End If
 
         Return result
@@ -614,9 +617,9 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
 
         ' Print Time is stated
         TextStartYpos = TopMargin
-        g.DrawString(timestring, TimeFont, printfontb, e.MarginBounds.Right, TextStartYpos, st)
+        DrawPrintedText(Me, g, Sub() g.DrawString(timestring, TimeFont, printfontb, e.MarginBounds.Right, TextStartYpos, st))
         ' Headings or title start three time-line heights below the top margin.
-        TextStartYpos = TopMargin + 3 * TimeFont.GetHeight(g)
+        TextStartYpos = TopMargin + 3 * TimeFont.GetHeight(100)
 
         Dim titlechars As Integer
         Dim titlelines As Integer
@@ -627,8 +630,8 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
             Dim area As New RectangleF(LeftMargin, TextStartYpos, e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - CSng(TopMargin)))
             g.MeasureString(Title, PrintTitle, layoutsize, sf, titlechars, titlelines)
             ' Draw Title
-            e.Graphics.DrawString(Title, PrintTitle, printfontb, area)
-            TextStartYpos += (titlelines + 1) * PrintTitle.GetHeight(g)
+            DrawPrintedText(Me, g, Sub() g.DrawString(Title, PrintTitle, printfontb, area))
+            TextStartYpos += (titlelines + 1) * PrintTitle.GetHeight(100)
         End If
 
         Dim currentpageFrom As Integer
@@ -652,31 +655,31 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
                 If thisColumn.Pos > 0 Then
                     lastColumn = thisColumn
                     If thisColumn.Align = PrintColumn.Alignment.Right Then
-                        g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos + thisColumn.Width, CurrentYpos, sf2)
+                        DrawPrintedText(Me, g, Sub() g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos + thisColumn.Width, CurrentYpos, sf2))
                     Else
-                        g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos, CurrentYpos)
+                        DrawPrintedText(Me, g, Sub() g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos, CurrentYpos))
                     End If
                 End If
             Next
 
             ' Draw line below column heads
-            g.DrawLine(pen, LeftMargin, CurrentYpos + PrintText.GetHeight(g), lastColumn.Pos + lastColumn.Width, CurrentYpos + PrintText.GetHeight(g))
+            g.DrawLine(pen, LeftMargin, CurrentYpos + PrintText.GetHeight(100), lastColumn.Pos + lastColumn.Width, CurrentYpos + PrintText.GetHeight(100))
 
             ' The heading row and its rule take two lines, plus the extra spacing of one row gap.
             ' With Linespacing 1.5 and a line height of 16, that is 32 + 8 = 40.
-            TextStartYpos += (2 * PrintText.GetHeight(g)) + ((Linespacing - 1) * PrintText.GetHeight(g))
+            TextStartYpos += (2 * PrintText.GetHeight(100)) + ((Linespacing - 1) * PrintText.GetHeight(100))
 
             ' Calculate lines per page
             If Linespacing = 1 Then
                 ' This is the spacing formula below with Linespacing 1: whole text lines that fit
                 ' between the heading rule and the bottom margin.
-                PageSizeLines = CInt(Math.Floor((e.MarginBounds.Height - (TextStartYpos - TopMargin)) / PrintText.GetHeight(g)))
+                PageSizeLines = CInt(Math.Floor((e.MarginBounds.Height - (TextStartYpos - TopMargin)) / PrintText.GetHeight(100)))
             Else
                 ' The last row needs one line height rather than a full spaced line, so n rows fit
                 ' when (n - 1) * s * h + h <= available. Solving gives n <= (available + (s - 1) *
                 ' h) / (s * h). With available 800, h 16 and s 2: (800 + 16) / 32 = 25.5, floored
                 ' to 25 rows.
-                PageSizeLines = CInt(Math.Floor((e.MarginBounds.Height + (Linespacing - 1) * PrintText.GetHeight(g) - (TextStartYpos - TopMargin)) / (Linespacing * PrintText.GetHeight(g))))
+                PageSizeLines = CInt(Math.Floor((e.MarginBounds.Height + (Linespacing - 1) * PrintText.GetHeight(100) - (TextStartYpos - TopMargin)) / (Linespacing * PrintText.GetHeight(100))))
             End If
             While (LineNr < PageSizeLines) AndAlso (PrintLine <= DataGrid.Rows.Count - 1)
                 ' Find next row to print if selection
@@ -692,7 +695,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
                 End If
                 ' Rows are spaced Linespacing times the font line height from the first row
                 ' position.
-                CurrentYpos = TextStartYpos + (LineNr * PrintText.GetHeight(g) * Linespacing)
+                CurrentYpos = TextStartYpos + (LineNr * PrintText.GetHeight(100) * Linespacing)
 
                 ' PrintText.GetHeight includes space below text
 
@@ -702,7 +705,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
                         ' The cell text is cut to the column width and drawn at a point, since
                         ' Mono's printer graphics misplace text laid out in a rectangle.
                         If thisColumn.Pos > 0 Then
-                            TablePrintDocument.DrawCell(g, thisColumn, Convert.ToString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value), PrintText, CurrentYpos)
+                            TablePrintDocument.DrawCell(Me, g, thisColumn, Convert.ToString(DataGrid.Rows(PrintLine).Cells(thisColumn.Name).Value), PrintText, CurrentYpos)
                         End If
                     Next
                 End If
@@ -786,6 +789,7 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
     End Sub
 
     Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        UseLandscapeSheet(Me)
         PrintLine = 0
         PrintPageNo = 0
         ' A bound grid row shows its own table row, an unbound one the table row of its index.
@@ -820,11 +824,11 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         Dim g As Drawing.Graphics = e.Graphics
         Dim PrintText As New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
         Dim PrintColumnTitles As New Drawing.Font("Arial", 10, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
-        Dim LineHeight As Single = PrintText.GetHeight(g)
+        Dim LineHeight As Single = PrintText.GetHeight(100)
         Dim RightMargin As Single = e.MarginBounds.Right
 
         PrintPageNo += 1
-        Dim CurrentYpos As Single = DrawPageHeader(g, e, ProjectName, PrintPageNo, Title, draw)
+        Dim CurrentYpos As Single = DrawPageHeader(Me, g, e, ProjectName, PrintPageNo, Title, draw)
 
         ' Each column is as wide as its heading or its widest cell, measured once on the first
         ' page. A column that would start at the right margin is left out, one that runs past it is
@@ -844,7 +848,7 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         Next
 
         For Each col As PrintColumn In PrintColumns
-            If draw AndAlso col.Pos >= 0 Then DrawCell(g, col, col.Heading, PrintColumnTitles, CurrentYpos)
+            If draw AndAlso col.Pos >= 0 Then DrawCell(Me, g, col, col.Heading, PrintColumnTitles, CurrentYpos)
         Next
         If draw Then g.DrawLine(Pens.Black, e.MarginBounds.Left, CurrentYpos + LineHeight, Math.Min(pos, RightMargin), CurrentYpos + LineHeight)
         CurrentYpos += 2 * LineHeight
@@ -852,7 +856,7 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         ' A row needs one line height; the space between rows grows with the line spacing.
         While CurrentYpos + LineHeight <= e.MarginBounds.Bottom AndAlso NextLine() < Table.Rows.Count
             For Each col As PrintColumn In PrintColumns
-                If draw AndAlso col.Pos >= 0 Then DrawCell(g, col, Convert.ToString(Table.Rows(PrintLine)(col.Name)), PrintText, CurrentYpos)
+                If draw AndAlso col.Pos >= 0 Then DrawCell(Me, g, col, Convert.ToString(Table.Rows(PrintLine)(col.Name)), PrintText, CurrentYpos)
             Next
             CurrentYpos += LineHeight * Linespacing
             PrintLine += 1
@@ -862,29 +866,29 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
     ''' <summary>
     ''' Draws the text cut to the column's width, against its right edge where the column says so.
     ''' </summary>
-    Friend Shared Sub DrawCell(ByVal g As Graphics, ByVal col As PrintColumn, ByVal s As String, ByVal f As Font, ByVal y As Single)
+    Friend Shared Sub DrawCell(ByVal doc As PrintDocument, ByVal g As Graphics, ByVal col As PrintColumn, ByVal s As String, ByVal f As Font, ByVal y As Single)
         While s.Length > 0 AndAlso g.MeasureString(s, f).Width > col.Width
             s = s.Remove(s.Length - 1)
         End While
         Dim x As Single = col.Pos
         If col.Align = PrintColumn.Alignment.Right Then x += col.Width - g.MeasureString(s, f).Width
-        g.DrawString(s, f, Brushes.Black, x, y)
+        DrawPrintedText(doc, g, Sub() g.DrawString(s, f, Brushes.Black, x, y))
     End Sub
 
     ''' <summary>
     ''' Draws the header DataGridPrintDocument draws: project, date and page number at the top right,
     ''' and the title on page 1 only. Returns where the page's content starts.
     ''' </summary>
-    Friend Shared Function DrawPageHeader(ByVal g As Graphics, ByVal e As Printing.PrintPageEventArgs, ByVal ProjectName As String, ByVal PageNo As Integer, ByVal Title As String, Optional ByVal draw As Boolean = True) As Single
+    Friend Shared Function DrawPageHeader(ByVal doc As PrintDocument, ByVal g As Graphics, ByVal e As Printing.PrintPageEventArgs, ByVal ProjectName As String, ByVal PageNo As Integer, ByVal Title As String, Optional ByVal draw As Boolean = True) As Single
         Dim TimeFont As New Drawing.Font("Arial", 10, Drawing.FontStyle.Italic, Drawing.GraphicsUnit.Point)
         Dim PrintTitle As New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
         Dim y As Single = e.MarginBounds.Top
         Dim topline As String = "Project: " & ProjectName & "  --  " & Now.ToLongDateString & "  --  " & PageNo
-        If draw Then g.DrawString(topline, TimeFont, Brushes.Black, e.MarginBounds.Right - g.MeasureString(topline, TimeFont).Width, y)
-        y += 3 * TimeFont.GetHeight(g)
+        If draw Then DrawPrintedText(doc, g, Sub() g.DrawString(topline, TimeFont, Brushes.Black, e.MarginBounds.Right - g.MeasureString(topline, TimeFont).Width, y))
+        y += 3 * TimeFont.GetHeight(100)
         If PageNo = 1 Then
-            If draw Then g.DrawString(Title, PrintTitle, Brushes.Black, e.MarginBounds.Left, y)
-            y += 2 * PrintTitle.GetHeight(g)
+            If draw Then DrawPrintedText(doc, g, Sub() g.DrawString(Title, PrintTitle, Brushes.Black, e.MarginBounds.Left, y))
+            y += 2 * PrintTitle.GetHeight(100)
         End If
         Return y
     End Function
@@ -912,6 +916,7 @@ Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
     End Sub
 
     Protected Overrides Sub OnBeginPrint(ByVal e As Printing.PrintEventArgs)
+        UseLandscapeSheet(Me)
         Lines = Nothing
         PrintLine = 0
         PrintPageNo = 0
@@ -922,12 +927,12 @@ Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
         Dim PrintText As New Drawing.Font("Arial", 10, Drawing.GraphicsUnit.Point)
         If Lines Is Nothing Then Lines = WrapLines(g, PrintText, e.MarginBounds.Width)
         PrintPageNo += 1
-        Dim y As Single = TablePrintDocument.DrawPageHeader(g, e, ProjectName, PrintPageNo, Title)
+        Dim y As Single = TablePrintDocument.DrawPageHeader(Me, g, e, ProjectName, PrintPageNo, Title)
         Do
-            g.DrawString(Lines(PrintLine), PrintText, Brushes.Black, e.MarginBounds.Left, y)
-            y += PrintText.GetHeight(g)
+            DrawPrintedText(Me, g, Sub() g.DrawString(Lines(PrintLine), PrintText, Brushes.Black, e.MarginBounds.Left, y))
+            y += PrintText.GetHeight(100)
             PrintLine += 1
-        Loop While PrintLine < Lines.Count AndAlso y + PrintText.GetHeight(g) <= e.MarginBounds.Bottom
+        Loop While PrintLine < Lines.Count AndAlso y + PrintText.GetHeight(100) <= e.MarginBounds.Bottom
         e.HasMorePages = PrintLine < Lines.Count
     End Sub
 
@@ -953,3 +958,38 @@ Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
     End Function
 
 End Class
+
+''' <summary>
+''' Draws text on a printed page where the preview shows it. Mono's printer graphics place and size
+''' text as if the page's hundredths of an inch were points, while lines come out right, so on paper
+''' text is drawn scaled by 72/100. The preview draws it as it is. Mono's printer graphics also give
+''' fonts taller lines than the preview's, so the print documents read line heights at 100 dots an
+''' inch, the page's own unit, and a printed page holds the rows its preview shows.
+''' </summary>
+Friend Module PrintedText
+
+    ''' <summary>
+    ''' Mono previews every page on a portrait sheet, and has CUPS turn a landscape job once more, which
+    ''' cuts the pages after the first: a landscape page is handed on as a sheet of its own shape.
+    ''' </summary>
+    Friend Sub UseLandscapeSheet(ByVal doc As PrintDocument)
+        If doc.DefaultPageSettings.Landscape Then
+            Dim sheet As PageSettings = CType(doc.DefaultPageSettings.Clone(), PageSettings)
+            sheet.PaperSize = New PaperSize(sheet.PaperSize.PaperName, sheet.PaperSize.Height, sheet.PaperSize.Width)
+            sheet.Landscape = False
+            doc.DefaultPageSettings = sheet
+        End If
+    End Sub
+
+    Friend Sub DrawPrintedText(ByVal doc As PrintDocument, ByVal g As Graphics, ByVal drawText As Action)
+        If doc.PrintController IsNot Nothing AndAlso doc.PrintController.IsPreview Then
+            drawText()
+        Else
+            Dim state As Drawing2D.GraphicsState = g.Save()
+            g.ScaleTransform(0.72F, 0.72F)
+            drawText()
+            g.Restore(state)
+        End If
+    End Sub
+
+End Module

@@ -67,6 +67,51 @@ Public Class PrintingTests
         End Using
     End Sub
 
+    ''' <summary>Prints the document on the default printer (CUPS-PDF) and returns the text of each page of its PDF.</summary>
+    Private Shared Function PrintedPages(ByVal doc As PrintDocument) As String()
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before As Date = Now.AddSeconds(-1)
+        doc.Print()
+        Dim pdf As FileInfo = Nothing
+        For wait As Integer = 1 To 60
+            Threading.Thread.Sleep(500)
+            pdf = If(Directory.Exists(folder), New DirectoryInfo(folder).GetFiles("*.pdf").Where(Function(f) f.LastWriteTime >= before).OrderBy(Function(f) f.LastWriteTime).LastOrDefault(), Nothing)
+            If pdf IsNot Nothing AndAlso wait > 2 Then Exit For
+        Next
+        Assert.NotNull(pdf)
+        Dim run As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & pdf.FullName & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = run.StandardOutput.ReadToEnd()
+        run.WaitForExit()
+        Return text.Split(ControlChars.FormFeed)
+    End Function
+
+    <Fact>
+    Public Sub APrintedPageHoldsTheRowsAndHeaderOfItsPreview()
+        Dim rows As Integer = RowsForTwoPages(Function(n) Pages(New TablePrintDocument("Project", "Title", Lines(n), New DataGridView(), DocumentColumns(), 1)))
+        Dim printed As String() = PrintedPages(New TablePrintDocument("Project", "Title", Lines(rows), New DataGridView(), DocumentColumns(), 1))
+        Assert.Contains("line " & (rows - 1), printed(0))
+        Assert.Contains(" -- 1", printed(0))
+        Assert.Contains("line " & rows, printed(1))
+        Assert.Contains(" -- 2", printed(1))
+    End Sub
+
+    <Fact>
+    Public Sub ALandscapePreviewShowsTheWholeLandscapePage()
+        Dim table As DataTable = Lines(3)
+        table.Columns.Add("Wide", GetType(String))
+        table.Rows(0)("Wide") = New String("w"c, 150)
+        Dim columns As PrintColumns = DocumentColumns()
+        columns.Add(New PrintColumn("Wide", "Last"))
+        Dim doc As New TablePrintDocument("Project", "Title", table, New DataGridView(), columns, 1)
+        doc.DefaultPageSettings.Landscape = True
+        Dim preview As New PreviewPrintController()
+        doc.PrintController = preview
+        doc.Print()
+        Dim page As Image = preview.GetPreviewPageInfo()(0).Image
+        Assert.True(page.Width > page.Height)
+        Assert.True(columns(2).Pos >= 0 AndAlso columns(2).Pos + columns(2).Width <= page.Width)
+    End Sub
+
     <Fact>
     Public Sub TheSelectionPrintsOnlyTheSelectedRows()
         Using form As New Form(), grid As New DataGridView()
