@@ -44,4 +44,12 @@ Public Class ProjectTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheHelpFileStandsBesideTheProgramAndHoldsItsPage()
+        Dim help As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OpenCode.chm")
+        Dim content As String = Text.Encoding.ASCII.GetString(File.ReadAllBytes(help))
+        Assert.StartsWith("ITSF", content)
+        Assert.Contains("/OpenCode.html", content)
+    End Sub
+
 End Class
