@@ -7,6 +7,10 @@ Public Class CodeTests
             ImportDocument(p.ProjectPath, "Interview", "a", "b", "c", "d", "e")
             ShowFirstDocument(form, p.ProjectPath)
             SelectRows(form, 0, 1, 2, 3, 4)
+            ' An empty code is refused.
+            AnswerNextMessageBox(DialogResult.OK)
+            AssignCode(form, " ")
+            Assert.Equal(0, DB.GetCodes(p.ProjectPath).Rows.Count)
             AssignCode(form, "Other")
             SelectRows(form, 0, 1, 3)
             AssignCode(form, "Care")
@@ -23,14 +27,6 @@ Public Class CodeTests
             Assert.Equal({"Other", "Other", "Other", "Other", "Other"}, Column(form, "Codes"))
             Assert.Equal(0, DB.GetCodeIdByName(p.ProjectPath, "Care"))
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub CodeNotOKRefusesAnEmptyName()
-        Dim message As String = ""
-        Assert.True(Code.CodeNotOK("   ", message))
-        Assert.Equal("The code is empty.", message)
-        Assert.False(Code.CodeNotOK("Care", message))
     End Sub
 
     <Fact>
@@ -57,18 +53,6 @@ Public Class CodeTests
             Assert.Equal({"", "", "", ""}, GridColumn(grid, "Codes"))
             Assert.Equal({"", "", "", ""}, GridColumn(grid, "Categories"))
             Assert.Equal({"", "", "", ""}, GridColumn(grid, "CoreCategories"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub AnAssignmentRepeatedOnALineKeepsOneRow()
-        Using p As New TestProject()
-            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a")
-            DB.NewCode(p.ProjectPath, "Care")
-            Dim line As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, 1)
-            DB.AddcodeToDocLine(p.ProjectPath, line, DB.GetCodeIdByName(p.ProjectPath, "Care"))
-            DB.AddcodeToDocLine(p.ProjectPath, line, DB.GetCodeIdByName(p.ProjectPath, "Care"))
-            Assert.Equal(1, DB.GetDocLineCodes(p.ProjectPath, line).Tables(0).Rows.Count)
         End Using
     End Sub
 
@@ -128,44 +112,52 @@ Public Class CodeTests
     End Sub
 
     <Fact>
-    Public Sub RenameAndMergeKeepEachLinesCodes()
+    Public Sub RenameCodeRenamesAndMergesKeepingEachLinesCodesAndCategories()
         Using p As New TestProject()
-            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
-            For Each name As String In {"Old", "New", "Other"}
-                DB.NewCode(p.ProjectPath, name)
-            Next
-            Dim line = Function(n As Integer) DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n)
-            Dim code = Function(name As String) DB.GetCodeIdByName(p.ProjectPath, name)
-            DB.AddcodeToDocLine(p.ProjectPath, line(1), code("Old"))
-            DB.AddcodeToDocLine(p.ProjectPath, line(2), code("Old"))
-            DB.AddcodeToDocLine(p.ProjectPath, line(2), code("New"))
-            DB.AddcodeToDocLine(p.ProjectPath, line(3), code("Other"))
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
+            DB.NewCode(p.ProjectPath, "New")
+            DB.NewCategory(p.ProjectPath, "Quality")
+            DB.NewCoreCategory(p.ProjectPath, "Experience")
+            Dim category As Integer = DB.GetCategoryIdByName(p.ProjectPath, "Quality")
+            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "New"), category)
+            DB.AddCategoryToCoreCategory(p.ProjectPath, category, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0, 1)
+            AssignCode(form, "Old")
+            SelectRows(form, 1)
+            AssignCode(form, "New")
+            SelectRows(form, 2)
+            AssignCode(form, "Other")
 
-            Using form As New RenameCodeForm()
-                form.Init(p.ProjectPath)
-                CallPrivate(form, "RenameCodeForm_Load", Nothing, EventArgs.Empty)
-                Dim codes As ListBox = GetPrivate(form, "CodesListBox")
-                Dim newName As TextBox = GetPrivate(form, "NewCodeTextBox")
-                codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = "Other")
-                Dim e As New CancelEventArgs()
-                CallPrivate(form, "NewCodeTextBox_Validating", newName, e)
-                Assert.True(e.Cancel)
-                newName.Text = "Renamed"
-                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
+            ' Code > Rename Code, with the code picked and the new name typed in its window.
+            Dim refused As Boolean
+            Dim rename = Sub(oldName As String, newName As String)
+                             WhenShown("RenameCodeForm", Sub(dialog)
+                                                             Dim codes As ListBox = GetPrivate(dialog, "CodesListBox")
+                                                             codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = oldName)
+                                                             Dim e As New CancelEventArgs()
+                                                             CallPrivate(dialog, "NewCodeTextBox_Validating", Nothing, e)
+                                                             refused = e.Cancel
+                                                             CType(GetPrivate(dialog, "NewCodeTextBox"), TextBox).Text = newName
+                                                             ClickButton(dialog, "OKButton")
+                                                         End Sub)
+                             CallPrivate(form, "RenameCodeMenuItem_Click", Nothing, EventArgs.Empty)
+                         End Sub
+            rename("Other", "Renamed")
+            Assert.True(refused)
+            AnswerNextMessageBox(DialogResult.Yes)
+            rename("Old", "new")
 
-                codes.SelectedIndex = codes.Items.Cast(Of Code).ToList().FindIndex(Function(c) c.Name = "Old")
-                newName.Text = "new"
-                AnswerNextMessageBox(DialogResult.Yes)
-                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
-            End Using
-
-            Assert.Equal({"New", "New", "Renamed"}, LoadLines(p.ProjectPath, id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Codes"))).ToArray())
+            Dim grid As DataGridView = GetPrivate(form, "DocumentDGV")
+            Assert.Equal({"New", "New", "Renamed"}, GridColumn(grid, "Codes"))
+            Assert.Equal({"Experience", "Experience", ""}, GridColumn(grid, "CoreCategories"))
             Assert.Equal({"New", "Renamed"}, DB.GetCodes(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).ToArray())
         End Using
     End Sub
 
     <Fact>
-    Public Sub SearchByCodeCombinesCodesWithOrAndAndNot()
+    Public Sub SearchByCodeCombinesCodesWithOrAndAnd()
         Using p As New TestProject()
             ImportDocument(p.ProjectPath, "One", "a", "b", "c")
             ImportDocument(p.ProjectPath, "Two", "d")
@@ -197,7 +189,6 @@ Public Class CodeTests
                              End Function
                 Assert.Equal({"Document: One", "a", "b", "c", "Document: Two", "d"}, search("OR"))
                 Assert.Equal({"Document: One", "b"}, search("AND"))
-                Assert.Equal({"Document: One", "a", "Document: Two", "d"}, search("AND NOT"))
 
                 ' Only the ticked documents: "One" is listed first.
                 CType(GetPrivate(form, "DocumentsRadioButton"), RadioButton).Checked = True

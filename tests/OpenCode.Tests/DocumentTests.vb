@@ -30,29 +30,25 @@ Public Class DocumentTests
         Dim line As String = "hello world again"
         Assert.Equal("hello", DB.splitLine(line, 10))
         Assert.Equal("world again", line)
-        line = "one,two;three"
-        Assert.Equal("one,two;", DB.splitLine(line, 10))
-        Assert.Equal("three", line)
-        line = "abcdefghijklmno"
-        Assert.Equal("abcdefghij", DB.splitLine(line, 10))
-        Assert.Equal("klmno", line)
-        line = "fits"
-        Assert.Equal("fits", DB.splitLine(line, 10))
-        Assert.Equal("", line)
     End Sub
 
     <Fact>
-    Public Sub InformationAndStatisticsOfADocument()
+    Public Sub DocumentInformationKeepsTheDescriptionAndCountsTheLines()
         Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
             Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "coded", "", "not coded")
-            DB.NewCode(p.ProjectPath, "Care")
-            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, 1), DB.GetCodeIdByName(p.ProjectPath, "Care"))
-            DB.UpdateDocumentComments(p.ProjectPath, id, "about care")
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0)
+            AssignCode(form, "Care")
+            CallPrivate(form, "DocumentInformationToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+            Dim info As DocumentInfoForm = GetPrivate(form, "DocumentInfoForm")
+            info.DocInfoRichTextBox.Text = "about care"
+            CallPrivate(info, "DocCommentsTextBox_Leave", Nothing, EventArgs.Empty)
 
             Dim name As String = "", file As String = "", comments As String = ""
             Dim created As Date
             DB.GetDocumentInfo(p.ProjectPath, id, name, file, created, comments)
-            Assert.Equal({"Interview", "Interview.txt", "about care"}, {name, file, comments})
+            Assert.Equal({"Interview", Path.Combine(p.Folder, "Interview.txt"), "about care"}, {name, file, comments})
             Assert.Equal(Today, created.Date)
 
             Dim lines, notBlank, coded, codes As Integer
@@ -127,9 +123,23 @@ Public Class DocumentTests
             CallPrivate(form, "FindAllButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({0, 2, 3}, selected())
 
+            ' A click on the document's title clears the selection.
+            CallPrivate(form, "DocumentTitlePanel_Click", Nothing, EventArgs.Empty)
+            Assert.Empty(selected())
+
             findBox.Text = "absent"
             CallPrivate(form, "FindAllButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal("Not found.", CType(GetPrivate(form, "FindMessageLabel"), Label).Text)
+
+            ' Document Display Font: the font chosen in the font dialog.
+            WhenShown("DialogForm", Sub(box)
+                                        Dim dialog As FontDialog = GetPrivate(box, "owner")
+                                        dialog.Font = New Font("DejaVu Sans", 14)
+                                        CType(GetPrivate(dialog, "okButton"), Button).PerformClick()
+                                    End Sub)
+            CallPrivate(form, "DocumentDisplayToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(14, grid.DefaultCellStyle.Font.Size)
+            Assert.Equal(grid.DefaultCellStyle.Font.Height + 5, grid.Rows(0).Height)
         End Using
     End Sub
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Reaches the program's private handlers and controls the way a user's click would, and imports
-''' text the way File > Import Textfile does.
+''' Reaches the program's private handlers and controls the way a user's click would, and answers
+''' the dialogs they open.
 ''' </summary>
 Public Module Driver
 
@@ -14,7 +14,11 @@ Public Module Driver
     Public Function GetPrivate(ByVal target As Object, ByVal name As String) As Object
         Dim p As PropertyInfo = target.GetType().GetProperty(name, Members)
         If p IsNot Nothing Then Return p.GetValue(target)
-        Return target.GetType().GetField(name, Members).GetValue(target)
+        Dim type As Type = target.GetType()
+        While type.GetField(name, Members) Is Nothing
+            type = type.BaseType
+        End While
+        Return type.GetField(name, Members).GetValue(target)
     End Function
 
     ''' <summary>
@@ -36,23 +40,22 @@ Public Module Driver
     End Function
 
     ''' <summary>
-    ''' Trims and splits each line with DB.splitLine and stores the pieces through a ProgressBarForm, as
-    ''' ImportTextFile does, and returns the new document's id.
+    ''' Imports the lines as File > Import Textfile does: from a text file of the given name, chosen in
+    ''' the file dialog and kept in the new document dialog; returns the new document's id.
     ''' </summary>
     Public Function ImportDocument(ByVal projectPath As String, ByVal name As String, ParamArray lines() As String) As Integer
-        DB.NewDocument(projectPath, name, name & ".txt", "")
-        Dim id As Integer = DB.GetDocumentIdByName(projectPath, name)
-        Dim pieces As New List(Of String)
-        For Each line As String In lines
-            line = line.Trim()
-            Do
-                pieces.Add(DB.splitLine(line, 60))
-            Loop Until Len(line) = 0
-        Next
-        Using p As New ProgressBarForm()
-            DB.NewDocumentLines(projectPath, id, pieces, p)
-        End Using
-        Return id
+        Dim textFile As String = Path.Combine(Path.GetDirectoryName(projectPath), name & ".txt")
+        File.WriteAllLines(textFile, lines)
+        Dim form As OpenCodeForm = NewMainForm()
+        CallPrivate(form, "OpenProject", projectPath)
+        WhenShown("DialogForm", Sub(box)
+                                    Dim dialog As Object = GetPrivate(box, "owner")
+                                    CType(GetPrivate(dialog, "fileNameComboBox"), ComboBox).Text = textFile
+                                    CType(GetPrivate(dialog, "openSaveButton"), Button).PerformClick()
+                                End Sub)
+        WhenShown("NewDocumentForm", Sub(dialog) ClickButton(dialog, "OKButton"))
+        CallPrivate(form, "ImportTextFile")
+        Return DB.GetDocumentIdByName(projectPath, name)
     End Function
 
     ''' <summary>

@@ -42,24 +42,24 @@ Public Class MeaningUnitTests
                 DB.NewMeaningUnit(p.ProjectPath, text)
             Next
             Dim unit = Function(text As String) DB.GetMeaningUnitIdByText(p.ProjectPath, text)
-            Dim selection As New Selection()
             For n As Integer = 1 To 3
                 Dim line As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n)
                 DB.ReplaceSelectedMeaningUnits(p.ProjectPath, id, unit({"First", "Second", "Third"}(n - 1)), "DocLineId = " & line)
             Next
             GlobalOpC.CurrentProject = New Project()
 
-            Using form As New RephraseMeaningUnitForm()
-                form.Init(p.ProjectPath)
-                CallPrivate(form, "RephraseMeaningUnitForm_Load", Nothing, EventArgs.Empty)
-                Dim units As ListBox = GetPrivate(form, "MeaningUnitsListBox")
-                units.SelectedIndex = units.Items.Cast(Of MeaningUnit).ToList().FindIndex(Function(u) u.Text = "First")
-                CType(GetPrivate(form, "NewMUTextBox"), TextBox).Text = "Rephrased "
-                CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
-            End Using
-            ' Merging and removing are what the form does once the user agrees.
-            DB.ChangeMeaningUnit(p.ProjectPath, unit("Second"), unit("Rephrased"))
-            DB.ChangeMeaningUnit(p.ProjectPath, unit("Third"), 0)
+            ' Rephrase, then merge into the rephrased one and remove, each answered as the user does.
+            For Each change As String() In {({"First", "Rephrased "}), ({"Second", "Rephrased"}), ({"Third", ""})}
+                Using form As New RephraseMeaningUnitForm()
+                    form.Init(p.ProjectPath)
+                    CallPrivate(form, "RephraseMeaningUnitForm_Load", Nothing, EventArgs.Empty)
+                    Dim units As ListBox = GetPrivate(form, "MeaningUnitsListBox")
+                    units.SelectedIndex = units.Items.Cast(Of MeaningUnit).ToList().FindIndex(Function(u) u.Text = change(0))
+                    CType(GetPrivate(form, "NewMUTextBox"), TextBox).Text = change(1)
+                    If change(0) <> "First" Then AnswerNextMessageBox(DialogResult.Yes)
+                    CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
+                End Using
+            Next
 
             Assert.Equal({"Rephrased", "|", ""}, LoadLines(p.ProjectPath, id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnit"))).ToArray())
             Assert.Equal({"Rephrased"}, DB.GetMeaningUnits(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnitText"))).ToArray())

@@ -42,10 +42,9 @@ Public Class MemoTests
             Assert.Equal({"Long wait", "Said twice."}, {name, text})
             Assert.Equal({"Long wait", "Long wait", ""}, GridColumn(grid, "Memo"))
 
-            ' Add existing memo, right-clicked on line 3 outside the selection.
-            grid.ClickedCell = grid.Rows(2).Cells(DocumentDGV.MemoColIndex)
-            grid.ClickedLineNo = 3
-            CallPrivate(form, "AddExistingCommentMenuItem_Click", New ToolStripMenuItem("Long wait"), EventArgs.Empty)
+            ' Add Memo to selected lines, from the right-click menu on line 3.
+            SelectRows(form, 2)
+            RightClick(form, 2, DocumentDGV.MemoColIndex, "Add Memo to selected lines", "Long wait").PerformClick()
             Assert.Equal({"Long wait", "Long wait", "Long wait"}, GridColumn(grid, "Memo"))
 
             SelectRows(form, 0, 1)

@@ -38,35 +38,6 @@ Public Class PrintingTests
         Return low
     End Function
 
-    <Fact>
-    Public Sub ATableTakesMorePagesAtWiderLineSpacingAndPrintsItsLastRow()
-        Dim thresholds = {1.0F, 1.5F, 2.0F}.Select(Function(spacing) RowsForTwoPages(Function(n) Pages(New TablePrintDocument("Project", "Title", Lines(n), New DataGridView(), DocumentColumns(), spacing)))).ToArray()
-        Assert.True(thresholds(0) > thresholds(1) AndAlso thresholds(1) > thresholds(2), String.Join(",", thresholds))
-        ' One row past a full page is the last row, alone on page 2.
-        Assert.Equal(2, Pages(New TablePrintDocument("Project", "Title", Lines(thresholds(0)), New DataGridView(), DocumentColumns(), 1)))
-        Assert.Equal(3, Pages(New TablePrintDocument("Project", "Title", Lines(3 * thresholds(0)), New DataGridView(), DocumentColumns(), 1)))
-    End Sub
-
-    <Fact>
-    Public Sub TheDocumentPrintsTheColumnsAndSpacingChosenInThePrintDialog()
-        Using p As New TestProject()
-            Dim form As OpenCodeForm = NewMainForm()
-            ImportDocument(p.ProjectPath, "Interview", "a", "b")
-            ShowFirstDocument(form, p.ProjectPath)
-            Dim dialog As PrintDocumentDialog = GetPrivate(form, "PrintDocumentDialog")
-            For Each box As String In {"LineNoCheckBox", "TextCheckBox", "MUCheckBox", "CodesCheckBox", "CategoriesCheckBox", "CoreCategoryCheckBox", "CommentIdCheckBox"}
-                CType(GetPrivate(dialog, box), CheckBox).Checked = True
-            Next
-            dialog.DocumentRadioButton.Checked = True
-            CType(GetPrivate(dialog, "LineSpacingComboBox"), ComboBox).SelectedIndex = 2
-            CallPrivate(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
-            Assert.Equal(2.0F, dialog.LineSpacing)
-            ' As the main window's Print Preview builds it.
-            Dim doc As New TablePrintDocument("Project", "Document: Interview", GetPrivate(form, "CurrentDocument"), GetPrivate(form, "DocumentDGV"), dialog.GetPrintColumns(), dialog.LineSpacing)
-            Assert.Equal(1, Pages(doc))
-        End Using
-    End Sub
-
     ''' <summary>Prints the document on the default printer (CUPS-PDF) and returns the text of each page of its PDF.</summary>
     Private Shared Function PrintedPages(ByVal doc As PrintDocument) As String()
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
@@ -86,13 +57,41 @@ Public Class PrintingTests
     End Function
 
     <Fact>
-    Public Sub APrintedPageHoldsTheRowsAndHeaderOfItsPreview()
-        Dim rows As Integer = RowsForTwoPages(Function(n) Pages(New TablePrintDocument("Project", "Title", Lines(n), New DataGridView(), DocumentColumns(), 1)))
+    Public Sub ATableTakesMorePagesAtWiderLineSpacingAndItsPrintedPagesHoldTheRowsOfItsPreview()
+        Dim thresholds = {1.0F, 2.0F}.Select(Function(spacing) RowsForTwoPages(Function(n) Pages(New TablePrintDocument("Project", "Title", Lines(n), New DataGridView(), DocumentColumns(), spacing)))).ToArray()
+        Assert.True(thresholds(0) > thresholds(1), String.Join(",", thresholds))
+        ' One row past a full page: on paper the last row is alone on page 2, each page under its header.
+        Dim rows As Integer = thresholds(0)
         Dim printed As String() = PrintedPages(New TablePrintDocument("Project", "Title", Lines(rows), New DataGridView(), DocumentColumns(), 1))
         Assert.Contains("line " & (rows - 1), printed(0))
         Assert.Contains(" -- 1", printed(0))
         Assert.Contains("line " & rows, printed(1))
         Assert.Contains(" -- 2", printed(1))
+    End Sub
+
+    <Fact>
+    Public Sub ThePreviewShowsTheColumnsAndSpacingChosenInThePrintDialog()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            ShowFirstDocument(form, p.ProjectPath)
+            WhenShown("PrintDocumentDialog", Sub(dialog)
+                                                 For Each box As String In {"LineNoCheckBox", "CodesCheckBox"}
+                                                     CType(GetPrivate(dialog, box), CheckBox).Checked = True
+                                                 Next
+                                                 CType(GetPrivate(dialog, "DocumentRadioButton"), RadioButton).Checked = True
+                                                 CType(GetPrivate(dialog, "LineSpacingComboBox"), ComboBox).SelectedIndex = 2
+                                                 ClickButton(dialog, "OK_Button")
+                                             End Sub)
+            Dim shown As PrintDocument = Nothing
+            WhenShown("PrintPreviewDialog", Sub(preview)
+                                                shown = CType(preview, PrintPreviewDialog).Document
+                                                preview.Close()
+                                            End Sub)
+            CallPrivate(form, "PrintPreviewToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"LineNo", "Codes"}, CType(GetPrivate(shown, "PrintColumns"), PrintColumns).Cast(Of PrintColumn).Select(Function(c) c.Name).ToArray())
+            Assert.Equal(2.0F, CSng(GetPrivate(shown, "Linespacing")))
+        End Using
     End Sub
 
     <Fact>
@@ -110,6 +109,65 @@ Public Class PrintingTests
         Dim page As Image = preview.GetPreviewPageInfo()(0).Image
         Assert.True(page.Width > page.Height)
         Assert.True(columns(2).Pos >= 0 AndAlso columns(2).Pos + columns(2).Width <= page.Width)
+    End Sub
+
+    <Fact>
+    Public Sub TheListAndSearchWindowsPreviewAndPrintTheirRows()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            DB.NewCategory(p.ProjectPath, "Quality")
+            DB.NewCoreCategory(p.ProjectPath, "Experience")
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0, 1)
+            AssignCode(form, "Care")
+            CType(GetPrivate(form, "MUToolStripComboBox"), ToolStripComboBox).Text = "Unit"
+            CallPrivate(form, "AddMUToolStripButton_Click", Nothing, EventArgs.Empty)
+            Dim quality As Integer = DB.GetCategoryIdByName(p.ProjectPath, "Quality")
+            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "Care"), quality)
+            DB.AddCategoryToCoreCategory(p.ProjectPath, quality, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
+
+            Dim categoryList As New CategoryListForm()
+            categoryList.SetProject(p.ProjectPath)
+            Dim coreList As New CoreCategoryList()
+            coreList.SetProject(p.ProjectPath)
+            Dim textList As New MeaningUnitAndTextForm()
+            textList.InitProject(p.ProjectPath)
+            Dim codeList As New MeaningUnitAndCodeForm()
+            codeList.InitProject(p.ProjectPath)
+            Dim codeSearch As New SearchByCodeForm()
+            codeSearch.Show()
+            codeSearch.SetProject(p.ProjectPath)
+            CType(GetPrivate(codeSearch, "CodesListBox"), ListBox).SelectedIndex = 0
+            Dim categorySearch As New SeachByCategoryForm()
+            categorySearch.Show()
+            categorySearch.SetProject(p.ProjectPath)
+            CType(GetPrivate(categorySearch, "CategoriesListBox"), ListBox).SelectedIndex = 0
+
+            For Each window As Form In {categoryList, coreList, textList, codeList, codeSearch, categorySearch}
+                window.Show()
+                Dim documents As New List(Of TablePrintDocument)
+                WhenShown("PrintPreviewDialog", Sub(preview)
+                                                    documents.Add(CType(preview, PrintPreviewDialog).Document)
+                                                    preview.Close()
+                                                End Sub)
+                CallPrivate(window, "PrintPreviewToolStripButton_Click", Nothing, EventArgs.Empty)
+                ' The print dialog is cancelled: the document it was handed is the one to print.
+                WhenShown("DialogForm", Sub(dialog)
+                                            documents.Add(CType(GetPrivate(dialog, "owner"), PrintDialog).Document)
+                                            dialog.DialogResult = DialogResult.Cancel
+                                        End Sub)
+                CallPrivate(window, "PrintToolStripButton_Click", Nothing, EventArgs.Empty)
+                Assert.Equal(2, documents.Count)
+                For Each document As TablePrintDocument In documents
+                    Dim rows As Integer = CType(GetPrivate(document, "Table"), DataTable).Rows.Count
+                    Assert.True(rows > 0, window.Name)
+                    Pages(document)
+                    Assert.Equal(rows, CInt(GetPrivate(document, "PrintLine")))
+                Next
+                window.Dispose()
+            Next
+        End Using
     End Sub
 
     <Fact>

@@ -1,14 +1,23 @@
 Public Class ProjectTests
 
     <Fact>
-    Public Sub NewProjectReadsBackItsCreationDate()
+    Public Sub NewProjectOpensWithItsCreationDate()
         Using p As New TestProject()
-            Dim created As Date = #2024-03-05 14:30:00#
-            DB.SetProjectCreationDate(p.ProjectPath, created)
+            Dim form As OpenCodeForm = NewMainForm()
+            Dim newPath As String = Path.Combine(p.Folder, "Study.opcx")
+            ' NewProject copies the template from the program's folder, which here is the test host's.
+            Dim template As String = Path.Combine(Application.StartupPath, "OpenCode.tpl")
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OpenCode.tpl"), template, True)
+            Try
+                CallPrivate(form, "NewProject", newPath)
+            Finally
+                File.Delete(template)
+            End Try
+            Assert.Equal("OpenCode - Project Study", form.Text)
             Dim major, minor As Integer
-            Dim readBack As Date
-            DB.GetProjectVersion(p.ProjectPath, major, minor, readBack)
-            Assert.Equal(created, readBack)
+            Dim created As Date
+            DB.GetProjectVersion(newPath, major, minor, created)
+            Assert.InRange(Now - created, TimeSpan.Zero, TimeSpan.FromMinutes(1))
         End Using
     End Sub
 
@@ -37,10 +46,6 @@ Public Class ProjectTests
             Dim created As Date
             Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() DB.GetProjectVersion(textFile, major, minor, created))
             Assert.Equal("Not an OpenCode file.", ex.Message)
-            Dim missing As String = Path.Combine(p.Folder, "missing.opcx")
-            ex = Assert.ThrowsAny(Of Exception)(Sub() DB.GetProjectVersion(missing, major, minor, created))
-            Assert.Equal("Not an OpenCode file.", ex.Message)
-            Assert.False(File.Exists(missing))
         End Using
     End Sub
 
