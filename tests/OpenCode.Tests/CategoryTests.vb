@@ -26,14 +26,13 @@ Public Class CategoryTests
             Dim notIn As ListBox = GetPrivate(manage, "CodesNotInCatListBox")
             Dim inCategory As ListBox = GetPrivate(manage, "CodesInCatListBox")
 
-            For Each name As String In {"Quality", "Staff"}
-                Using newForm As New NewCategoryForm()
-                    newForm.Init(p.ProjectPath)
-                    CType(GetPrivate(newForm, "NewCategoryTextBox"), TextBox).Text = name
-                    CallPrivate(newForm, "OKButton_Click", Nothing, EventArgs.Empty)
-                End Using
-            Next
-            ' An empty name is refused on leaving the box; an existing one on OK, with the dialog open.
+            Using newForm As New NewCategoryForm()
+                newForm.Init(p.ProjectPath)
+                CType(GetPrivate(newForm, "NewCategoryTextBox"), TextBox).Text = "Quality"
+                CallPrivate(newForm, "OKButton_Click", Nothing, EventArgs.Empty)
+            End Using
+            ' An empty name is refused on leaving the box, an existing one on OK with the dialog kept
+            ' open, and a new one is made.
             Dim messages As New List(Of String)
             WhenShown("NewCategoryForm", Sub(f)
                                              Dim name As TextBox = GetPrivate(f, "NewCategoryTextBox")
@@ -44,11 +43,13 @@ Public Class CategoryTests
                                              ClickButton(f, "OKButton")
                                              WhenShown("NewCategoryForm", Sub(g)
                                                                               messages.Add(CType(GetPrivate(g, "ErrorMessageLabel"), Label).Text)
-                                                                              ClickButton(g, "CancButton")
+                                                                              name.Text = "Staff"
+                                                                              ClickButton(g, "OKButton")
                                                                           End Sub)
                                          End Sub)
             CallPrivate(manage, "NewCategoryButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"The name is empty.", "Category ""quality"" already exists."}, messages)
+            Assert.Equal("Staff", categories.SelectedItem)
             manage.SetProject(p.ProjectPath)
 
             ' C1 and C2 into Quality, C2 and C3 into Staff: several codes at once.
@@ -119,12 +120,13 @@ Public Class CategoryTests
             AddHandler manage.CoreCategoryChange, Sub() CallPrivate(form, "CoreCategoryForm_CoreCategoryChange")
 
             For Each name As String In {"Experience", "Setting"}
-                Using newForm As New NewCoreCategory()
-                    newForm.Init(p.ProjectPath)
-                    CType(GetPrivate(newForm, "NewCoreCategoryTextBox"), TextBox).Text = name
-                    CallPrivate(newForm, "OKButton_Click", Nothing, EventArgs.Empty)
-                End Using
+                WhenShown("NewCoreCategory", Sub(dialog)
+                                                 CType(GetPrivate(dialog, "NewCoreCategoryTextBox"), TextBox).Text = name
+                                                 ClickButton(dialog, "OKButton")
+                                             End Sub)
+                CallPrivate(manage, "NewCoreCategoryButton_Click", Nothing, EventArgs.Empty)
             Next
+            Assert.Equal("Setting", cores.SelectedItem)
             manage.SetProject(p.ProjectPath)
             cores.SelectedIndex = 0
             notIn.SelectedIndices.Add(0)

@@ -34,12 +34,7 @@ Public Class CodeTests
         Using p As New TestProject()
             Dim form As OpenCodeForm = NewMainForm()
             ImportDocument(p.ProjectPath, "Interview", "a", "b", "c", "d")
-            DB.NewCode(p.ProjectPath, "Care")
-            DB.NewCategory(p.ProjectPath, "Quality")
-            DB.NewCoreCategory(p.ProjectPath, "Experience")
-            Dim category As Integer = DB.GetCategoryIdByName(p.ProjectPath, "Quality")
-            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "Care"), category)
-            DB.AddCategoryToCoreCategory(p.ProjectPath, category, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
+            CodeInQualityAndExperience(p.ProjectPath, "Care")
             ShowFirstDocument(form, p.ProjectPath)
             Dim grid As DocumentDGV = GetPrivate(form, "DocumentDGV")
             SelectRows(form, 0, 2, 3)
@@ -89,10 +84,13 @@ Public Class CodeTests
             documents.SetItemChecked(1, True)
             documents.SelectedIndex = 1
             Assert.Equal(0, grid.Rows.Count)
-            ' None ticked: the list stays empty after a code change.
+            ' None ticked: the list stays empty after a code change and a category change.
             documents.SetItemChecked(1, False)
             documents.SelectedIndex = 0
             AssignCode(form, "Later")
+            Assert.Equal(0, grid.Rows.Count)
+            CType(GetPrivate(manage, "CodesNotInCatListBox"), ListBox).SelectedIndex = 0
+            CallPrivate(manage, "AddCodeToCategoryButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal(0, grid.Rows.Count)
         End Using
     End Sub
@@ -116,12 +114,7 @@ Public Class CodeTests
         Using p As New TestProject()
             Dim form As OpenCodeForm = NewMainForm()
             ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
-            DB.NewCode(p.ProjectPath, "New")
-            DB.NewCategory(p.ProjectPath, "Quality")
-            DB.NewCoreCategory(p.ProjectPath, "Experience")
-            Dim category As Integer = DB.GetCategoryIdByName(p.ProjectPath, "Quality")
-            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "New"), category)
-            DB.AddCategoryToCoreCategory(p.ProjectPath, category, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
+            CodeInQualityAndExperience(p.ProjectPath, "New")
             ShowFirstDocument(form, p.ProjectPath)
             SelectRows(form, 0, 1)
             AssignCode(form, "Old")

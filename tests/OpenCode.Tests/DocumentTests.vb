@@ -22,6 +22,8 @@ Public Class DocumentTests
             Assert.Equal({"b", "c"}, GridColumn(GetPrivate(form, "DocumentDGV"), "Text"))
             Assert.Equal({"One", "Two"}, combo.Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray())
             Assert.Equal("Two", combo.Text)
+            combo.ComboBox.SelectedIndex = 0
+            Assert.Equal({"a"}, GridColumn(GetPrivate(form, "DocumentDGV"), "Text"))
         End Using
     End Sub
 
@@ -80,26 +82,30 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
-    Public Sub DeleteRemovesTheDocumentAndWhatOnlyItUsed()
+    Public Sub DeleteDocumentRemovesTheDocumentAndWhatOnlyItUsed()
         Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
             Dim gone As Integer = ImportDocument(p.ProjectPath, "Gone", "a", "b")
             Dim kept As Integer = ImportDocument(p.ProjectPath, "Kept", "c")
-            Dim goneLine As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, gone, 1)
-            Dim keptLine As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, kept, 1)
-            DB.NewCode(p.ProjectPath, "Only")
-            DB.NewCode(p.ProjectPath, "Shared")
-            DB.AddcodeToDocLine(p.ProjectPath, goneLine, DB.GetCodeIdByName(p.ProjectPath, "Only"))
-            DB.AddcodeToDocLine(p.ProjectPath, goneLine, DB.GetCodeIdByName(p.ProjectPath, "Shared"))
-            DB.AddcodeToDocLine(p.ProjectPath, keptLine, DB.GetCodeIdByName(p.ProjectPath, "Shared"))
-            DB.AddCommentToDocLine(p.ProjectPath, goneLine, DB.NewComment(p.ProjectPath, "Memo", "text"))
+            DB.NewCategory(p.ProjectPath, "Quality")
+            ShowFirstDocument(form, p.ProjectPath)
+            SelectRows(form, 0)
+            AssignCode(form, "Only")
+            AssignCode(form, "Shared")
+            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, kept, 1), DB.GetCodeIdByName(p.ProjectPath, "Shared"))
+            DB.AddCommentToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, gone, 1), DB.NewComment(p.ProjectPath, "Memo", "text"))
+            form.OpenManageCategories()
 
-            DB.DeleteDocument(p.ProjectPath, gone)
+            AnswerNextMessageBox(DialogResult.OK)
+            CallPrivate(form, "DeleteDocumentToolStripMenuItem_Click", Nothing, EventArgs.Empty)
 
             Assert.Equal({"Kept"}, DB.GetDocuments(p.ProjectPath).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DocumentName"))).ToArray())
             Assert.Equal(0, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, gone, 1))
             Assert.Equal({"Shared"}, DB.GetCodes(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).ToArray())
             Assert.Equal(0, DB.GetProjectComments(p.ProjectPath).Rows.Count)
             Assert.Equal("c", CStr(LoadLines(p.ProjectPath, kept).Rows(0)("Text")))
+            Dim manage As ManageCategoriesForm = GetPrivate(form, "ManageCategoriesForm")
+            Assert.Equal({"Quality"}, CType(GetPrivate(manage, "CategoriesListBox"), ListBox).Items.Cast(Of String).ToArray())
         End Using
     End Sub
 
@@ -124,7 +130,7 @@ Public Class DocumentTests
             Assert.Equal({0, 2, 3}, selected())
 
             ' A click on the document's title clears the selection.
-            CallPrivate(form, "DocumentTitlePanel_Click", Nothing, EventArgs.Empty)
+            CallPrivate(GetPrivate(form, "DocumentTitleLabel"), "OnClick", EventArgs.Empty)
             Assert.Empty(selected())
 
             findBox.Text = "absent"

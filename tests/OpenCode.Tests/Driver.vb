@@ -84,6 +84,16 @@ Public Module Driver
         WhenShown("MessageBoxForm", Sub(box) box.DialogResult = answer)
     End Sub
 
+    ''' <summary>Makes the code, in the category Quality, in the core category Experience.</summary>
+    Public Sub CodeInQualityAndExperience(ByVal projectPath As String, ByVal code As String)
+        DB.NewCode(projectPath, code)
+        DB.NewCategory(projectPath, "Quality")
+        DB.NewCoreCategory(projectPath, "Experience")
+        Dim category As Integer = DB.GetCategoryIdByName(projectPath, "Quality")
+        DB.AddCodeToCategory(projectPath, DB.GetCodeIdByName(projectPath, code), category)
+        DB.AddCategoryToCoreCategory(projectPath, category, DB.GetCoreCategoryIdByName(projectPath, "Experience"))
+    End Sub
+
     ''' <summary>Opens the project in the main window and shows its first document.</summary>
     Public Sub ShowFirstDocument(ByVal form As OpenCodeForm, ByVal projectPath As String)
         CallPrivate(form, "OpenProject", projectPath)

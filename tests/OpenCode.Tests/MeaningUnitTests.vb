@@ -37,31 +37,29 @@ Public Class MeaningUnitTests
     <Fact>
     Public Sub RephraseMergeAndRemoveAMeaningUnit()
         Using p As New TestProject()
-            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
-            For Each text As String In {"First", "Second", "Third"}
-                DB.NewMeaningUnit(p.ProjectPath, text)
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
+            ShowFirstDocument(form, p.ProjectPath)
+            For n As Integer = 0 To 2
+                SelectRows(form, n)
+                AssignMeaningUnit(form, {"First", "Second", "Third"}(n))
             Next
-            Dim unit = Function(text As String) DB.GetMeaningUnitIdByText(p.ProjectPath, text)
-            For n As Integer = 1 To 3
-                Dim line As Integer = DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n)
-                DB.ReplaceSelectedMeaningUnits(p.ProjectPath, id, unit({"First", "Second", "Third"}(n - 1)), "DocLineId = " & line)
-            Next
-            GlobalOpC.CurrentProject = New Project()
 
-            ' Rephrase, then merge into the rephrased one and remove, each answered as the user does.
+            ' Text 2 > Rephrase: rephrase, then merge into the rephrased one and remove, each answered
+            ' as the user does.
             For Each change As String() In {({"First", "Rephrased "}), ({"Second", "Rephrased"}), ({"Third", ""})}
-                Using form As New RephraseMeaningUnitForm()
-                    form.Init(p.ProjectPath)
-                    CallPrivate(form, "RephraseMeaningUnitForm_Load", Nothing, EventArgs.Empty)
-                    Dim units As ListBox = GetPrivate(form, "MeaningUnitsListBox")
-                    units.SelectedIndex = units.Items.Cast(Of MeaningUnit).ToList().FindIndex(Function(u) u.Text = change(0))
-                    CType(GetPrivate(form, "NewMUTextBox"), TextBox).Text = change(1)
-                    If change(0) <> "First" Then AnswerNextMessageBox(DialogResult.Yes)
-                    CallPrivate(form, "OKButton_Click", Nothing, EventArgs.Empty)
-                End Using
+                WhenShown("RephraseMeaningUnitForm", Sub(dialog)
+                                                         Dim units As ListBox = GetPrivate(dialog, "MeaningUnitsListBox")
+                                                         units.SelectedIndex = units.Items.Cast(Of MeaningUnit).ToList().FindIndex(Function(u) u.Text = change(0))
+                                                         CType(GetPrivate(dialog, "NewMUTextBox"), TextBox).Text = change(1)
+                                                         If change(0) <> "First" Then AnswerNextMessageBox(DialogResult.Yes)
+                                                         ClickButton(dialog, "OKButton")
+                                                     End Sub)
+                CallPrivate(form, "RephraseMeaningUnitToolStripMenuItem_Click", Nothing, EventArgs.Empty)
             Next
 
-            Assert.Equal({"Rephrased", "|", ""}, LoadLines(p.ProjectPath, id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnit"))).ToArray())
+            Assert.Equal({"Rephrased", "|", ""}, GridColumn(GetPrivate(form, "DocumentDGV"), "MeaningUnit"))
+            Assert.Same(GlobalOpC.CurrentProject.CurrentDocument.Lines, GetPrivate(form, "CurrentDocument"))
             Assert.Equal({"Rephrased"}, DB.GetMeaningUnits(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnitText"))).ToArray())
         End Using
     End Sub

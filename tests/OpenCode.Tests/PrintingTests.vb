@@ -116,16 +116,12 @@ Public Class PrintingTests
         Using p As New TestProject()
             Dim form As OpenCodeForm = NewMainForm()
             ImportDocument(p.ProjectPath, "Interview", "a", "b")
-            DB.NewCategory(p.ProjectPath, "Quality")
-            DB.NewCoreCategory(p.ProjectPath, "Experience")
+            CodeInQualityAndExperience(p.ProjectPath, "Care")
             ShowFirstDocument(form, p.ProjectPath)
             SelectRows(form, 0, 1)
             AssignCode(form, "Care")
             CType(GetPrivate(form, "MUToolStripComboBox"), ToolStripComboBox).Text = "Unit"
             CallPrivate(form, "AddMUToolStripButton_Click", Nothing, EventArgs.Empty)
-            Dim quality As Integer = DB.GetCategoryIdByName(p.ProjectPath, "Quality")
-            DB.AddCodeToCategory(p.ProjectPath, DB.GetCodeIdByName(p.ProjectPath, "Care"), quality)
-            DB.AddCategoryToCoreCategory(p.ProjectPath, quality, DB.GetCoreCategoryIdByName(p.ProjectPath, "Experience"))
 
             Dim categoryList As New CategoryListForm()
             categoryList.SetProject(p.ProjectPath)
