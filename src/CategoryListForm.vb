@@ -78,6 +78,7 @@ Public Class CategoryListForm
         Preview.Icon = Me.Icon
         Preview.Document = printDocument1
         Try
+            PrintFromPreview(Preview)
             Preview.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

@@ -262,6 +262,7 @@ Public Class CodeListForm
             ' Call Show to display the dialog
             ' so that the user can decide what  
             ' to print.
+            PrintFromPreview(pPrvwDlg)
             pPrvwDlg.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

@@ -108,6 +108,7 @@ Public Class CoreCategoryList
         myPrintDialog.Document = tpd
 
         Try
+            PrintFromPreview(myPrintDialog)
             myPrintDialog.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

@@ -156,6 +156,7 @@ Public Class MeaningUnitAndCodeForm
         preview.Document = DP
 
         Try
+            PrintFromPreview(preview)
             preview.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

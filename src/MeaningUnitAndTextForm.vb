@@ -181,6 +181,7 @@ Public Class MeaningUnitAndTextForm
         PrintPreviewDialog.Document = printDoc
 
         Try
+            PrintFromPreview(PrintPreviewDialog)
             PrintPreviewDialog.ShowDialog()
         Catch ex As System.Exception
             MessageBox.Show(ex.Message)

@@ -172,6 +172,7 @@ Partial Public Class OpenCodeForm
 
         PrintPreviewDialog1.Icon = Icon
         Try
+            PrintFromPreview(PrintPreviewDialog1)
             PrintPreviewDialog1.ShowDialog()
 
         Catch exc As Exception

@@ -981,6 +981,25 @@ Friend Module PrintedText
         End If
     End Sub
 
+    ''' <summary>
+    ''' Mono's preview window has a Print button that prints nothing: here it prints the previewed
+    ''' document, as the Windows preview does.
+    ''' </summary>
+    Friend Sub PrintFromPreview(ByVal preview As PrintPreviewDialog)
+        Dim bar As ToolBar = preview.Controls.OfType(Of ToolBar)().First()
+        RemoveHandler bar.ButtonClick, AddressOf PreviewButtonClick
+        AddHandler bar.ButtonClick, AddressOf PreviewButtonClick
+    End Sub
+
+    Private Sub PreviewButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        Dim bar As ToolBar = CType(sender, ToolBar)
+        If bar.Buttons.IndexOf(e.Button) = 0 Then
+            Dim doc As PrintDocument = CType(bar.FindForm(), PrintPreviewDialog).Document
+            doc.PrintController = New StandardPrintController()
+            doc.Print()
+        End If
+    End Sub
+
     Friend Sub DrawPrintedText(ByVal doc As PrintDocument, ByVal g As Graphics, ByVal drawText As Action)
         If doc.PrintController IsNot Nothing AndAlso doc.PrintController.IsPreview Then
             drawText()

@@ -130,6 +130,7 @@ Public Class SeachByCategoryForm
 
         pvd.Document = Doc
         Try
+            PrintFromPreview(pvd)
             pvd.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

@@ -298,6 +298,7 @@ Public Class SearchByCodeForm
         PPD.Document = TPD
 
         Try
+            PrintFromPreview(PPD)
             PPD.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

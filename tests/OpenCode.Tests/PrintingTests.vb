@@ -38,11 +38,11 @@ Public Class PrintingTests
         Return low
     End Function
 
-    ''' <summary>Prints the document on the default printer (CUPS-PDF) and returns the text of each page of its PDF.</summary>
-    Private Shared Function PrintedPages(ByVal doc As PrintDocument) As String()
+    ''' <summary>Runs what prints on the default printer (CUPS-PDF) and returns the text of each page of its PDF.</summary>
+    Private Shared Function PrintedPages(ByVal print As Action) As String()
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim before As Date = Now.AddSeconds(-1)
-        doc.Print()
+        print()
         Dim pdf As FileInfo = Nothing
         For wait As Integer = 1 To 60
             Threading.Thread.Sleep(500)
@@ -62,7 +62,7 @@ Public Class PrintingTests
         Assert.True(thresholds(0) > thresholds(1), String.Join(",", thresholds))
         ' One row past a full page: on paper the last row is alone on page 2, each page under its header.
         Dim rows As Integer = thresholds(0)
-        Dim printed As String() = PrintedPages(New TablePrintDocument("Project", "Title", Lines(rows), New DataGridView(), DocumentColumns(), 1))
+        Dim printed As String() = PrintedPages(AddressOf New TablePrintDocument("Project", "Title", Lines(rows), New DataGridView(), DocumentColumns(), 1).Print)
         Assert.Contains("line " & (rows - 1), printed(0))
         Assert.Contains(" -- 1", printed(0))
         Assert.Contains("line " & rows, printed(1))
@@ -70,27 +70,31 @@ Public Class PrintingTests
     End Sub
 
     <Fact>
-    Public Sub ThePreviewShowsTheColumnsAndSpacingChosenInThePrintDialog()
+    Public Sub ThePreviewShowsAndPrintsTheColumnsAndSpacingChosenInThePrintDialog()
         Using p As New TestProject()
             Dim form As OpenCodeForm = NewMainForm()
-            ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            ImportDocument(p.ProjectPath, "Interview", "first line", "second line")
             ShowFirstDocument(form, p.ProjectPath)
             WhenShown("PrintDocumentDialog", Sub(dialog)
-                                                 For Each box As String In {"LineNoCheckBox", "CodesCheckBox"}
+                                                 For Each box As String In {"TextCheckBox", "CodesCheckBox"}
                                                      CType(GetPrivate(dialog, box), CheckBox).Checked = True
                                                  Next
                                                  CType(GetPrivate(dialog, "DocumentRadioButton"), RadioButton).Checked = True
                                                  CType(GetPrivate(dialog, "LineSpacingComboBox"), ComboBox).SelectedIndex = 2
                                                  ClickButton(dialog, "OK_Button")
                                              End Sub)
+            ' The preview window's own Print button.
             Dim shown As PrintDocument = Nothing
             WhenShown("PrintPreviewDialog", Sub(preview)
                                                 shown = CType(preview, PrintPreviewDialog).Document
+                                                Dim bar As ToolBar = preview.Controls.OfType(Of ToolBar)().First()
+                                                CallPrivate(bar, "OnButtonClick", New ToolBarButtonClickEventArgs(bar.Buttons(0)))
                                                 preview.Close()
                                             End Sub)
-            CallPrivate(form, "PrintPreviewToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-            Assert.Equal({"LineNo", "Codes"}, CType(GetPrivate(shown, "PrintColumns"), PrintColumns).Cast(Of PrintColumn).Select(Function(c) c.Name).ToArray())
+            Dim printed As String() = PrintedPages(Sub() CallPrivate(form, "PrintPreviewToolStripMenuItem_Click", Nothing, EventArgs.Empty))
+            Assert.Equal({"Text", "Codes"}, CType(GetPrivate(shown, "PrintColumns"), PrintColumns).Cast(Of PrintColumn).Select(Function(c) c.Name).ToArray())
             Assert.Equal(2.0F, CSng(GetPrivate(shown, "Linespacing")))
+            Assert.Contains("second line", printed(0))
         End Using
     End Sub
 
