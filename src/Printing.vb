@@ -960,13 +960,10 @@ Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
 End Class
 
 ''' <summary>
-''' Draws text on a printed page where the preview shows it. Mono's printer graphics place and size
-''' text as if the page's hundredths of an inch were points, while lines come out right, so on paper
-''' text is drawn scaled by 72/100. The preview draws it as it is. Mono's printer graphics also give
-''' fonts taller lines than the preview's, so the print documents read line heights at 100 dots an
-''' inch, the page's own unit, and a printed page holds the rows its preview shows.
+''' Where Mono's printing and preview differ from Windows', as the print documents and their
+''' preview windows meet them.
 ''' </summary>
-Friend Module PrintedText
+Friend Module MonoPrinting
 
     ''' <summary>
     ''' Mono previews every page on a portrait sheet, and has CUPS turn a landscape job once more, which
@@ -1000,6 +997,14 @@ Friend Module PrintedText
         End If
     End Sub
 
+    ''' <summary>
+    ''' Draws text on a printed page where the preview shows it. Mono's printer graphics place and
+    ''' size text as if the page's hundredths of an inch were points, while lines come out right, so
+    ''' on paper text is drawn scaled by 72/100. The preview draws it as it is. Mono's printer
+    ''' graphics also give fonts taller lines than the preview's, so the print documents read line
+    ''' heights at 100 dots an inch, the page's own unit, and a printed page holds the rows its
+    ''' preview shows.
+    ''' </summary>
     Friend Sub DrawPrintedText(ByVal doc As PrintDocument, ByVal g As Graphics, ByVal drawText As Action)
         If doc.PrintController IsNot Nothing AndAlso doc.PrintController.IsPreview Then
             drawText()
