@@ -91,6 +91,7 @@ Public Class CategoryTests
             Assert.Equal({"People"}, Names(DB.GetCategories(p.ProjectPath).Tables(0), "Category"))
             Assert.Equal({"C1", "C2"}, Names(DB.GetCodesInCategory(p.ProjectPath, DB.GetCategoryIdByName(p.ProjectPath, "People")), "Code"))
             Assert.Equal({-1, 0, 0}, {categories.SelectedIndex, notIn.Items.Count, inCategory.Items.Count})
+            CallPrivate(manage, "AddCodeToCategoryButton_Click", Nothing, EventArgs.Empty)
 
             manage.SetProject(p.ProjectPath)
             categories.SelectedIndex = 0
