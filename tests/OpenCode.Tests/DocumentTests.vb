@@ -24,6 +24,9 @@ Public Class DocumentTests
             Assert.Equal("Two", combo.Text)
             combo.ComboBox.SelectedIndex = 0
             Assert.Equal({"a"}, GridColumn(GetPrivate(form, "DocumentDGV"), "Text"))
+            ' File > Exit with a line selected closes the window quietly.
+            SelectRows(form, 0)
+            form.Dispose()
         End Using
     End Sub
 
