@@ -133,6 +133,12 @@ Public Module Driver
         CallPrivate(form, "AddCodeToolStripButton_Click", Nothing, EventArgs.Empty)
     End Sub
 
+    ''' <summary>Types the text in the Text 2 box and clicks its Add.</summary>
+    Public Sub AssignMeaningUnit(ByVal form As OpenCodeForm, ByVal text As String)
+        CType(GetPrivate(form, "MUToolStripComboBox"), ToolStripComboBox).Text = text
+        CallPrivate(form, "AddMUToolStripButton_Click", Nothing, EventArgs.Empty)
+    End Sub
+
     ''' <summary>One column of the document's lines as the main window holds them.</summary>
     Public Function Column(ByVal form As OpenCodeForm, ByVal name As String) As String()
         Return GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(name))).ToArray()

@@ -1,10 +1,5 @@
 Public Class MeaningUnitTests
 
-    Private Shared Sub AssignMeaningUnit(ByVal form As OpenCodeForm, ByVal text As String)
-        CType(GetPrivate(form, "MUToolStripComboBox"), ToolStripComboBox).Text = text
-        CallPrivate(form, "AddMUToolStripButton_Click", Nothing, EventArgs.Empty)
-    End Sub
-
     <Fact>
     Public Sub AMeaningUnitGivenToLinesShowsWithItsContinuationMark()
         Using p As New TestProject()

@@ -124,8 +124,7 @@ Public Class PrintingTests
             ShowFirstDocument(form, p.ProjectPath)
             SelectRows(form, 0, 1)
             AssignCode(form, "Care")
-            CType(GetPrivate(form, "MUToolStripComboBox"), ToolStripComboBox).Text = "Unit"
-            CallPrivate(form, "AddMUToolStripButton_Click", Nothing, EventArgs.Empty)
+            AssignMeaningUnit(form, "Unit")
 
             Dim categoryList As New CategoryListForm()
             categoryList.SetProject(p.ProjectPath)
