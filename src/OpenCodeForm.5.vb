@@ -113,6 +113,8 @@ Partial Public Class OpenCodeForm
         PrintPreviewDialog1.PrintPreviewControl.AutoZoom = False
         ' With AutoZoom off, the preview stays at 100% instead of fitting the page to the window.
         PrintPreviewDialog1.PrintPreviewControl.Zoom = 1
+        ' Mono keeps the page last shown, also past the next document's last page.
+        PrintPreviewDialog1.PrintPreviewControl.StartPage = 0
         PrintPreviewDialog1.Height = 750
         PrintPreviewDialog1.Width = 650
 

@@ -67,7 +67,7 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
         DrawPrintedText(Me, g, Sub() g.DrawString(Title, PrintTitle, printfontb, LeftMargin, TextStartYpos))
         line = 2
 
-        sf = New Drawing.StringFormat()
+        sf = New Drawing.StringFormat(StringFormatFlags.NoClip)
 
         Dim s As String
         Dim charsfitted As Integer
@@ -117,7 +117,7 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
             TextStartYpos = TopMargin + line * PrintText.GetHeight(100)
             ' This moves past the measured text lines plus one blank line before the next memo.
             line += linesfilled + 1
-            DrawPrintedText(Me, g, Sub() g.DrawString(s, PrintText, printfontb, PageRectangle))
+            DrawPrintedText(Me, g, Sub() g.DrawString(s, PrintText, printfontb, PageRectangle, sf))
 
             ' The index survives between OnPrintPage calls, so the next page resumes at the first
             ' memo not yet printed. OnBeginPrint resets it for each job.
@@ -456,8 +456,11 @@ Public NotInheritable Class PageSetupDialogHelper
         End If
 
         ' display page setup dialog and remember result
-        ' Mono's dialog lets go of its document after its Printer... button.
+        ' Mono's dialog lets go of its document after its Printer... button and takes the printer's
+        ' default page settings, which are given the document's margins and orientation first.
         Dim doc As Printing.PrintDocument = dlg.Document
+        doc.PrinterSettings.DefaultPageSettings.Margins = CType(doc.DefaultPageSettings.Margins.Clone(), Printing.Margins)
+        doc.PrinterSettings.DefaultPageSettings.Landscape = doc.DefaultPageSettings.Landscape
         Dim result As DialogResult = dlg.ShowDialog(owner)
 
         ' on cancel restore old behaviour
@@ -608,7 +611,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
         Next
 
         ' Print Heading
-        Dim sf As New Drawing.StringFormat()
+        Dim sf As New Drawing.StringFormat(StringFormatFlags.NoClip)
 
         Dim timestring As String = Topline()
         Dim TimeFont As New Drawing.Font(PrintText, FontStyle.Italic)
@@ -630,7 +633,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
             Dim area As New RectangleF(LeftMargin, TextStartYpos, e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - CSng(TopMargin)))
             g.MeasureString(Title, PrintTitle, layoutsize, sf, titlechars, titlelines)
             ' Draw Title
-            DrawPrintedText(Me, g, Sub() g.DrawString(Title, PrintTitle, printfontb, area))
+            DrawPrintedText(Me, g, Sub() g.DrawString(Title, PrintTitle, printfontb, area, sf))
             TextStartYpos += (titlelines + 1) * PrintTitle.GetHeight(100)
         End If
 
@@ -1003,7 +1006,8 @@ Friend Module MonoPrinting
     ''' on paper text is drawn scaled by 72/100. The preview draws it as it is. Mono's printer
     ''' graphics also give fonts taller lines than the preview's, so the print documents read line
     ''' heights at 100 dots an inch, the page's own unit, and a printed page holds the rows its
-    ''' preview shows.
+    ''' preview shows. Text laid out in a rectangle is drawn with StringFormatFlags.NoClip: on paper
+    ''' Mono breaks its lines for the whole rectangle but clips them at 72/100 of its width.
     ''' </summary>
     Friend Sub DrawPrintedText(ByVal doc As PrintDocument, ByVal g As Graphics, ByVal drawText As Action)
         If doc.PrintController IsNot Nothing AndAlso doc.PrintController.IsPreview Then

@@ -235,6 +235,75 @@ Public Class PrintingTests
                 Pages(doc)
                 Assert.Equal(n, CInt(GetPrivate(doc, "PrintLine")))
             Next
+            ' A title nearly as wide as the page is whole on paper.
+            Dim title As String = "Project: A project with a rather long name to check the title line on paper"
+            Assert.Contains(title, PrintedPages(AddressOf New DataGridPrintDocument("Project", title, grid, columns(), 1).Print)(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMemoIsPrintedWholeOnPaper()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", "a", "b")
+            Dim memo As String = "The patient mentions medication each time. Ask whether the rounds are well organised and whether the nurses explain the waiting. Also ask how the waiting is borne at night."
+            DB.AddCommentToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, 1), DB.NewComment(p.ProjectPath, "Medication", memo))
+            ShowFirstDocument(form, p.ProjectPath)
+            WhenShown("PrintDocumentDialog", Sub(dialog)
+                                                 CType(GetPrivate(dialog, "MemosRadioButton"), RadioButton).Checked = True
+                                                 ClickButton(dialog, "OK_Button")
+                                             End Sub)
+            WhenShown("DialogForm", Sub(dialog) CType(GetPrivate(GetPrivate(dialog, "owner"), "accept_button"), Button).PerformClick())
+            Dim printed As String = String.Join(" ", PrintedPages(Sub() CallPrivate(form, "PrintToolStripMenuItem_Click", Nothing, EventArgs.Empty)))
+            ' The words at the end of each wrapped line are on paper too.
+            For Each word As String In memo.Split(" "c)
+                Assert.Contains(word, printed)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintSettingsKeepTheStoredMarginsAndOrientationThroughThePrinterButton()
+        Dim form As OpenCodeForm = NewMainForm()
+        Dim settings As New PageSettings() With {.Margins = New Margins(40, 60, 20, 80), .Landscape = True}
+        form.GetType().GetField("storedPageSettings", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, settings)
+        WhenShown("DialogForm", Sub(dialog)
+                                    Dim setup As Object = GetPrivate(dialog, "owner")
+                                    WhenShown("PrinterForm", Sub(printer) printer.DialogResult = DialogResult.OK)
+                                    CType(GetPrivate(setup, "button_printer"), Button).PerformClick()
+                                    CType(GetPrivate(setup, "button_ok"), Button).PerformClick()
+                                End Sub)
+        CallPrivate(form, "PrintSettingsToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Dim stored As PageSettings = GetPrivate(form, "storedPageSettings")
+        Assert.True(stored.Landscape)
+        ' Mono's dialog holds whole millimetres: a margin can come back a hundredth of an inch or two smaller.
+        Dim m As Margins = stored.Margins
+        Assert.All({m.Left - 40, m.Right - 60, m.Top - 20, m.Bottom - 80}, Sub(d) Assert.InRange(d, -2, 0))
+    End Sub
+
+    <Fact>
+    Public Sub EveryPreviewOfTheDocumentOpensOnItsFirstPage()
+        Using p As New TestProject()
+            Dim form As OpenCodeForm = NewMainForm()
+            ImportDocument(p.ProjectPath, "Interview", Enumerable.Range(1, 70).Select(Function(n) "line " & n).ToArray())
+            ShowFirstDocument(form, p.ProjectPath)
+            Dim startPages As New List(Of Integer)
+            For opening As Integer = 1 To 2
+                WhenShown("PrintDocumentDialog", Sub(dialog)
+                                                     CType(GetPrivate(dialog, "TextCheckBox"), CheckBox).Checked = True
+                                                     CType(GetPrivate(dialog, "DocumentRadioButton"), RadioButton).Checked = True
+                                                     ClickButton(dialog, "OK_Button")
+                                                 End Sub)
+                ' The second page is chosen in the preview's Page field, then the preview is closed.
+                WhenShown("PrintPreviewDialog", Sub(window)
+                                                    Dim pages As PrintPreviewControl = CType(window, PrintPreviewDialog).PrintPreviewControl
+                                                    startPages.Add(pages.StartPage)
+                                                    pages.StartPage = 1
+                                                    window.Close()
+                                                End Sub)
+                CallPrivate(form, "PrintPreviewToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+            Next
+            Assert.Equal({0, 0}, startPages.ToArray())
         End Using
     End Sub
 
