@@ -83,6 +83,7 @@ Public Class CategoryListForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        Preview.Dispose()
     End Sub
 
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
@@ -97,6 +98,7 @@ Public Class CategoryListForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        Dia.Dispose()
     End Sub
 
     Private Function CreatePrintDocument() As TablePrintDocument

@@ -267,6 +267,7 @@ Public Class CodeListForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        pPrvwDlg.Dispose()
 
     End Sub
 
@@ -283,6 +284,7 @@ Public Class CodeListForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        PrintDialog1.Dispose()
 
     End Sub
 

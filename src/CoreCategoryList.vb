@@ -113,6 +113,7 @@ Public Class CoreCategoryList
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        myPrintDialog.Dispose()
 
     End Sub
 
@@ -131,6 +132,7 @@ Public Class CoreCategoryList
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        myPrintDialog.Dispose()
     End Sub
 
 

@@ -443,7 +443,7 @@ Public Class DB
         Dim dt As DataTable
         dt = ds.Tables(0)
         dt.Columns.Add(New DataColumn("DocLineId", GetType(Integer)))
-        dt.Columns.Add(New DataColumn("[LineNo]", GetType(Integer)))
+        dt.Columns.Add(New DataColumn("LineNo", GetType(Integer)))
         dt.Columns.Add(New DataColumn("Text", GetType(String)))
         dt.Columns.Add(New DataColumn("MeaningUnit", GetType(String)))
         dt.Columns.Add(New DataColumn("Comments", GetType(String)))

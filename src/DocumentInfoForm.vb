@@ -35,10 +35,12 @@ Public Class DocumentInfoForm
         Dim NoLinesNotBlank As Integer
 
         ' If loading fails, the fields below still fill with empty text, zero counts and the
-        ' default date.
+        ' default date, and the description stays disabled so the empty text is never saved.
+        Dim Loaded As Boolean = False
         Try
             DB.GetDocumentInfo(ProjectPath, DocumentId, Name, CreatedFromFile, Created, Comments)
             DB.GetDocumentStat(ProjectPath, DocumentId, NoLines, NoLinesNotBlank, NoCoded, NoCodes)
+            Loaded = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Document Information Error")
         End Try
@@ -49,10 +51,12 @@ Public Class DocumentInfoForm
         DocInfoTextBox.Text += "Number of lines: " & NoLines & ". Number of lines not blank: " & NoLinesNotBlank & "." & Environment.NewLine
         DocInfoTextBox.Text += "Number of coded lines: " & NoCoded & ". Number of distinct codes used: " & NoCodes & "."
         DocInfoRichTextBox.Text = Comments
+        ' Loading the text is no edit.
+        CommentsDirty = False
 
         DocInfoRichTextBox.SelectionStart = 0
         DocInfoRichTextBox.SelectionLength = 0
-        DocInfoRichTextBox.Enabled = True
+        DocInfoRichTextBox.Enabled = Loaded
     End Sub
 
     Private Sub SaveComments()

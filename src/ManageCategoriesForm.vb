@@ -215,7 +215,9 @@ Public Class ManageCategoriesForm
     End Sub
 
     Private Sub MainForm_CodeChange() Handles MainForm.CodeChange
-        'when the codes change, refresh both code lists for the active category
+        'when the codes change, refresh both code lists for the active category; with none the
+        'lists stay empty
+        If CurrentCategoryId = -1 Then Exit Sub
         ShowCodesInCategory(Nothing)
         ShowCodesNotInCategory(Nothing)
     End Sub
@@ -229,16 +231,17 @@ Public Class ManageCategoriesForm
 
     Private Sub CodesInCatListBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CodesInCatListBox.SelectedIndexChanged
         ' Rebuilding the other list with Nothing drops its selection, so only one side has a
-        ' selection at a time.
+        ' selection at a time. A list left without a selection, as by its own rebuild, rebuilds
+        ' nothing: the other list keeps the selection just made there.
         DeleteCodeFromCategoryButton.Enabled = (CodesInCatListBox.SelectedItems.Count > 0)
-        ShowCodesNotInCategory(Nothing)
+        If CodesInCatListBox.SelectedItems.Count > 0 Then ShowCodesNotInCategory(Nothing)
     End Sub
 
     Private Sub CodesNotInCatListBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CodesNotInCatListBox.SelectedIndexChanged
         ' Same rule in the other direction: selecting here clears the selection in the in-category
         ' list.
         AddCodeToCategoryButton.Enabled = (CodesNotInCatListBox.SelectedItems.Count > 0)
-        ShowCodesInCategory(Nothing)
+        If CodesNotInCatListBox.SelectedItems.Count > 0 Then ShowCodesInCategory(Nothing)
     End Sub
 
 End Class

@@ -247,7 +247,8 @@ Public Class ManageCoreCategories
 
     Private Sub MainForm_CodeChange() Handles OpenCodeForm.CodeChange
         ' Categories may have changed in the main form, so both lists are reloaded and any
-        ' selection is dropped.
+        ' selection is dropped. With no core category selected they stay empty.
+        If CurrentCoreCategoryId = -1 Then Exit Sub
         ShowCategoriesInCoreCategory(Nothing)
         ShowCategoriesNotInCoreCategory(Nothing)
     End Sub
@@ -264,14 +265,15 @@ Public Class ManageCoreCategories
     Private Sub CodesInCatListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CategoriesInCatListBox.SelectedIndexChanged
         DeleteCategoryFromCoreCategoryButton.Enabled = (CategoriesInCatListBox.SelectedItems.Count > 0)
         ' Reloading the other list clears its selection, so only one side has a selection at a
-        ' time and only one move button is enabled.
-        ShowCategoriesNotInCoreCategory(Nothing)
+        ' time and only one move button is enabled. A list left without a selection, as by its
+        ' own reload, reloads nothing: the other list keeps the selection just made there.
+        If CategoriesInCatListBox.SelectedItems.Count > 0 Then ShowCategoriesNotInCoreCategory(Nothing)
     End Sub
 
     Private Sub CodesNotInCatListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CategoriesNotInCatListBox.SelectedIndexChanged
         AddCategoryToCoreCategoryButton.Enabled = (CategoriesNotInCatListBox.SelectedItems.Count > 0)
         ' Same as the handler above: the "in" list loses its selection and the Remove button is
         ' disabled.
-        ShowCategoriesInCoreCategory(Nothing)
+        If CategoriesNotInCatListBox.SelectedItems.Count > 0 Then ShowCategoriesInCoreCategory(Nothing)
     End Sub
 End Class

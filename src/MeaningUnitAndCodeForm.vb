@@ -161,6 +161,7 @@ Public Class MeaningUnitAndCodeForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        preview.Dispose()
     End Sub
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
         Dim AddDialog As New PrintDialog()
@@ -173,6 +174,7 @@ Public Class MeaningUnitAndCodeForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        AddDialog.Dispose()
     End Sub
     Private Function CreatePrintDocument() As TablePrintDocument
         Dim columns As New PrintColumns()

@@ -186,6 +186,7 @@ Public Class MeaningUnitAndTextForm
         Catch ex As System.Exception
             MessageBox.Show(ex.Message)
         End Try
+        PrintPreviewDialog.Dispose()
 
     End Sub
 
@@ -204,6 +205,7 @@ Public Class MeaningUnitAndTextForm
         Catch ex As System.Exception
             MessageBox.Show(ex.Message)
         End Try
+        PrintDialog.Dispose()
     End Sub
 
     Private Function CreatePrintDocument() As TablePrintDocument

@@ -136,6 +136,12 @@ Public Class MemoPopUpForm
         ' renamed.
         If (Me.currentCommentId <> 0) Then
             If (Me.nameDirty) Then
+                ' The name stays required, as for a new memo.
+                If (Me.CommentNameTextBox.Text.Length = 0) Then
+                    Me.ShowNameError("You have to give a comment name.")
+                    Me.errorOnLastAction = True
+                    Exit Sub
+                End If
                 Try
                     Dim id As Object = DB.GetCommentIDByName(Me.currentProjectPath, Me.CommentNameTextBox.Text)
                     ' A name lookup of 0 means the name is free. Finding this memo's own id is

@@ -140,10 +140,8 @@ Partial Public Class OpenCodeForm
         ' Copy OpenCode.tpl to the new folder
         fileOpC_Template = Application.StartupPath + "\OpenCode.tpl"
 
-        overwrite = False
-        ' overwrite is False, so an existing file at NewProjectPath makes File.Copy throw, even
-        ' when the save dialog asked to replace it. NewProject then reports the error and opens
-        ' nothing.
+        ' The save dialog has already asked whether an existing file may be replaced.
+        overwrite = True
         System.IO.File.Copy(fileOpC_Template, NewProjectPath, overwrite)
 
     End Sub

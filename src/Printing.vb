@@ -80,6 +80,8 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
                 'Start new page
                 printfontb.Dispose()
                 pen.Dispose()
+                PrintText.Dispose()
+                PrintTitle.Dispose()
                 e.HasMorePages = True
                 Exit Sub
             End If
@@ -107,6 +109,8 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
                 'does not fit on page
                 printfontb.Dispose()
                 pen.Dispose()
+                PrintText.Dispose()
+                PrintTitle.Dispose()
                 e.HasMorePages = True
                 Exit Sub
             End If
@@ -128,6 +132,8 @@ Public Class MemoPrintDocument : Inherits Printing.PrintDocument
 
         printfontb.Dispose()
         pen.Dispose()
+        PrintText.Dispose()
+        PrintTitle.Dispose()
     End Sub
 
 End Class
@@ -201,9 +207,9 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
 
         ' When the range starts beyond the next page, the loop below lays out every page up to
         ' FromPage in this one call. Rows on pages before FromPage are consumed without being
-        ' drawn, so printing starts at the right row.
+        ' drawn, so printing starts at the right row; FromPage itself is the loop's last page.
         If (PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso ((PrintPageNo + 1) < PrinterSettings.FromPage) Then
-            currentpage = PrinterSettings.FromPage
+            currentpage = PrinterSettings.FromPage - 1
         Else
             currentpage = PrintPageNo
         End If
@@ -229,7 +235,7 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
             Next
 
             thisColumn = PrintColumns.Item(PrintColumns.Count - 1)
-            g.DrawLine(New Drawing.Pen(Drawing.Color.Black), left, whereY + NormalLineHeight, thisColumn.Pos + thisColumn.Width, whereY + NormalLineHeight)
+            g.DrawLine(Pens.Black, left, whereY + NormalLineHeight, thisColumn.Pos + thisColumn.Width, whereY + NormalLineHeight)
 
             line += 2
             Dim sf As New Drawing.StringFormat()
@@ -259,9 +265,9 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
                         If thisColumn.Align = PrintColumn.Alignment.Right Then
                             ' For right alignment the x position is the column's right edge, and
                             ' the Far format aligns the text to it.
-                            g.DrawString(DataTable.Rows(PrintLine).Item(thisColumn.Name), printfont, printfontb, thisColumn.Pos + thisColumn.Width, whereY, sf)
+                            g.DrawString(Convert.ToString(DataTable.Rows(PrintLine).Item(thisColumn.Name)), printfont, printfontb, thisColumn.Pos + thisColumn.Width, whereY, sf)
                         Else
-                            g.DrawString(DataTable.Rows(PrintLine).Item(thisColumn.Name), printfont, printfontb, thisColumn.Pos, whereY, New Drawing.StringFormat())
+                            g.DrawString(Convert.ToString(DataTable.Rows(PrintLine).Item(thisColumn.Name)), printfont, printfontb, thisColumn.Pos, whereY, New Drawing.StringFormat())
                         End If
                     Next
                 End If
@@ -274,10 +280,12 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
             ' A page range stops after ToPage even if rows remain.
             If (PrintPageNo + 1 <= PrinterSettings.ToPage) Then e.HasMorePages = True Else e.HasMorePages = False
         Else
-            If PrintLine < (CurrentProject.CurrentDocument.NumberOfRows - 1) Then e.HasMorePages = True Else e.HasMorePages = False
+            If PrintLine < CurrentProject.CurrentDocument.NumberOfRows Then e.HasMorePages = True Else e.HasMorePages = False
         End If
 
         printfontb.Dispose()
+        printfont.Dispose()
+        PrintHeading.Dispose()
 
     End Sub
 
@@ -298,7 +306,7 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
 
         For Each row In table.Rows
             For Each PrintColumn In PrintColumns
-                PrintColumn.Width = Math.Max(PrintColumn.Width, g.MeasureString(row.Item(PrintColumn.Name), p).Width)
+                PrintColumn.Width = Math.Max(PrintColumn.Width, g.MeasureString(Convert.ToString(row.Item(PrintColumn.Name)), p).Width)
             Next
         Next
 
@@ -597,10 +605,10 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
         Me.PrintColumns(0).Pos = LeftMargin
         For i = 1 To Me.PrintColumns.Count - 1
             ' A column that would start at or past the right margin gets Pos -1 and is skipped
-            ' when drawing, since only Pos > 0 is drawn. A column that starts inside but runs past
-            ' is narrowed to end at the margin. At pos 700, width 150 and right margin 800, the
-            ' width becomes 100.
-            If Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width + ySpacing >= LeftMargin + e.MarginBounds.Width Then
+            ' when drawing, since only Pos > 0 is drawn, and so are the columns after it. A column
+            ' that starts inside but runs past is narrowed to end at the margin. At pos 700, width
+            ' 150 and right margin 800, the width becomes 100.
+            If Me.PrintColumns(i - 1).Pos < 0 OrElse Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width + ySpacing >= LeftMargin + e.MarginBounds.Width Then
                 Me.PrintColumns(i).Pos = -1
             Else
                 Me.PrintColumns(i).Pos = (Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width) + ySpacing
@@ -654,19 +662,21 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
             CurrentYpos = TextStartYpos
             lastColumn = Nothing
 
+            ' Headings go only on a page whose rows are drawn, as the rows below.
+            Dim drawPage As Boolean = PrinterSettings.PrintRange <> PrintRange.SomePages OrElse PrintPageNo >= PrinterSettings.FromPage
             For Each thisColumn In Me.PrintColumns
                 If thisColumn.Pos > 0 Then
                     lastColumn = thisColumn
-                    If thisColumn.Align = PrintColumn.Alignment.Right Then
+                    If drawPage AndAlso thisColumn.Align = PrintColumn.Alignment.Right Then
                         DrawPrintedText(Me, g, Sub() g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos + thisColumn.Width, CurrentYpos, sf2))
-                    Else
+                    ElseIf drawPage Then
                         DrawPrintedText(Me, g, Sub() g.DrawString(thisColumn.Heading, PrintColumnTitles, printfontb, thisColumn.Pos, CurrentYpos))
                     End If
                 End If
             Next
 
             ' Draw line below column heads
-            g.DrawLine(pen, LeftMargin, CurrentYpos + PrintText.GetHeight(100), lastColumn.Pos + lastColumn.Width, CurrentYpos + PrintText.GetHeight(100))
+            If drawPage Then g.DrawLine(pen, LeftMargin, CurrentYpos + PrintText.GetHeight(100), lastColumn.Pos + lastColumn.Width, CurrentYpos + PrintText.GetHeight(100))
 
             ' The heading row and its rule take two lines, plus the extra spacing of one row gap.
             ' With Linespacing 1.5 and a line height of 16, that is 32 + 8 = 40.
@@ -715,6 +725,9 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
                 LineNr += 1
                 PrintLine += 1
             End While
+            ' A page laid out only to reach FromPage: the next one starts a new page below the
+            ' page header.
+            If p < currentpageFrom Then PrintPageNo += 1 : LineNr = 0 : TextStartYpos = TopMargin + 3 * TimeFont.GetHeight(100)
         Next
 
         If PrinterSettings.PrintRange = PrintRange.SomePages Then
@@ -725,6 +738,10 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
 
         printfontb.Dispose()
         pen.Dispose()
+        PrintText.Dispose()
+        PrintTitle.Dispose()
+        PrintColumnTitles.Dispose()
+        TimeFont.Dispose()
 
     End Sub
 
@@ -864,6 +881,8 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
             CurrentYpos += LineHeight * Linespacing
             PrintLine += 1
         End While
+        PrintText.Dispose()
+        PrintColumnTitles.Dispose()
     End Sub
 
     ''' <summary>
@@ -893,6 +912,8 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
             If draw Then DrawPrintedText(doc, g, Sub() g.DrawString(Title, PrintTitle, Brushes.Black, e.MarginBounds.Left, y))
             y += 2 * PrintTitle.GetHeight(100)
         End If
+        TimeFont.Dispose()
+        PrintTitle.Dispose()
         Return y
     End Function
 
@@ -937,6 +958,7 @@ Public Class SingleTextPrintDocument : Inherits Printing.PrintDocument
             PrintLine += 1
         Loop While PrintLine < Lines.Count AndAlso y + PrintText.GetHeight(100) <= e.MarginBounds.Bottom
         e.HasMorePages = PrintLine < Lines.Count
+        PrintText.Dispose()
     End Sub
 
     ''' <summary>

@@ -61,6 +61,8 @@ Public Class RenameCategoryForm
             Next
             DB.DeleteCategory(ProjectPath, categoryId)
         End If
+        ' The OK button has no DialogResult of its own: after No the dialog stays open.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 

@@ -69,6 +69,8 @@ Public Class RenameCodeForm
             DB.ChangeCode(ProjectPath, codeId, newCodeId)
             DB.DeleteCode(ProjectPath, codeId)
         End If
+        ' The OK button has no DialogResult of its own: after No the dialog stays open.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 

@@ -36,7 +36,7 @@ Public Class RenameCoreCategoryForm
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
         Dim ExistingCoreCategoryId As Integer
-        ExistingCoreCategoryId = DB.GetCoreCategoryIdByName(ProjectPath, NewCorecategoryTextBox.Text)
+        ExistingCoreCategoryId = DB.GetCoreCategoryIdByName(ProjectPath, NewCorecategoryTextBox.Text.Trim)
         ' A match on this category's own id is not a conflict, so it becomes a plain rename.
         If ExistingCoreCategoryId = CorecategoryId Then ExistingCoreCategoryId = 0
         If ExistingCoreCategoryId <> 0 Then
@@ -54,5 +54,7 @@ Public Class RenameCoreCategoryForm
             DB.ChangeCoreCategory(ProjectPath, CorecategoryId, ExistingCoreCategoryId)
             DB.DeleteCoreCategory(ProjectPath, CorecategoryId)
         End If
+        ' The OK button has no DialogResult of its own: after No the dialog stays open.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -29,11 +29,12 @@ Public Class RenameDocumentForm
 
     ''' <summary>
     ''' Only reached when validation passed. A database error is shown in a message box instead of
-    ''' being raised.
+    ''' being raised, and the dialog stays open: the OK button has no DialogResult of its own.
     ''' </summary>
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
         Try
             DB.RenameDocument(m_ProjectPath, m_DocumentId, NewNameTextBox.Text)
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Rename document")
         End Try

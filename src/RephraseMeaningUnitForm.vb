@@ -107,6 +107,9 @@ Public Class RephraseMeaningUnitForm
             ' otherwise it is merged into the existing unit.
             DB.ChangeMeaningUnit(ProjectPath, MeaningUnitId, ExistingMeaningUnitId)
         End If
+        ' The OK button has no DialogResult of its own: after No or a refused wording the dialog
+        ' stays open.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub CancButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancButton.Click

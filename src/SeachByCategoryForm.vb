@@ -135,6 +135,7 @@ Public Class SeachByCategoryForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        pvd.Dispose()
     End Sub
 
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
@@ -147,6 +148,7 @@ Public Class SeachByCategoryForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        Pd.Dispose()
     End Sub
 
     Private Function CreatePrintDocument() As TablePrintDocument

@@ -303,6 +303,7 @@ Public Class SearchByCodeForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        PPD.Dispose()
 
     End Sub
 
@@ -318,6 +319,7 @@ Public Class SearchByCodeForm
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        PD.Dispose()
 
     End Sub
 

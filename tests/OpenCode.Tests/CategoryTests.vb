@@ -144,11 +144,11 @@ Public Class CategoryTests
                 CType(GetPrivate(rename, "NewCorecategoryTextBox"), TextBox).Text = "Place"
                 CallPrivate(rename, "OKButton_Click", Nothing, EventArgs.Empty)
             End Using
-            ' Merged in the window, by a name that differs in case and a trailing blank.
+            ' Merged in the window, by a name that differs in case and blanks around it.
             manage.SetProject(p.ProjectPath)
             cores.SelectedIndex = cores.Items.IndexOf("Experience")
             WhenShown("RenameCoreCategoryForm", Sub(f)
-                                                    CType(GetPrivate(f, "NewCorecategoryTextBox"), TextBox).Text = "place "
+                                                    CType(GetPrivate(f, "NewCorecategoryTextBox"), TextBox).Text = " place "
                                                     AnswerNextMessageBox(DialogResult.Yes)
                                                     ClickButton(f, "OKButton")
                                                 End Sub)
@@ -157,6 +157,10 @@ Public Class CategoryTests
             Dim place As Integer = DB.GetCoreCategoryIdByName(p.ProjectPath, "Place")
             Assert.Equal({"Place"}, Names(DB.GetCoreCategories(p.ProjectPath).Tables(0), "CoreCategory"))
             Assert.Equal({"Cat1"}, Names(DB.GetCategoriesInCoreCategory(p.ProjectPath, place), "Category"))
+            ' A code change in the main window leaves the lists of no core category empty.
+            SelectRows(form, 0)
+            AssignCode(form, "C3")
+            Assert.Equal({0, 0}, {notIn.Items.Count, inCore.Items.Count})
 
             manage.SetProject(p.ProjectPath)
             cores.SelectedIndex = 0

@@ -59,6 +59,23 @@ Public Class DocumentTests
             Dim lines, notBlank, coded, codes As Integer
             DB.GetDocumentStat(p.ProjectPath, id, lines, notBlank, coded, codes)
             Assert.Equal({3, 2, 1, 1}, {lines, notBlank, coded, codes})
+
+            ' A document whose information can't be read, picked with the window open, keeps its
+            ' stored description.
+            Dim unread As Integer = ImportDocument(p.ProjectPath, "Unread", "x")
+            DB.UpdateDocumentComments(p.ProjectPath, unread, "kept")
+            Using conn As New SqlServerCe.SqlCeConnection(DB.GetProjectConnectionString(p.ProjectPath))
+                conn.Open()
+                Call New SqlServerCe.SqlCeCommand("Update Document Set CreatedFromFile=NULL Where DocumentName='Unread'", conn).ExecuteNonQuery()
+            End Using
+            CallPrivate(form, "OpenProject", p.ProjectPath)
+            CType(GetPrivate(form, "DocumentToolStripComboBox"), ToolStripComboBox).ComboBox.SelectedIndex = 1
+            CallPrivate(form, "DocumentInformationToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+            AnswerNextMessageBox(DialogResult.OK)
+            CType(GetPrivate(form, "DocumentToolStripComboBox"), ToolStripComboBox).ComboBox.SelectedIndex = 1
+            Assert.False(info.DocInfoRichTextBox.Enabled)
+            CallPrivate(info, "DocumentInfoForm_Deactivate", Nothing, EventArgs.Empty)
+            Assert.Equal("kept", DB.GetDocumentDescription(p.ProjectPath, unread))
         End Using
     End Sub
 

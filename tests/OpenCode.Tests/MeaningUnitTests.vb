@@ -41,18 +41,26 @@ Public Class MeaningUnitTests
             Next
 
             ' Text 2 > Rephrase: rephrase, then merge into the rephrased one and remove, each answered
-            ' as the user does.
+            ' as the user does; after No to the merge the dialog stays open.
+            Dim afterNo As DialogResult
             For Each change As String() In {({"First", "Rephrased "}), ({"Second", "Rephrased"}), ({"Third", ""})}
                 WhenShown("RephraseMeaningUnitForm", Sub(dialog)
                                                          Dim units As ListBox = GetPrivate(dialog, "MeaningUnitsListBox")
                                                          units.SelectedIndex = units.Items.Cast(Of MeaningUnit).ToList().FindIndex(Function(u) u.Text = change(0))
                                                          CType(GetPrivate(dialog, "NewMUTextBox"), TextBox).Text = change(1)
+                                                         If change(0) = "Second" Then
+                                                             AnswerNextMessageBox(DialogResult.No)
+                                                             ClickButton(dialog, "OKButton")
+                                                             afterNo = dialog.DialogResult
+                                                             If afterNo <> DialogResult.None Then Return
+                                                         End If
                                                          If change(0) <> "First" Then AnswerNextMessageBox(DialogResult.Yes)
                                                          ClickButton(dialog, "OKButton")
                                                      End Sub)
                 CallPrivate(form, "RephraseMeaningUnitToolStripMenuItem_Click", Nothing, EventArgs.Empty)
             Next
 
+            Assert.Equal(DialogResult.None, afterNo)
             Assert.Equal({"Rephrased", "|", ""}, GridColumn(GetPrivate(form, "DocumentDGV"), "MeaningUnit"))
             Assert.Same(GlobalOpC.CurrentProject.CurrentDocument.Lines, GetPrivate(form, "CurrentDocument"))
             Assert.Equal({"Rephrased"}, DB.GetMeaningUnits(p.ProjectPath).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("MeaningUnitText"))).ToArray())

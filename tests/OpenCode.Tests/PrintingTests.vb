@@ -238,6 +238,11 @@ Public Class PrintingTests
             ' A title nearly as wide as the page is whole on paper.
             Dim title As String = "Project: A project with a rather long name to check the title line on paper"
             Assert.Contains(title, PrintedPages(AddressOf New DataGridPrintDocument("Project", title, grid, columns(), 1).Print)(0))
+            ' A code wider than the page leaves out the columns after it.
+            grid.Rows.Add(New String("W"c, 100), 1)
+            Dim wide As New DataGridPrintDocument("Project", "Codes", grid, New List(Of PrintColumn) From {New PrintColumn("Code"), New PrintColumn("Count"), New PrintColumn("Count", "Again")}, 1)
+            Pages(wide)
+            Assert.Equal({-1.0F, -1.0F}, CType(GetPrivate(wide, "PrintColumns"), List(Of PrintColumn)).Skip(1).Select(Function(c) c.Pos).ToArray())
         End Using
     End Sub
 
