@@ -7,7 +7,7 @@ Public Class MeaningUnitTests
             ImportDocument(p.ProjectPath, "Interview", "a", "b", "c")
             ShowFirstDocument(form, p.ProjectPath)
             SelectRows(form, 0, 1)
-            AssignMeaningUnit(form, "Long wait ")
+            AssignMeaningUnit(form, " Long wait ")
             Assert.Equal({"Long wait", "|", ""}, Column(form, "MeaningUnit"))
             Assert.Equal({"Long wait", "|", ""}, GridColumn(GetPrivate(form, "DocumentDGV"), "MeaningUnit"))
             ' The window's own table is the reloaded one, which memo refreshes and printing read.
