@@ -662,8 +662,10 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
             CurrentYpos = TextStartYpos
             lastColumn = Nothing
 
-            ' Headings go only on a page whose rows are drawn, as the rows below.
-            Dim drawPage As Boolean = PrinterSettings.PrintRange <> PrintRange.SomePages OrElse PrintPageNo >= PrinterSettings.FromPage
+            ' Headings and rows are drawn only on a page that is printed: every page of AllPages
+            ' or Selection, and pages from FromPage on of SomePages.
+            Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
+            Dim drawPage As Boolean = ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb
             For Each thisColumn In Me.PrintColumns
                 If thisColumn.Pos > 0 Then
                     lastColumn = thisColumn
@@ -712,8 +714,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
 
                 ' PrintText.GetHeight includes space below text
 
-                Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
-                If ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb Then
+                If drawPage Then
                     For Each thisColumn In Me.PrintColumns
                         ' The cell text is cut to the column width and drawn at a point, since
                         ' Mono's printer graphics misplace text laid out in a rectangle.
