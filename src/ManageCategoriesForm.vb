@@ -149,10 +149,10 @@ Public Class ManageCategoriesForm
                 DB.AddCodeToCategory(ProjectPath, CodeId, CurrentCategoryId)
                 CodeIds.Add(CodeId)
             Next
-            ShowCodesInCategory(CodeIds)
-            ' The scroll position is saved and restored so the rebuilt list doesn't jump back to
-            ' the top.
+            ' The scroll position is saved before either list is rebuilt (selecting in the other
+            ' list rebuilds this one) and restored so the list doesn't jump back to the top.
             TopIndex = CodesNotInCatListBox.TopIndex
+            ShowCodesInCategory(CodeIds)
             ShowCodesNotInCategory(Nothing)
             CodesNotInCatListBox.TopIndex = TopIndex
             RaiseEvent CategoryChange()
@@ -175,8 +175,8 @@ Public Class ManageCategoriesForm
             Next
             TopIndex = CodesInCatListBox.TopIndex
             ShowCodesInCategory(Nothing)
-            CodesInCatListBox.TopIndex = TopIndex
             ShowCodesNotInCategory(CodeIds)
+            CodesInCatListBox.TopIndex = TopIndex
             RaiseEvent CategoryChange()
         End If
     End Sub

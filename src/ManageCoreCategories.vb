@@ -165,12 +165,12 @@ Public Class ManageCoreCategories
                 DB.AddCategoryToCoreCategory(ProjectPath, AddCodeId, CurrentCoreCategoryId)
                 SelectCodeIds.Add(AddCodeId)
             Next
+            ' The scroll position is saved before either list is reloaded (selecting in the other
+            ' list reloads this one) and restored after, so the list does not jump back to the top.
+            TopIndex = CategoriesNotInCatListBox.TopIndex
             ' The IDs just added are passed in, so the moved categories appear selected on their
             ' new side.
             ShowCategoriesInCoreCategory(SelectCodeIds)
-            ' The scroll position is saved before the reload and restored after it, so the list
-            ' does not jump back to the top.
-            TopIndex = CategoriesNotInCatListBox.TopIndex
             ' This is reloaded with no selection, which also disables the Add button.
             ShowCategoriesNotInCoreCategory(Nothing)
             CategoriesNotInCatListBox.TopIndex = TopIndex
@@ -199,10 +199,10 @@ Public Class ManageCoreCategories
             ' AddCategoryToCoreCategory.
             TopIndex = CategoriesInCatListBox.TopIndex
             ShowCategoriesInCoreCategory(Nothing)
-            CategoriesInCatListBox.TopIndex = TopIndex
             ' The removed categories are reselected in the "not in" list, so the user can see
-            ' where they went.
+            ' where they went. That selection reloads this list, so the scroll is restored after.
             ShowCategoriesNotInCoreCategory(SelectCodeIds)
+            CategoriesInCatListBox.TopIndex = TopIndex
             RaiseEvent CoreCategoryChange()
         End If
     End Sub
