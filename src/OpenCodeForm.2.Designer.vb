@@ -1,4 +1,0 @@
-Partial Class OpenCodeForm
-    Inherits System.Windows.Forms.Form
-
-End Class
