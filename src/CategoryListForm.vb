@@ -115,12 +115,11 @@ Public Class CategoryListForm
         ' CategoryDS is the blanked data, so the printout also shows each category once.
         ' LoadCategories must have run first.
         Dim printDocument1 = New TablePrintDocument(ProjectName, line1, CategoryDS.Tables(0), Me.ResultDGV, PrintColumns, 1)
-        ' Margins are in hundredths of an inch: 19.85 rounds to 20 (0.2 inch) and 39.7 rounds to
-        ' 40 (0.4 inch).
-        printDocument1.DefaultPageSettings.Margins.Top = CInt(Math.Round(19.85))
-        printDocument1.DefaultPageSettings.Margins.Bottom = CInt(Math.Round(19.85))
-        printDocument1.DefaultPageSettings.Margins.Left = CInt(Math.Round(39.7))
-        printDocument1.DefaultPageSettings.Margins.Right = CInt(Math.Round(39.7))
+        ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
+        printDocument1.DefaultPageSettings.Margins.Top = 20
+        printDocument1.DefaultPageSettings.Margins.Bottom = 20
+        printDocument1.DefaultPageSettings.Margins.Left = 40
+        printDocument1.DefaultPageSettings.Margins.Right = 40
         Return printDocument1
     End Function
 

@@ -301,12 +301,11 @@ Public Class CodeListForm
 
         Dim pd As New DataGridPrintDocument(header, sBuf, Me.ResultDGV, Columns, 1.0F)
 
-        ' Page margins are in hundredths of an inch, so 19.85 rounds to 20 (0.2 inch) and 39.7
-        ' rounds to 40 (0.4 inch).
-        pd.DefaultPageSettings.Margins.Top = CInt(Math.Round(19.85))
-        pd.DefaultPageSettings.Margins.Bottom = CInt(Math.Round(19.85))
-        pd.DefaultPageSettings.Margins.Left = CInt(Math.Round(39.7))
-        pd.DefaultPageSettings.Margins.Right = CInt(Math.Round(39.7))
+        ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
+        pd.DefaultPageSettings.Margins.Top = 20
+        pd.DefaultPageSettings.Margins.Bottom = 20
+        pd.DefaultPageSettings.Margins.Left = 40
+        pd.DefaultPageSettings.Margins.Right = 40
 
         Return pd
     End Function

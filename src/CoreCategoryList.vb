@@ -152,12 +152,11 @@ Public Class CoreCategoryList
         'create document
         Dim tpd As New TablePrintDocument(tableTitle, xtratext, CoreCategoryDT, ResultDGV, newPC, 1.0F)
 
-        ' Margins are in hundredths of an inch: 19.85 rounds to 20 (0.2 in) and 39.7 to 40 (0.4
-        ' in).
-        tpd.DefaultPageSettings.Margins.Top = Math.Round(19.85)
-        tpd.DefaultPageSettings.Margins.Bottom = Math.Round(19.85)
-        tpd.DefaultPageSettings.Margins.Left = Math.Round(39.7)
-        tpd.DefaultPageSettings.Margins.Right = Math.Round(39.7)
+        ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
+        tpd.DefaultPageSettings.Margins.Top = 20
+        tpd.DefaultPageSettings.Margins.Bottom = 20
+        tpd.DefaultPageSettings.Margins.Left = 40
+        tpd.DefaultPageSettings.Margins.Right = 40
 
         Return tpd
     End Function

@@ -190,10 +190,10 @@ Public Class MeaningUnitAndCodeForm
         ' having been called first.
         Dim DP As New TablePrintDocument(Title, SubTitle, MUandTextDT, Me.ResultDGV, columns, 1)
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
-        DP.DefaultPageSettings.Margins.Top = CInt(Math.Round(19.85))
-        DP.DefaultPageSettings.Margins.Bottom = CInt(Math.Round(19.85))
-        DP.DefaultPageSettings.Margins.Left = CInt(Math.Round(39.7))
-        DP.DefaultPageSettings.Margins.Right = CInt(Math.Round(39.7))
+        DP.DefaultPageSettings.Margins.Top = 20
+        DP.DefaultPageSettings.Margins.Bottom = 20
+        DP.DefaultPageSettings.Margins.Left = 40
+        DP.DefaultPageSettings.Margins.Right = 40
         Return DP
     End Function
 

@@ -220,12 +220,11 @@ Public Class MeaningUnitAndTextForm
         Dim Subheader As String = "Project: " + System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
         printDoc = New TablePrintDocument(Header, Subheader, MUandTextDT, ResultDGV, printColumns, 1.0F)
 
-        ' Margins are in hundredths of an inch and take whole numbers. 19.85 rounds to 20 (0.2
-        ' inch) and 39.7 rounds to 40 (0.4 inch).
-        printDoc.DefaultPageSettings.Margins.Top = Math.Round(19.85)
-        printDoc.DefaultPageSettings.Margins.Bottom = Math.Round(19.85)
-        printDoc.DefaultPageSettings.Margins.Left = Math.Round(39.7)
-        printDoc.DefaultPageSettings.Margins.Right = Math.Round(39.7)
+        ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
+        printDoc.DefaultPageSettings.Margins.Top = 20
+        printDoc.DefaultPageSettings.Margins.Bottom = 20
+        printDoc.DefaultPageSettings.Margins.Left = 40
+        printDoc.DefaultPageSettings.Margins.Right = 40
 
         Return printDoc
     End Function

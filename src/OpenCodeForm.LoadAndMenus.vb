@@ -33,15 +33,14 @@ Partial Public Class OpenCodeForm
 
         'Setting up the default page settings for the document datagridview printing
         storedPageSettings = New PageSettings()
-        ' Margins are in hundredths of an inch and take integers, so each value is rounded: 19.85
-        ' gives 20 (0.2 inch) at the top, 47.64 gives 48 at the sides and 39.7 gives 40 at the
-        ' bottom.
+        ' Margins are in hundredths of an inch: 0.2 inch at the top, 0.48 inch at the sides and
+        ' 0.4 inch at the bottom.
         Dim customMargins As New Margins
-        customMargins.Top = CInt(Math.Round(19.85))
-        customMargins.Left = CInt(Math.Round(47.64))
+        customMargins.Top = 20
+        customMargins.Left = 48
         ' The right margin mirrors the left so the printed grid sits centred horizontally.
         customMargins.Right = customMargins.Left
-        customMargins.Bottom = CInt(Math.Round(39.7))
+        customMargins.Bottom = 40
         storedPageSettings.Margins = customMargins
 
         HelpProvider1.HelpNamespace = Application.StartupPath & "\OpenCode.chm"

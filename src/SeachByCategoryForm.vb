@@ -161,12 +161,11 @@ Public Class SeachByCategoryForm
         Dim ProjectName As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
         Dim Title As String = GlobalOpC.CurrentProject.CategoryHeader + ": " + CStr(CategoriesDS.Tables(0).Rows(CategoriesListBox.SelectedIndex)("Category"))
         Dim Doc As New TablePrintDocument(ProjectName, Title, CategoryLinesDS.Tables(0), ResultDGV, Columns, 1)
-        ' Margins are integer hundredths of an inch: 19.85 rounds to 20 (0.2 inch), and 39.7
-        ' rounds to 40 (0.4 inch).
-        Doc.DefaultPageSettings.Margins.Top = Math.Round(19.85)
-        Doc.DefaultPageSettings.Margins.Bottom = Math.Round(19.85)
-        Doc.DefaultPageSettings.Margins.Left = Math.Round(39.7)
-        Doc.DefaultPageSettings.Margins.Right = Math.Round(39.7)
+        ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
+        Doc.DefaultPageSettings.Margins.Top = 20
+        Doc.DefaultPageSettings.Margins.Bottom = 20
+        Doc.DefaultPageSettings.Margins.Left = 40
+        Doc.DefaultPageSettings.Margins.Right = 40
         Return Doc
     End Function
 End Class

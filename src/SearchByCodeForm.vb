@@ -340,12 +340,11 @@ Public Class SearchByCodeForm
         CodeLinesDS.Tables(0), ResultDGV, PrColumns, 1.0)
 
         TPD.DefaultPageSettings.Landscape = True
-        ' Margins are in hundredths of an inch. 19.85 rounds to 20 (0.2 inch) and 39.7 rounds to
-        ' 40 (0.4 inch).
-        TPD.DefaultPageSettings.Margins.Top = CInt(Math.Round(19.85))
-        TPD.DefaultPageSettings.Margins.Bottom = CInt(Math.Round(19.85))
-        TPD.DefaultPageSettings.Margins.Left = CInt(Math.Round(39.7))
-        TPD.DefaultPageSettings.Margins.Right = CInt(Math.Round(39.7))
+        ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
+        TPD.DefaultPageSettings.Margins.Top = 20
+        TPD.DefaultPageSettings.Margins.Bottom = 20
+        TPD.DefaultPageSettings.Margins.Left = 40
+        TPD.DefaultPageSettings.Margins.Right = 40
 
 
         Return TPD
