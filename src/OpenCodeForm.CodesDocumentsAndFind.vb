@@ -32,7 +32,7 @@ Partial Public Class OpenCodeForm
         ' Column 8 is copied back for every grid row by index. This requires the grid to have no
         ' more rows than CurrentDocument.
         For rowIndex As Integer = 0 To DocumentDGV.Rows.Count - 1
-            DocumentDGV.Rows(rowIndex).Cells(8).Value = CStr(CurrentDocument.Rows(rowIndex)(8))
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.MemoColIndex).Value = CStr(CurrentDocument.Rows(rowIndex)(8))
         Next
     End Sub
 
@@ -51,7 +51,7 @@ Partial Public Class OpenCodeForm
         Next
         GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentComments()
         For rowIndex As Integer = 0 To DocumentDGV.Rows.Count - 1
-            DocumentDGV.Rows(rowIndex).Cells(8).Value = CStr(CurrentDocument.Rows(rowIndex)(8))
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.MemoColIndex).Value = CStr(CurrentDocument.Rows(rowIndex)(8))
         Next
     End Sub
 
@@ -120,7 +120,7 @@ Partial Public Class OpenCodeForm
         If inSelection Then
             removeText &= " from selected lines"
         Else
-            removeText = removeText & " from line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(1).Value)
+            removeText = removeText & " from line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
         End If
         removeMenuItem = New ToolStripMenuItem(removeText)
         ' The remove menu is disabled when the clicked line or the selection carries no code.
@@ -198,7 +198,7 @@ Partial Public Class OpenCodeForm
     Private Sub MemoPopUpForm_CommentNameChange() Handles MemoPopUpForm.CommentNameChange
         GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentComments()
         For rowIndex As Integer = 0 To DocumentDGV.Rows.Count - 1
-            DocumentDGV.Rows(rowIndex).Cells(8).Value = CStr(CurrentDocument.Rows(rowIndex)(8))
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.MemoColIndex).Value = CStr(CurrentDocument.Rows(rowIndex)(8))
         Next
         CheckMemosMenu()
     End Sub
@@ -302,24 +302,24 @@ Partial Public Class OpenCodeForm
 
     Private Sub UpdateMeaningUnit()
         For rowIndex As Integer = 0 To GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows.Count - 1
-            DocumentDGV.Rows(rowIndex).Cells(4).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(4)
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.MeaningUnitColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(4)
         Next
     End Sub
 
     Private Sub UpdateCodeAndCategory()
         For rowIndex As Integer = 0 To GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows.Count - 1
-            DocumentDGV.Rows(rowIndex).Cells(5).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(5)
-            DocumentDGV.Rows(rowIndex).Cells(6).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(6)
-            DocumentDGV.Rows(rowIndex).Cells(7).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(7)
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.CodeColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(5)
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.CategoryColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(6)
+            DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.CoreCategoryColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(rowIndex)(7)
         Next
     End Sub
 
     Private Sub UpdateCodeAndCategoryForSelection()
         For i As Integer = 0 To Selection.Count - 1
             For lineNo As Integer = Selection(i).StartPos To Selection(i).EndPos
-                DocumentDGV.Rows(lineNo - 1).Cells(5).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(lineNo - 1)(5)
-                DocumentDGV.Rows(lineNo - 1).Cells(6).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(lineNo - 1)(6)
-                DocumentDGV.Rows(lineNo - 1).Cells(7).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(lineNo - 1)(7)
+                DocumentDGV.Rows(lineNo - 1).Cells(DocumentDGV.CodeColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(lineNo - 1)(5)
+                DocumentDGV.Rows(lineNo - 1).Cells(DocumentDGV.CategoryColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(lineNo - 1)(6)
+                DocumentDGV.Rows(lineNo - 1).Cells(DocumentDGV.CoreCategoryColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(lineNo - 1)(7)
             Next
         Next
     End Sub
@@ -329,9 +329,9 @@ Partial Public Class OpenCodeForm
     ''' already hold the new values.
     ''' </summary>
     Private Sub UpdateCodeAndCategoryForLineNo(LineNo As Integer)
-        DocumentDGV.Rows(LineNo - 1).Cells(5).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(LineNo - 1)(5)
-        DocumentDGV.Rows(LineNo - 1).Cells(6).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(LineNo - 1)(6)
-        DocumentDGV.Rows(LineNo - 1).Cells(7).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(LineNo - 1)(7)
+        DocumentDGV.Rows(LineNo - 1).Cells(DocumentDGV.CodeColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(LineNo - 1)(5)
+        DocumentDGV.Rows(LineNo - 1).Cells(DocumentDGV.CategoryColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(LineNo - 1)(6)
+        DocumentDGV.Rows(LineNo - 1).Cells(DocumentDGV.CoreCategoryColIndex).Value = GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(LineNo - 1)(7)
     End Sub
 
     Private Sub AssignCodeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AssignCodeToolStripMenuItem.Click
@@ -497,7 +497,7 @@ Partial Public Class OpenCodeForm
         If foundPos >= 0 Then
             DocumentDGV.ClearSelection()
             DocumentDGV.Rows(rowIndex).Selected = True
-            DocumentDGV.CurrentCell = DocumentDGV.Rows(rowIndex).Cells(1)
+            DocumentDGV.CurrentCell = DocumentDGV.Rows(rowIndex).Cells(DocumentDGV.LineNoColIndex)
         End If
         ' The selection is rebuilt from the grid even without a match, and then it is the grid's
         ' unchanged selection.

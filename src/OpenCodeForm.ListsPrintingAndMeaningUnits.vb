@@ -281,8 +281,8 @@ Partial Public Class OpenCodeForm
         For i = 0 To CurrentProject.CurrentDocument.Lines.Rows.Count - 1
             ' Cells 6 and 7 are copied from the reloaded Lines; the core-category refresh copies
             ' only 7.
-            DocumentDGV.Rows(i).Cells(6).Value = CurrentProject.CurrentDocument.Lines.Rows(i).Item(6)
-            DocumentDGV.Rows(i).Cells(7).Value = CurrentProject.CurrentDocument.Lines.Rows(i).Item(7)
+            DocumentDGV.Rows(i).Cells(DocumentDGV.CategoryColIndex).Value = CurrentProject.CurrentDocument.Lines.Rows(i).Item(6)
+            DocumentDGV.Rows(i).Cells(DocumentDGV.CoreCategoryColIndex).Value = CurrentProject.CurrentDocument.Lines.Rows(i).Item(7)
         Next
     End Sub
 
@@ -297,7 +297,7 @@ Partial Public Class OpenCodeForm
     Private Sub UpdateCoreCategory()
         Dim i As Integer
         For i = 0 To CurrentProject.CurrentDocument.Lines.Rows.Count - 1
-            DocumentDGV.Rows(i).Cells(7).Value = CurrentProject.CurrentDocument.Lines.Rows(i).Item(7)
+            DocumentDGV.Rows(i).Cells(DocumentDGV.CoreCategoryColIndex).Value = CurrentProject.CurrentDocument.Lines.Rows(i).Item(7)
         Next
     End Sub
 
@@ -423,7 +423,7 @@ Partial Public Class OpenCodeForm
         c2 = Selection.Item(Selection.Count - 1).EndPos
         If c2 < DocumentDGV.Rows.Count Then c2 += 1
         For i = CInt(j) To CInt(c2)
-            DocumentDGV.Rows(i - 1).Cells(4).Value = CurrentProject.CurrentDocument.Lines.Rows(i - 1).Item(4)
+            DocumentDGV.Rows(i - 1).Cells(DocumentDGV.MeaningUnitColIndex).Value = CurrentProject.CurrentDocument.Lines.Rows(i - 1).Item(4)
         Next
     End Sub
 

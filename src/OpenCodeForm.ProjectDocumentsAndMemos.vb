@@ -636,15 +636,15 @@ Partial Public Class OpenCodeForm
 
             ' Memo (column 8) and code (column 5) menus appear only when the clicked line is part
             ' of the selection. Otherwise only the document entries are shown.
-            If DocumentDGV.ClickedCell.ColumnIndex = 8 And Selection.Contains(DocumentDGV.ClickedLineNo) Then
+            If DocumentDGV.ClickedCell.ColumnIndex = DocumentDGV.MemoColIndex And Selection.Contains(DocumentDGV.ClickedLineNo) Then
 
                 CreateMemoMenus()
 
-            ElseIf DocumentDGV.ClickedCell.ColumnIndex = 5 And Selection.Contains(DocumentDGV.ClickedLineNo) Then
+            ElseIf DocumentDGV.ClickedCell.ColumnIndex = DocumentDGV.CodeColIndex And Selection.Contains(DocumentDGV.ClickedLineNo) Then
 
                 CreateCodeMenus()
 
-            ElseIf DocumentDGV.ClickedCell.ColumnIndex = 6 Then
+            ElseIf DocumentDGV.ClickedCell.ColumnIndex = DocumentDGV.CategoryColIndex Then
             End If
 
         End If
@@ -737,7 +737,7 @@ Partial Public Class OpenCodeForm
 
         ' Create add new memo menu
         If Not HasSelection Then
-            txt = "New Memo to line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(1).Value)
+            txt = "New Memo to line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
             AddNewCommentsMenuitem = New ToolStripMenuItem(txt, Nothing, New EventHandler(AddressOf NewCommentMenuItem_Click))
             DocumentContextMenuStrip.Items().Add(AddNewCommentsMenuitem)
         Else
@@ -748,7 +748,7 @@ Partial Public Class OpenCodeForm
 
         ' create add existing memo menu
         If Not HasSelection Then
-            txt = "Add Memo to line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(1).Value)
+            txt = "Add Memo to line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
             AddcommentsMenuitem = New ToolStripMenuItem(txt)
             DocumentContextMenuStrip.Items().Add(AddcommentsMenuitem)
         Else
@@ -775,7 +775,7 @@ Partial Public Class OpenCodeForm
         If HasSelection Then
             txt = txt & " from selected lines"
         Else
-            txt = txt & " from line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(1).Value)
+            txt = txt & " from line " & CStr(DocumentDGV.Rows(DocumentDGV.ClickedCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
         End If
         DeleteCommentsMenuitem = New ToolStripMenuItem(txt)
 
@@ -816,8 +816,8 @@ Partial Public Class OpenCodeForm
 
         ' CurrentCell is used here, not ClickedCell, so the popup is tied to the line holding the
         ' current cell; CurrentCell must not be Nothing.
-        myDatacolonne = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(0).Value)
-        mydatacolnumber = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(1).Value)
+        myDatacolonne = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(DocumentDGV.IdColIndex).Value)
+        mydatacolnumber = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
 
         ' Use LoadComment to load the comment (and attached lines) and populate the popup screen
         MemoPopUpForm.LoadComment(CurrentProject.ProjectPath, mydatacolnumber, myDatacolonne, commentid)

@@ -89,19 +89,19 @@ Public Class Selection
         dg.SelectionChangeByCode = True
 
         For i As Integer = 0 To dg.Rows.Count - 1
-            If dg.Rows(i).Selected AndAlso dg.Rows(i).Cells(2).Value = "" Then
+            If dg.Rows(i).Selected AndAlso dg.Rows(i).Cells(DocumentDGV.TextColIndex).Value = "" Then
                 dg.Rows(i).Selected = False
             End If
 
             If dg.Rows(i).Selected Then
                 If iLineNo = -1 Then
-                    iLineNo = CType(dg.Rows(i).Cells(1).Value, Integer)
-                    iId = CType(dg.Rows(i).Cells(0).Value, Integer)
+                    iLineNo = CType(dg.Rows(i).Cells(DocumentDGV.LineNoColIndex).Value, Integer)
+                    iId = CType(dg.Rows(i).Cells(DocumentDGV.IdColIndex).Value, Integer)
                     iEndLineNo = iLineNo
                     iEndId = iId
                 Else
-                    iEndLineNo = CType(dg.Rows(i).Cells(1).Value, Integer)
-                    iEndId = CType(dg.Rows(i).Cells(0).Value, Integer)
+                    iEndLineNo = CType(dg.Rows(i).Cells(DocumentDGV.LineNoColIndex).Value, Integer)
+                    iEndId = CType(dg.Rows(i).Cells(DocumentDGV.IdColIndex).Value, Integer)
                 End If
             ElseIf iLineNo <> -1 Then
                 blocksel = New BlockSelection(iLineNo, iEndLineNo, iId, iEndId)
