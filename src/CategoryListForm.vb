@@ -66,17 +66,17 @@ Public Class CategoryListForm
 
 
     Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
-        Dim printDocument1 As TablePrintDocument
+        Dim printDoc As TablePrintDocument
         Dim Preview = New PrintPreviewDialog
         ' Show the page at 100% instead of fitting it to the window.
         Preview.PrintPreviewControl.AutoZoom = False
         Preview.PrintPreviewControl.Zoom = 1
         Preview.Height = 750
         Preview.Width = 650
-        printDocument1 = CreatePrintDocument()
-        Preview.Document = printDocument1
+        printDoc = CreatePrintDocument()
+        Preview.Document = printDoc
         Preview.Icon = Me.Icon
-        Preview.Document = printDocument1
+        Preview.Document = printDoc
         Try
             PrintFromPreview(Preview)
             Preview.ShowDialog()
@@ -88,12 +88,12 @@ Public Class CategoryListForm
 
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
         Dim Dia = New PrintDialog
-        Dim printDocument1 As TablePrintDocument
-        printDocument1 = CreatePrintDocument()
-        Dia.Document = printDocument1
+        Dim printDoc As TablePrintDocument
+        printDoc = CreatePrintDocument()
+        Dia.Document = printDoc
         Try
             If Dia.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                printDocument1.Print()
+                printDoc.Print()
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -111,16 +111,16 @@ Public Class CategoryListForm
         End With
 
         Dim ProjectName = Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim line1 As String = "Project: " & Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim Title As String = "Project: " & Path.GetFileNameWithoutExtension(ProjectPath)
         ' CategoryDS is the blanked data, so the printout also shows each category once.
         ' LoadCategories must have run first.
-        Dim printDocument1 = New TablePrintDocument(ProjectName, line1, CategoryDS.Tables(0), Me.ResultDGV, PrintColumns, 1)
+        Dim printDoc = New TablePrintDocument(ProjectName, Title, CategoryDS.Tables(0), Me.ResultDGV, PrintColumns, 1)
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
-        printDocument1.DefaultPageSettings.Margins.Top = 20
-        printDocument1.DefaultPageSettings.Margins.Bottom = 20
-        printDocument1.DefaultPageSettings.Margins.Left = 40
-        printDocument1.DefaultPageSettings.Margins.Right = 40
-        Return printDocument1
+        printDoc.DefaultPageSettings.Margins.Top = 20
+        printDoc.DefaultPageSettings.Margins.Bottom = 20
+        printDoc.DefaultPageSettings.Margins.Left = 40
+        printDoc.DefaultPageSettings.Margins.Right = 40
+        Return printDoc
     End Function
 
 End Class

@@ -272,19 +272,19 @@ Public Class CodeListForm
     End Sub
 
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
-        Dim PrintDialog1 As New PrintDialog
+        Dim printDialog As New PrintDialog
         Dim pd As DataGridPrintDocument = CreatePrintDocument()
 
         ' Assign the printdocument object to  
         ' the Dialog.
-        PrintDialog1.Document = pd
+        printDialog.Document = pd
 
         Try
-            If PrintDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then pd.Print()
+            If printDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then pd.Print()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
-        PrintDialog1.Dispose()
+        printDialog.Dispose()
 
     End Sub
 
@@ -296,10 +296,10 @@ Public Class CodeListForm
         Columns.Add(New PrintColumn("Count", "Count", PrintColumn.Alignment.Right))
         Columns.Add(New PrintColumn("Categories", GlobalOpC.CurrentProject.CategoryHeader))
 
-        Dim header As String = Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim sBuf As String = "Project: " + Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim projectName As String = Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim title As String = "Project: " + Path.GetFileNameWithoutExtension(ProjectPath)
 
-        Dim pd As New DataGridPrintDocument(header, sBuf, Me.ResultDGV, Columns, 1.0F)
+        Dim pd As New DataGridPrintDocument(projectName, title, Me.ResultDGV, Columns, 1.0F)
 
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
         pd.DefaultPageSettings.Margins.Top = 20

@@ -21,11 +21,11 @@ Public Class CoreCatTreeForm
     End Sub
 
     Private Sub LoadTree()
-        Dim ccid As String
-        Dim cid As String
+        Dim coreCategoryName As String
+        Dim categoryName As String
         Dim rootNode As TreeNode
         Dim node As TreeNode
-        Dim cnode As TreeNode
+        Dim codeNode As TreeNode
 
 
         Dim CoreCategoryDT As DataTable = DB.GetCoreCategoryCodes(ProjectPath)
@@ -33,47 +33,47 @@ Public Class CoreCatTreeForm
         If CoreCategoryDT.Rows.Count = 0 Then
             Exit Sub
         End If
-        ' These values differ from the first row, so that row takes the new core category branch
+        ' These values differ from the first row, so that row takes the new core categoryName branch
         ' and rootNode is set before any later row adds to it.
-        ccid = CoreCategoryDT.Rows(0).Item("CoreCategory") & "x"
-        cid = CoreCategoryDT.Rows(0).Item("Category") & "x"
+        coreCategoryName = CoreCategoryDT.Rows(0).Item("CoreCategory") & "x"
+        categoryName = CoreCategoryDT.Rows(0).Item("Category") & "x"
 
         rootNode = Nothing
         node = Nothing
         For Each dr As DataRow In CoreCategoryDT.Rows
-            ' Rows must be grouped; a core category seen again after another one starts a second
+            ' Rows must be grouped; a core categoryName seen again after another one starts a second
             ' root node.
-            If CStr(dr.Item("CoreCategory")) = ccid Then
-                If CStr(dr.Item("Category")) <> cid Then
-                    cid = CStr(dr.Item("Category"))
-                    ' An empty category or code adds no node.
-                    If cid <> "" Then
-                        node = New TreeNode(cid)
+            If CStr(dr.Item("CoreCategory")) = coreCategoryName Then
+                If CStr(dr.Item("Category")) <> categoryName Then
+                    categoryName = CStr(dr.Item("Category"))
+                    ' An empty categoryName or code adds no node.
+                    If categoryName <> "" Then
+                        node = New TreeNode(categoryName)
                         rootNode.Nodes.Add(node)
-                        cnode = node
+                        codeNode = node
                         If CStr(dr.Item("Code")) <> "" Then
-                            cnode = New TreeNode(CStr(dr.Item("Code")))
-                            node.Nodes.Add(cnode)
+                            codeNode = New TreeNode(CStr(dr.Item("Code")))
+                            node.Nodes.Add(codeNode)
                         End If
                     End If
                 Else
                     If CStr(dr.Item("Code")) <> "" Then
-                        cnode = New TreeNode(CStr(dr.Item("Code")))
-                        node.Nodes.Add(cnode)
+                        codeNode = New TreeNode(CStr(dr.Item("Code")))
+                        node.Nodes.Add(codeNode)
                     End If
                 End If
             Else
-                ccid = CStr(dr.Item("CoreCategory"))
-                rootNode = New TreeNode(ccid)
+                coreCategoryName = CStr(dr.Item("CoreCategory"))
+                rootNode = New TreeNode(coreCategoryName)
                 Me.CodeTreeView.Nodes.Add(rootNode)
-                cid = CStr(dr.Item("Category"))
-                If cid <> "" Then
-                    node = New TreeNode(cid)
+                categoryName = CStr(dr.Item("Category"))
+                If categoryName <> "" Then
+                    node = New TreeNode(categoryName)
                     rootNode.Nodes.Add(node)
-                    cnode = node
+                    codeNode = node
                     If CStr(dr.Item("Code")) <> "" Then
-                        cnode = New TreeNode(CStr(dr.Item("Code")))
-                        node.Nodes.Add(cnode)
+                        codeNode = New TreeNode(CStr(dr.Item("Code")))
+                        node.Nodes.Add(codeNode)
                     End If
                 End If
             End If

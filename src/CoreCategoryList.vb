@@ -10,7 +10,7 @@ Public Class CoreCategoryList
     Private CoreCategoryDT As DataTable
     Private ResultDGV As New ResultDGV
 
-    Private Sub CategoryListForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CoreCategoryList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = GlobalOpC.CurrentProject.CoreCategoryHeader & " List"
 
 
@@ -60,28 +60,28 @@ Public Class CoreCategoryList
     Private Sub LoadCoreCategories()
 
         CoreCategoryDT = DB.GetCoreCategoryCodes(ProjectPath)
-        Dim ccid As String
-        Dim cid As String
+        Dim lastCoreCategory As String
+        Dim lastCategory As String
 
         If CoreCategoryDT.Rows.Count > 0 Then
             'Start with values that differ from the first row so that the first row doesn't match
-            ccid = CoreCategoryDT.Rows(0).Item("CoreCategory") & "x"
-            cid = CoreCategoryDT.Rows(0).Item("Category") & "x"
+            lastCoreCategory = CoreCategoryDT.Rows(0).Item("CoreCategory") & "x"
+            lastCategory = CoreCategoryDT.Rows(0).Item("Category") & "x"
 
             For Each dr As DataRow In CoreCategoryDT.Rows
-                If dr.Item("CoreCategory") = ccid Then
+                If dr.Item("CoreCategory") = lastCoreCategory Then
                     ' The blanking changes CoreCategoryDT itself, so the printed table shows the
                     ' same blanks.
                     dr.Item("CoreCategory") = ""
-                    If dr.Item("Category") = cid Then
+                    If dr.Item("Category") = lastCategory Then
                         dr.Item("Category") = ""
                     Else
-                        cid = dr.Item("Category")
+                        lastCategory = dr.Item("Category")
                     End If
 
                 Else
-                    ccid = dr.Item("CoreCategory")
-                    cid = dr.Item("Category")
+                    lastCoreCategory = dr.Item("CoreCategory")
+                    lastCategory = dr.Item("Category")
                 End If
             Next
         End If
@@ -94,26 +94,26 @@ Public Class CoreCategoryList
 
     Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
 
-        Dim myPrintDialog As New PrintPreviewDialog
+        Dim previewDialog As New PrintPreviewDialog
         Dim tpd As TablePrintDocument
 
-        myPrintDialog.PrintPreviewControl.AutoZoom = False
-        myPrintDialog.PrintPreviewControl.Zoom = 1.0
-        myPrintDialog.Height = 750
-        myPrintDialog.Width = 650
+        previewDialog.PrintPreviewControl.AutoZoom = False
+        previewDialog.PrintPreviewControl.Zoom = 1.0
+        previewDialog.Height = 750
+        previewDialog.Width = 650
 
         tpd = CreatePrintDocument()
-        myPrintDialog.Document = tpd
-        myPrintDialog.Icon = Me.Icon
-        myPrintDialog.Document = tpd
+        previewDialog.Document = tpd
+        previewDialog.Icon = Me.Icon
+        previewDialog.Document = tpd
 
         Try
-            PrintFromPreview(myPrintDialog)
-            myPrintDialog.ShowDialog()
+            PrintFromPreview(previewDialog)
+            previewDialog.ShowDialog()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
-        myPrintDialog.Dispose()
+        previewDialog.Dispose()
 
     End Sub
 
@@ -146,11 +146,11 @@ Public Class CoreCategoryList
         newPC.Add(New PrintColumn("Category", GlobalOpC.CurrentProject.CategoryHeader))
         newPC.Add(New PrintColumn("Code"))
 
-        Dim tableTitle As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim xtratext As String = "Project: " & Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim projectName As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim title As String = "Project: " & Path.GetFileNameWithoutExtension(ProjectPath)
 
         'create document
-        Dim tpd As New TablePrintDocument(tableTitle, xtratext, CoreCategoryDT, ResultDGV, newPC, 1.0F)
+        Dim tpd As New TablePrintDocument(projectName, title, CoreCategoryDT, ResultDGV, newPC, 1.0F)
 
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
         tpd.DefaultPageSettings.Margins.Top = 20

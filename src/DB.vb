@@ -517,7 +517,7 @@ Public Class DB
     ''' Errors from the insert are swallowed, so a code already on the line, like any other failure,
     ''' leaves the line as it was.
     ''' </summary>
-    Public Shared Sub AddcodeToDocLine(ProjectPath As String, DocLineId As Integer, Codeid As Integer)
+    Public Shared Sub AddCodeToDocLine(ProjectPath As String, DocLineId As Integer, Codeid As Integer)
         Dim connectionString As String = GetProjectConnectionString(ProjectPath)
         Dim conn As New SqlCeConnection(connectionString)
         conn.Open()
@@ -539,7 +539,7 @@ Public Class DB
         End Try
     End Sub
 
-    Public Shared Sub AddcodeToSelection(ProjectPath As String, CodeId As Integer, Selection As Selection)
+    Public Shared Sub AddCodeToSelection(ProjectPath As String, CodeId As Integer, Selection As Selection)
         Dim DocLineId As Integer
         Dim connectionString As String = GetProjectConnectionString(ProjectPath)
         Dim conn As New SqlCeConnection(connectionString)
@@ -941,7 +941,7 @@ Public Class DB
             lineIn = ""
         Else
             Dim N As Integer = maxChars
-            Dim stop_break As Boolean = False
+            Dim foundBreak As Boolean = False
             Dim br As Integer
             ' Index 0 is never examined, so a break character in the first position does not count
             ' as a break. The scan runs right to left, so the break chosen is the one nearest the
@@ -950,14 +950,14 @@ Public Class DB
                 Dim c As Char = CChar(lineIn.Substring(i, 1))
                 If BREAKCHARS.IndexOf(c) >= 0 Then
                     br = i
-                    stop_break = True
+                    foundBreak = True
                     Exit For
                 End If
             Next
             ' If the text has no space or punctuation within the width, fall back to a hard cut
             ' after maxChars characters, for example the first 10 characters of a long word when
             ' maxChars is 10.
-            If Not stop_break Then
+            If Not foundBreak Then
                 br = maxChars - 1
             End If
             retval = lineIn.Substring(0, br + 1).TrimEnd()

@@ -266,7 +266,7 @@ Public Class Document
     ''' </summary>
     Private Sub SetDocumentComments()
         ' Document is loaded, so now tag codes to the lines.
-        Dim sCategories As String = ""
+        Dim sComments As String = ""
         Dim iLineNo As Integer
         Dim drwRow As DataRow
         For i As Integer = 0 To Lines.Rows.Count - 1
@@ -275,20 +275,20 @@ Public Class Document
         For i As Integer = 0 To Comments.Rows.Count - 1
             drwRow = Comments.Rows(i)
             If i = 0 Then
-                sCategories = CType(drwRow.Item("CommentName"), String)
+                sComments = CType(drwRow.Item("CommentName"), String)
                 iLineNo = CType(drwRow.Item("LineNo"), Integer)
             Else
                 If CType(drwRow.Item("LineNo"), Integer) = iLineNo Then
-                    sCategories &= ", " & CType(drwRow.Item("CommentName"), String)
+                    sComments &= ", " & CType(drwRow.Item("CommentName"), String)
                 Else
-                    Lines.Rows(iLineNo - 1).Item("Comments") = sCategories
+                    Lines.Rows(iLineNo - 1).Item("Comments") = sComments
                     iLineNo = CType(drwRow.Item("LineNo"), Integer)
-                    sCategories = CType(drwRow.Item("CommentName"), String)
+                    sComments = CType(drwRow.Item("CommentName"), String)
                 End If
             End If
         Next
         If Comments.Rows.Count > 0 Then
-            Lines.Rows(iLineNo - 1).Item("Comments") = sCategories
+            Lines.Rows(iLineNo - 1).Item("Comments") = sComments
         End If
     End Sub
 
@@ -301,9 +301,7 @@ Public Class Document
 
         Dim dv As New DataView(datatblMemos)
         For i As Integer = 0 To dv.Count - 1
-            ' CommentId goes through String and then CInt, so both a numeric column and a numeric
-            ' text column convert.
-            memolist.Add(New Memo(CInt(CType(dv(i).Item("CommentId"), String)), CType(dv(i).Item("CommentName"), String), CType(dv(i).Item("Comment"), String)))
+            memolist.Add(New Memo(CInt(dv(i).Item("CommentId")), CType(dv(i).Item("CommentName"), String), CType(dv(i).Item("Comment"), String)))
         Next
         GetDocumentMemos = memolist
     End Function

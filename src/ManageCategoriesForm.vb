@@ -165,7 +165,7 @@ Public Class ManageCategoriesForm
 
     Private Sub DeleteCodeFromCategory()
         Dim CodeId As Integer
-        Dim TopIndex
+        Dim TopIndex As Integer
         Dim CodeIds As New List(Of Integer)
         If CodesInCatListBox.SelectedIndices.Count > 0 Then
             For i As Integer = 0 To CodesInCatListBox.SelectedItems.Count - 1

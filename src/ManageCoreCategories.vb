@@ -25,10 +25,10 @@ Public Class ManageCoreCategories
         RenameCoreCategoryButton.Enabled = False
 
         ShowCoreCategories(CurrentCoreCategoryId)
-        ClearCodes()
+        ClearCategories()
     End Sub
 
-    Private Sub ClearCodes()
+    Private Sub ClearCategories()
         CodesInLabel.Text = CurrentProject.CategoryHeader & " in selected " & CurrentProject.CoreCategoryHeader
         CodesNotInLabel.Text = CurrentProject.CategoryHeader & " not in any " & CurrentProject.CoreCategoryHeader
         CategoriesInCatListBox.Items.Clear()
@@ -38,7 +38,7 @@ Public Class ManageCoreCategories
 
     End Sub
 
-    Private Sub CategoriesForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ManageCoreCategories_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ShowCoreCategories(CurrentCoreCategoryId)
 
     End Sub
@@ -67,7 +67,7 @@ Public Class ManageCoreCategories
 
     End Sub
 
-    Private Sub ShowCategoriesInCoreCategory(SelectCodeIds As List(Of Integer))
+    Private Sub ShowCategoriesInCoreCategory(SelectCategoryIds As List(Of Integer))
         Dim i As Integer
         Dim CatText As String
 
@@ -78,9 +78,9 @@ Public Class ManageCoreCategories
         For i = 0 To CategoriesInCoreCategoryDT.Rows.Count - 1
             CatText = CategoriesInCoreCategoryDT.Rows(i).Item("Category")
             CategoriesInCatListBox.Items.Add(New Category(CategoriesInCoreCategoryDT.Rows(i).Item("CategoryId"), CatText))
-            If SelectCodeIds IsNot Nothing Then
+            If SelectCategoryIds IsNot Nothing Then
                 ' The row index i equals the list index because items are added in row order.
-                If SelectCodeIds.Contains(CategoriesInCoreCategoryDT.Rows(i).Item("CategoryId")) Then
+                If SelectCategoryIds.Contains(CategoriesInCoreCategoryDT.Rows(i).Item("CategoryId")) Then
                     CategoriesInCatListBox.SelectedIndices.Add(i)
                 End If
             End If
@@ -91,7 +91,7 @@ Public Class ManageCoreCategories
 
     End Sub
 
-    Private Sub ShowCategoriesNotInCoreCategory(SelectCodeIds As List(Of Integer))
+    Private Sub ShowCategoriesNotInCoreCategory(SelectCategoryIds As List(Of Integer))
         Dim i As Integer
         Dim CatText As String
 
@@ -102,8 +102,8 @@ Public Class ManageCoreCategories
         For i = 0 To CategoriesNotInCoreCategoryDT.Rows.Count - 1
             CatText = CategoriesNotInCoreCategoryDT.Rows(i).Item("Category")
             CategoriesNotInCatListBox.Items.Add(New Category(CategoriesNotInCoreCategoryDT.Rows(i).Item("CategoryId"), CatText))
-            If SelectCodeIds IsNot Nothing Then
-                If SelectCodeIds.Contains(CategoriesNotInCoreCategoryDT.Rows(i).Item("CategoryId")) Then
+            If SelectCategoryIds IsNot Nothing Then
+                If SelectCategoryIds.Contains(CategoriesNotInCoreCategoryDT.Rows(i).Item("CategoryId")) Then
                     CategoriesNotInCatListBox.SelectedIndices.Add(i)
                 End If
             End If
@@ -141,36 +141,36 @@ Public Class ManageCoreCategories
             CurrentCoreCategoryId = -1
             ShowCoreCategories(CurrentCoreCategoryId)
             DeleteCoreCategoryButton.Enabled = False
-            ClearCodes()
+            ClearCategories()
             RaiseEvent CoreCategoryChange()
         End If
     End Sub
 
-    Private Sub AddCodeToCategoryButton_Click(sender As System.Object, e As System.EventArgs) Handles AddCategoryToCoreCategoryButton.Click
+    Private Sub AddCategoryToCoreCategoryButton_Click(sender As System.Object, e As System.EventArgs) Handles AddCategoryToCoreCategoryButton.Click
         AddCategoryToCoreCategory()
     End Sub
 
     Private Sub AddCategoryToCoreCategory()
-        Dim AddCodeId As Integer
-        Dim SelectCodeIds As List(Of Integer)
+        Dim CategoryId As Integer
+        Dim SelectCategoryIds As List(Of Integer)
         Dim TopIndex As Integer
         Dim i As Integer
 
         If CategoriesNotInCatListBox.SelectedIndices.Count > 0 Then
-            SelectCodeIds = New List(Of Integer)
+            SelectCategoryIds = New List(Of Integer)
             For i = 0 To CategoriesNotInCatListBox.SelectedItems.Count - 1
                 ' The ID is read from the Category item itself, so the list order does not matter
                 ' here.
-                AddCodeId = DirectCast(CategoriesNotInCatListBox.SelectedItems(i), Category).Id
-                DB.AddCategoryToCoreCategory(ProjectPath, AddCodeId, CurrentCoreCategoryId)
-                SelectCodeIds.Add(AddCodeId)
+                CategoryId = DirectCast(CategoriesNotInCatListBox.SelectedItems(i), Category).Id
+                DB.AddCategoryToCoreCategory(ProjectPath, CategoryId, CurrentCoreCategoryId)
+                SelectCategoryIds.Add(CategoryId)
             Next
             ' The scroll position is saved before either list is reloaded (selecting in the other
             ' list reloads this one) and restored after, so the list does not jump back to the top.
             TopIndex = CategoriesNotInCatListBox.TopIndex
             ' The IDs just added are passed in, so the moved categories appear selected on their
             ' new side.
-            ShowCategoriesInCoreCategory(SelectCodeIds)
+            ShowCategoriesInCoreCategory(SelectCategoryIds)
             ' This is reloaded with no selection, which also disables the Add button.
             ShowCategoriesNotInCoreCategory(Nothing)
             CategoriesNotInCatListBox.TopIndex = TopIndex
@@ -178,22 +178,22 @@ Public Class ManageCoreCategories
         End If
     End Sub
 
-    Private Sub DeleteCodeFromCategoryButton_Click(sender As System.Object, e As System.EventArgs) Handles DeleteCategoryFromCoreCategoryButton.Click
+    Private Sub DeleteCategoryFromCoreCategoryButton_Click(sender As System.Object, e As System.EventArgs) Handles DeleteCategoryFromCoreCategoryButton.Click
         DeleteCategoryFromCoreCategory()
     End Sub
 
     Private Sub DeleteCategoryFromCoreCategory()
-        Dim DeleteCodeId As Integer
-        Dim SelectCodeIds As List(Of Integer)
-        Dim TopIndex As Object
+        Dim CategoryId As Integer
+        Dim SelectCategoryIds As List(Of Integer)
+        Dim TopIndex As Integer
         Dim i As Integer
 
         If CategoriesInCatListBox.SelectedIndices.Count > 0 Then
-            SelectCodeIds = New List(Of Integer)
+            SelectCategoryIds = New List(Of Integer)
             For i = 0 To CategoriesInCatListBox.SelectedItems.Count - 1
-                DeleteCodeId = DirectCast(CategoriesInCatListBox.SelectedItems(i), Category).Id
-                DB.RemoveCategoryFromCoreCategory(ProjectPath, DeleteCodeId, CurrentCoreCategoryId)
-                SelectCodeIds.Add(DeleteCodeId)
+                CategoryId = DirectCast(CategoriesInCatListBox.SelectedItems(i), Category).Id
+                DB.RemoveCategoryFromCoreCategory(ProjectPath, CategoryId, CurrentCoreCategoryId)
+                SelectCategoryIds.Add(CategoryId)
             Next
             ' TopIndex is kept across the reload so the scroll position survives, as in
             ' AddCategoryToCoreCategory.
@@ -201,13 +201,13 @@ Public Class ManageCoreCategories
             ShowCategoriesInCoreCategory(Nothing)
             ' The removed categories are reselected in the "not in" list, so the user can see
             ' where they went. That selection reloads this list, so the scroll is restored after.
-            ShowCategoriesNotInCoreCategory(SelectCodeIds)
+            ShowCategoriesNotInCoreCategory(SelectCategoryIds)
             CategoriesInCatListBox.TopIndex = TopIndex
             RaiseEvent CoreCategoryChange()
         End If
     End Sub
 
-    Private Sub CategoriesListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CoreCategoriesListBox.SelectedIndexChanged
+    Private Sub CoreCategoriesListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CoreCategoriesListBox.SelectedIndexChanged
         ' Clearing the list can report index -1. There is then no row to read, so the current ID
         ' and both lists are left as they are.
         If CoreCategoriesListBox.SelectedIndex = -1 Then Exit Sub
@@ -221,16 +221,16 @@ Public Class ManageCoreCategories
         ShowCategoriesNotInCoreCategory(Nothing)
     End Sub
 
-    Private Sub RenameCategoryButton_Click(sender As System.Object, e As System.EventArgs) Handles RenameCoreCategoryButton.Click
-        Dim NewCoreForm As RenameCoreCategoryForm
+    Private Sub RenameCoreCategoryButton_Click(sender As System.Object, e As System.EventArgs) Handles RenameCoreCategoryButton.Click
+        Dim RenameForm As RenameCoreCategoryForm
         If CoreCategoriesListBox.SelectedIndex <> -1 Then
-            NewCoreForm = New RenameCoreCategoryForm
-            NewCoreForm.Init(ProjectPath, CurrentCoreCategoryId, CoreCategoriesListBox.SelectedItem)
-            If NewCoreForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            RenameForm = New RenameCoreCategoryForm
+            RenameForm.Init(ProjectPath, CurrentCoreCategoryId, CoreCategoriesListBox.SelectedItem)
+            If RenameForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' CurrentCoreCategoryId is unchanged, so the renamed entry is selected again after
                 ' the reload; after a merge it is gone: nothing is selected, as after Delete.
                 ShowCoreCategories(CurrentCoreCategoryId)
-                If CoreCategoriesListBox.SelectedIndex = -1 Then CurrentCoreCategoryId = -1 : ClearCodes()
+                If CoreCategoriesListBox.SelectedIndex = -1 Then CurrentCoreCategoryId = -1 : ClearCategories()
             End If
         End If
         RaiseEvent CoreCategoryChange()
@@ -245,7 +245,7 @@ Public Class ManageCoreCategories
         e.Cancel = True
     End Sub
 
-    Private Sub MainForm_CodeChange() Handles OpenCodeForm.CodeChange
+    Private Sub OpenCodeForm_CodeChange() Handles OpenCodeForm.CodeChange
         ' Categories may have changed in the main form, so both lists are reloaded and any
         ' selection is dropped. With no core category selected they stay empty.
         If CurrentCoreCategoryId = -1 Then Exit Sub
@@ -262,7 +262,7 @@ Public Class ManageCoreCategories
         Me.OpenCodeForm = mf
 
     End Sub
-    Private Sub CodesInCatListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CategoriesInCatListBox.SelectedIndexChanged
+    Private Sub CategoriesInCatListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CategoriesInCatListBox.SelectedIndexChanged
         DeleteCategoryFromCoreCategoryButton.Enabled = (CategoriesInCatListBox.SelectedItems.Count > 0)
         ' Reloading the other list clears its selection, so only one side has a selection at a
         ' time and only one move button is enabled. A list left without a selection, as by its
@@ -270,7 +270,7 @@ Public Class ManageCoreCategories
         If CategoriesInCatListBox.SelectedItems.Count > 0 Then ShowCategoriesNotInCoreCategory(Nothing)
     End Sub
 
-    Private Sub CodesNotInCatListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CategoriesNotInCatListBox.SelectedIndexChanged
+    Private Sub CategoriesNotInCatListBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CategoriesNotInCatListBox.SelectedIndexChanged
         AddCategoryToCoreCategoryButton.Enabled = (CategoriesNotInCatListBox.SelectedItems.Count > 0)
         ' Same as the handler above: the "in" list loses its selection and the Remove button is
         ' disabled.

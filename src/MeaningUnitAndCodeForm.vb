@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 
 Public Class MeaningUnitAndCodeForm
     Dim ProjectPath As String = ""
-    Dim MUandTextDT As DataTable
+    Dim MUandCodeDT As DataTable
     Dim DocIdList As String
     Public Sub New()
         ' This call is required by the Windows Form Designer.
@@ -62,30 +62,30 @@ Public Class MeaningUnitAndCodeForm
     End Sub
     Private Sub LoadMUDataGrid(ByVal CurrentProjectPath As String, ByVal DocIdList As String)
         ProjectLabel.Text = "Project: " & Path.GetFileNameWithoutExtension(CurrentProjectPath)
-        MUandTextDT = DB.GetMeaningUnitAndCode(CurrentProjectPath, DocIdList)
+        MUandCodeDT = DB.GetMeaningUnitAndCode(CurrentProjectPath, DocIdList)
         Dim LastText As String = ""
-        Dim LastCodeCategory As String = ""
+        Dim LastCode As String = ""
         ' Only consecutive rows are compared, so repeated text and codes are blanked only where
         ' the rows arrive next to each other. For example (A,c1),(A,c1),(A,c2) becomes
         ' (A,c1),("",""),("",c2). CStr throws if MeaningUnitText or Code is DBNull.
-        For Each ARow As DataRow In MUandTextDT.Rows
+        For Each ARow As DataRow In MUandCodeDT.Rows
             If CStr(ARow("MeaningUnitText")) <> LastText Then
                 LastText = CStr(ARow("MeaningUnitText"))
                 ' A new meaning unit resets the code tracker, so its first code always shows even
                 ' if it matches the previous unit's code.
-                LastCodeCategory = CStr(ARow("Code"))
+                LastCode = CStr(ARow("Code"))
             Else
-                ' This blanks the value in MUandTextDT itself, which is also the table handed to
+                ' This blanks the value in MUandCodeDT itself, which is also the table handed to
                 ' printing, so printouts show the same blanks.
                 ARow("MeaningUnitText") = ""
-                If LastCodeCategory = CStr(ARow("Code")) Then
+                If LastCode = CStr(ARow("Code")) Then
                     ARow("Code") = ""
                 Else
-                    LastCodeCategory = CStr(ARow("Code"))
+                    LastCode = CStr(ARow("Code"))
                 End If
             End If
         Next
-        ResultDGV.DataSource = MUandTextDT
+        ResultDGV.DataSource = MUandCodeDT
         ResultDGV.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
         PrintPreviewToolStripButton.Enabled = True
         PrintToolStripButton.Enabled = True
@@ -164,17 +164,17 @@ Public Class MeaningUnitAndCodeForm
         preview.Dispose()
     End Sub
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
-        Dim AddDialog As New PrintDialog()
+        Dim printDialog As New PrintDialog()
         Dim PrintDoc As TablePrintDocument = CreatePrintDocument()
-        AddDialog.Document = PrintDoc
+        printDialog.Document = PrintDoc
         Try
-            If AddDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If printDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 PrintDoc.Print()
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
-        AddDialog.Dispose()
+        printDialog.Dispose()
     End Sub
     Private Function CreatePrintDocument() As TablePrintDocument
         Dim columns As New PrintColumns()
@@ -184,11 +184,11 @@ Public Class MeaningUnitAndCodeForm
         columns.Add(New PrintColumn("Code"))
         columns.Add(New PrintColumn("Category", CurrentProject.CategoryHeader))
         columns.Add(New PrintColumn("CoreCategory", CurrentProject.CoreCategoryHeader))
-        Dim Title As String = Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim SubTitle As String = "Project: " & System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
-        ' MUandTextDT is Nothing until a grid load has run, so printing depends on InitProject
+        Dim ProjectName As String = Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim Title As String = "Project: " & System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        ' MUandCodeDT is Nothing until a grid load has run, so printing depends on InitProject
         ' having been called first.
-        Dim DP As New TablePrintDocument(Title, SubTitle, MUandTextDT, Me.ResultDGV, columns, 1)
+        Dim DP As New TablePrintDocument(ProjectName, Title, MUandCodeDT, Me.ResultDGV, columns, 1)
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
         DP.DefaultPageSettings.Margins.Top = 20
         DP.DefaultPageSettings.Margins.Bottom = 20

@@ -63,13 +63,13 @@ Public Class MeaningUnitAndTextForm
         DocumentCheckedListBox.SelectedIndex = -1
 
         Dim Documents As DataSet
-        Dim Id As Integer
+        Dim Row As Integer
         Dim Document As DocumentIdentity
 
         Documents = DB.GetDocuments(ProjectPath)
 
-        For Id = 0 To Documents.Tables(0).Rows.Count - 1
-            Document = New DocumentIdentity(Documents.Tables(0).Rows(Id).Item("DocumentId"), Documents.Tables(0).Rows(Id).Item("DocumentName"))
+        For Row = 0 To Documents.Tables(0).Rows.Count - 1
+            Document = New DocumentIdentity(Documents.Tables(0).Rows(Row).Item("DocumentId"), Documents.Tables(0).Rows(Row).Item("DocumentName"))
             DocumentCheckedListBox.Items.Add(Document)
         Next
     End Sub
@@ -216,9 +216,9 @@ Public Class MeaningUnitAndTextForm
         printColumns.Add(New PrintColumn("MeaningUnitText", GlobalOpC.CurrentProject.MeaningUnitHeader))
         printColumns.Add(New PrintColumn("Text"))
 
-        Dim Header As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim Subheader As String = "Project: " + System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
-        printDoc = New TablePrintDocument(Header, Subheader, MUandTextDT, ResultDGV, printColumns, 1.0F)
+        Dim ProjectName As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim Title As String = "Project: " + System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        printDoc = New TablePrintDocument(ProjectName, Title, MUandTextDT, ResultDGV, printColumns, 1.0F)
 
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
         printDoc.DefaultPageSettings.Margins.Top = 20

@@ -7,10 +7,10 @@ Public Class Memo
     ''' <summary>
     ''' Goes through the property setters, so any logic added to them also runs here.
     ''' </summary>
-    Sub New(ByVal id As Integer, ByVal n As String, ByVal t As String)
+    Sub New(ByVal id As Integer, ByVal name As String, ByVal text As String)
         Me.Id = id
-        Me.Name = n
-        Me.Text = t
+        Me.Name = name
+        Me.Text = text
     End Sub
 
     Private _id As Integer

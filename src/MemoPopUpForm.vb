@@ -143,7 +143,7 @@ Public Class MemoPopUpForm
                     Exit Sub
                 End If
                 Try
-                    Dim id As Object = DB.GetCommentIDByName(Me.currentProjectPath, Me.CommentNameTextBox.Text)
+                    Dim id As Integer = DB.GetCommentIDByName(Me.currentProjectPath, Me.CommentNameTextBox.Text)
                     ' A name lookup of 0 means the name is free. Finding this memo's own id is
                     ' allowed, so the name can be kept unchanged.
                     If id <> 0 AndAlso id <> currentCommentId Then
@@ -178,7 +178,7 @@ Public Class MemoPopUpForm
                 Exit Sub
             End If
             Try
-                Dim id As Object = DB.GetCommentIDByName(Me.currentProjectPath, Me.CommentNameTextBox.Text)
+                Dim id As Integer = DB.GetCommentIDByName(Me.currentProjectPath, Me.CommentNameTextBox.Text)
                 If id <> 0 Then
                     Dim m As String
                     m = "Could not insert comment name " + Me.CommentNameTextBox.Text
@@ -246,7 +246,7 @@ Public Class MemoPopUpForm
     ''' Pending edits are saved when the window loses activation, so switching away does not drop
     ''' them.
     ''' </summary>
-    Private Sub CommentPopUpForm2_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
+    Private Sub MemoPopUpForm_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         If Me.nameDirty Then
             SaveCommentName()
         End If
@@ -255,7 +255,7 @@ Public Class MemoPopUpForm
         End If
     End Sub
 
-    Private Sub CommentPopUpForm2_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub MemoPopUpForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         If Me.currentCommentId <> 0 Then
             Me.CommentRichTextBox.Focus()
             ' Removes any selection, so the first keystroke inserts text instead of replacing

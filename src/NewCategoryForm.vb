@@ -27,8 +27,8 @@ Public Class NewCategoryForm
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        Dim Category As Integer = DB.GetCategoryIdByName(ProjectPath, Me.NewCategoryTextBox.Text.Trim)
-        If Category <> 0 Then
+        Dim ExistingId As Integer = DB.GetCategoryIdByName(ProjectPath, Me.NewCategoryTextBox.Text.Trim)
+        If ExistingId <> 0 Then
             Me.ErrorMessageLabel.Text = "Category """ & Me.NewCategoryTextBox.Text.Trim & """ already exists."
         Else
             ' The OK button has no DialogResult of its own: Mono closes the dialog as soon as such a

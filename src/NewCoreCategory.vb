@@ -28,8 +28,8 @@ Public Class NewCoreCategory
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        Dim Category As Integer = DB.GetCoreCategoryIdByName(ProjectPath, Me.NewCoreCategoryTextBox.Text.Trim)
-        If Category <> 0 Then
+        Dim ExistingId As Integer = DB.GetCoreCategoryIdByName(ProjectPath, Me.NewCoreCategoryTextBox.Text.Trim)
+        If ExistingId <> 0 Then
             Me.ErrorMessageLabel.Text = "Core Category """ & Me.NewCoreCategoryTextBox.Text.Trim & """ already exists."
         Else
             ' The OK button has no DialogResult of its own: Mono closes the dialog as soon as such a

@@ -146,7 +146,7 @@ Partial Public Class OpenCodeForm
         inSelection = Selection.Contains(DocumentDGV.ClickedLineNo)
         If Not inSelection Then
             Dim docLineId As Integer = CInt(GlobalOpC.CurrentProject.CurrentDocument.Lines.Rows(DocumentDGV.ClickedCell.RowIndex)("DocLineId"))
-            DB.AddcodeToDocLine(GlobalOpC.CurrentProject.ProjectPath, docLineId, codeId)
+            DB.AddCodeToDocLine(GlobalOpC.CurrentProject.ProjectPath, docLineId, codeId)
             ' Columns 5, 6 and 7 of this one row are refetched, so the rest of the table needs no
             ' reload.
             CurrentDocument.Rows(DocumentDGV.ClickedCell.RowIndex)(5) = DB.GetLineCodeList(GlobalOpC.CurrentProject.ProjectPath, docLineId)
@@ -156,7 +156,7 @@ Partial Public Class OpenCodeForm
         Else
             ' The database changes first, then codes and categories for the whole document are
             ' reloaded. Only the selected rows are then copied into the grid.
-            DB.AddcodeToSelection(GlobalOpC.CurrentProject.ProjectPath, codeId, Selection)
+            DB.AddCodeToSelection(GlobalOpC.CurrentProject.ProjectPath, codeId, Selection)
             GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCodes()
             GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCategories()
             UpdateCodeAndCategoryForSelection()
@@ -373,7 +373,7 @@ Partial Public Class OpenCodeForm
             ' The new id is read back by the same trimmed name the code was created with.
             codeId = DB.GetCodeIdByName(GlobalOpC.CurrentProject.ProjectPath, CodeToolStripComboBox.Text.Trim())
         End If
-        DB.AddcodeToSelection(GlobalOpC.CurrentProject.ProjectPath, codeId, Selection)
+        DB.AddCodeToSelection(GlobalOpC.CurrentProject.ProjectPath, codeId, Selection)
         GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCodes()
         GlobalOpC.CurrentProject.CurrentDocument.UpdateDocumentCategories()
         UpdateCodeAndCategoryForSelection()

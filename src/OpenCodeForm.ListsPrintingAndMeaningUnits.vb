@@ -140,7 +140,7 @@ Partial Public Class OpenCodeForm
         ' is built.
         If PrintDocumentDialog.MemosRadioButton.Checked Then
             'Format Memos
-            Dim memos As MemoList = (CurrentProject.CurrentDocument.GetDocumentMemos())
+            Dim memos As MemoList = CurrentProject.CurrentDocument.GetDocumentMemos()
             Dim memoDocHeader As String = "Memos - " & CurrentProject.CurrentDocument.Name
             printDoc = New MemoPrintDocument(CurrentProject.ProjectName, memoDocHeader, memos)
             PrintPreviewDialog1.Document = printDoc
@@ -206,7 +206,7 @@ Partial Public Class OpenCodeForm
 
         If PrintDocumentDialog.MemosRadioButton.Checked Then
             'Format Memos
-            Dim memos As MemoList = (CurrentProject.CurrentDocument.GetDocumentMemos())
+            Dim memos As MemoList = CurrentProject.CurrentDocument.GetDocumentMemos()
             Dim DocumentHeader As String = "Memos - " & CurrentProject.CurrentDocument.Name
             MemoPrintDocument = New MemoPrintDocument(CurrentProject.ProjectName, DocumentHeader, memos)
             PrintDialog1.Document = MemoPrintDocument          'print setup
@@ -358,9 +358,9 @@ Partial Public Class OpenCodeForm
         End If
         ' Empty text skips validation and later leaves MeaningUnitId at 0.
         If MUToolStripComboBox.Text.Trim.Length > 0 Then
-            Dim stmp As String = ""
-            If MeaningUnit.MeaningUnitNotOK(MUToolStripComboBox.Text, stmp) Then
-                MessageBox.Show(stmp, CurrentProject.MeaningUnitHeader + "Meaning Unit Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Dim errorMessage As String = ""
+            If MeaningUnit.MeaningUnitNotOK(MUToolStripComboBox.Text, errorMessage) Then
+                MessageBox.Show(errorMessage, CurrentProject.MeaningUnitHeader + "Meaning Unit Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 MUToolStripComboBox.Focus()
                 MUToolStripComboBox.SelectionStart = MUToolStripComboBox.Text.Length
                 MUToolStripComboBox.SelectionLength = 0
@@ -402,10 +402,10 @@ Partial Public Class OpenCodeForm
         For Each dr In dt.Rows
             ' Lines that had no meaning unit give DBNull and are skipped.
             If Not dr.Item("MeaningUnitId") Is DBNull.Value Then
-                Dim MeaningUnitId2 As Integer = dr.Item("MeaningUnitId")
-                Dim doclinesdt As DataTable = DB.GetDocLinesForMeaningUnit(CurrentProject.ProjectPath, MeaningUnitId2)
+                Dim oldMeaningUnitId As Integer = dr.Item("MeaningUnitId")
+                Dim doclinesdt As DataTable = DB.GetDocLinesForMeaningUnit(CurrentProject.ProjectPath, oldMeaningUnitId)
                 ' A meaning unit that no line refers to any more is deleted.
-                If doclinesdt.Rows.Count = 0 Then DB.RemoveMeaningUnit(CurrentProject.ProjectPath, MeaningUnitId2)
+                If doclinesdt.Rows.Count = 0 Then DB.RemoveMeaningUnit(CurrentProject.ProjectPath, oldMeaningUnitId)
             End If
         Next
         ' The list is refilled so that new and deleted units are shown.
@@ -415,14 +415,14 @@ Partial Public Class OpenCodeForm
     End Sub
 
     Private Sub UpdateMeaningUnitForSelection()
-        Dim c2 As Integer
+        Dim lastLineNo As Integer
         Dim i As Integer
-        Dim j As Integer
-        j = Selection.Item(0).StartPos
-        If j > 1 Then j -= 1
-        c2 = Selection.Item(Selection.Count - 1).EndPos
-        If c2 < DocumentDGV.Rows.Count Then c2 += 1
-        For i = CInt(j) To CInt(c2)
+        Dim firstLineNo As Integer
+        firstLineNo = Selection.Item(0).StartPos
+        If firstLineNo > 1 Then firstLineNo -= 1
+        lastLineNo = Selection.Item(Selection.Count - 1).EndPos
+        If lastLineNo < DocumentDGV.Rows.Count Then lastLineNo += 1
+        For i = firstLineNo To lastLineNo
             DocumentDGV.Rows(i - 1).Cells(DocumentDGV.MeaningUnitColIndex).Value = CurrentProject.CurrentDocument.Lines.Rows(i - 1).Item(4)
         Next
     End Sub

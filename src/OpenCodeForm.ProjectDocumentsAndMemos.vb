@@ -10,7 +10,7 @@ Partial Public Class OpenCodeForm
     Private Sub OpenProject(ByVal ProjectPath As String)
 
         Dim VersionDate As Date
-        Dim CodeVersion, DocVersion As Integer
+        Dim DBVersionMajor, DBVersionMinor As Integer
 
         ToolStripStatusLabel1.Text = "Loading project ..."
 
@@ -18,7 +18,7 @@ Partial Public Class OpenCodeForm
             ' The version is read first as a probe. If the file cannot be read, the method returns
             ' before CurrentProject is touched, so the project already open stays open and the UI
             ' is unchanged.
-            DB.GetProjectVersion(ProjectPath, CodeVersion, DocVersion, VersionDate)
+            DB.GetProjectVersion(ProjectPath, DBVersionMajor, DBVersionMinor, VersionDate)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Cannot open file", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
@@ -800,8 +800,8 @@ Partial Public Class OpenCodeForm
         Dim commentname As String
         Dim commentid As Integer
         Dim myToolStripMI As ToolStripMenuItem
-        Dim myDatacolonne As Integer
-        Dim mydatacolnumber As Integer
+        Dim docLineId As Integer
+        Dim lineNo As Integer
 
         ' Use the sender part to find out which menu item was clicked
         myToolStripMI = CType(sender, ToolStripMenuItem)
@@ -816,11 +816,11 @@ Partial Public Class OpenCodeForm
 
         ' CurrentCell is used here, not ClickedCell, so the popup is tied to the line holding the
         ' current cell; CurrentCell must not be Nothing.
-        myDatacolonne = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(DocumentDGV.IdColIndex).Value)
-        mydatacolnumber = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
+        docLineId = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(DocumentDGV.IdColIndex).Value)
+        lineNo = CInt(DocumentDGV.Rows(DocumentDGV.CurrentCell.RowIndex).Cells(DocumentDGV.LineNoColIndex).Value)
 
         ' Use LoadComment to load the comment (and attached lines) and populate the popup screen
-        MemoPopUpForm.LoadComment(CurrentProject.ProjectPath, mydatacolnumber, myDatacolonne, commentid)
+        MemoPopUpForm.LoadComment(CurrentProject.ProjectPath, lineNo, docLineId, commentid)
 
         MemoPopUpForm.Show()
 

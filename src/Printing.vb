@@ -255,10 +255,10 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
                     End If
                 End If
                 whereY = topmargin + (line * NormalLineHeight)
-                Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
+                Dim everyPage As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
                 ' Row text is drawn only for pages at or after FromPage, or for all rows in
                 ' AllPages or Selection mode. Otherwise the row is only counted.
-                If ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb Then
+                If ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or everyPage Then
                     For Col = 0 To PrintColumns.Count - 1
                         thisColumn = PrintColumns.Item(Col)
 
@@ -664,8 +664,8 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
 
             ' Headings and rows are drawn only on a page that is printed: every page of AllPages
             ' or Selection, and pages from FromPage on of SomePages.
-            Dim sb As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
-            Dim drawPage As Boolean = ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or sb
+            Dim everyPage As Boolean = ((PrinterSettings.PrintRange = PrintRange.AllPages) Or (PrinterSettings.PrintRange = PrintRange.Selection))
+            Dim drawPage As Boolean = ((PrinterSettings.PrintRange = PrintRange.SomePages) AndAlso (PrintPageNo >= PrinterSettings.FromPage)) Or everyPage
             For Each thisColumn In Me.PrintColumns
                 If thisColumn.Pos > 0 Then
                     lastColumn = thisColumn

@@ -54,16 +54,16 @@ Public Class RephraseMeaningUnitForm
     Private Sub OKButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OKButton.Click
         ' 0 means no other unit holds the new wording, and it stays 0 for an empty entry.
         Dim ExistingMeaningUnitId As Integer = 0
-        Dim ExistingString As String
+        Dim Message As String
         Dim DoDelete As Boolean = False
 
         If NewMUTextBox.Text.Trim.Length > 0 Then
             ' Is valid meaning unit?
-            ExistingString = ""
+            Message = ""
             ' Enter fires the AcceptButton without leaving NewMUTextBox, so Validating may not
             ' have run; the check is repeated here.
-            If MeaningUnit.MeaningUnitNotOK(NewMUTextBox.Text, ExistingString) Then
-                MessageBox.Show(ExistingString, GlobalOpC.CurrentProject.MeaningUnitHeader + " Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If MeaningUnit.MeaningUnitNotOK(NewMUTextBox.Text, Message) Then
+                MessageBox.Show(Message, GlobalOpC.CurrentProject.MeaningUnitHeader + " Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 NewMUTextBox.Focus()
                 Exit Sub
             End If
@@ -82,16 +82,16 @@ Public Class RephraseMeaningUnitForm
         ' this wording reaches the merge prompt.
         If ExistingMeaningUnitId <> 0 Then
             ' Already exist!
-            ExistingString = "The " & GlobalOpC.CurrentProject.MeaningUnitHeader & _
+            Message = "The " & GlobalOpC.CurrentProject.MeaningUnitHeader & _
                                 " """ & NewMUTextBox.Text & """ does already exist." & Environment.NewLine & _
                                 "Do you want to change """ & OldMUTextBox.Text & """ to """ & NewMUTextBox.Text & """?"
-            If MessageBox.Show(ExistingString, "Rephrase to existing " + GlobalOpC.CurrentProject.MeaningUnitHeader + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+            If MessageBox.Show(Message, "Rephrase to existing " + GlobalOpC.CurrentProject.MeaningUnitHeader + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 Exit Sub
             End If
         ElseIf NewMUTextBox.Text.Trim.Length = 0 Then
-            ExistingString = "Do you want to remove " & GlobalOpC.CurrentProject.MeaningUnitHeader & _
+            Message = "Do you want to remove " & GlobalOpC.CurrentProject.MeaningUnitHeader & _
                                 " """ & OldMUTextBox.Text & """ from the whole project?"
-            If MessageBox.Show(ExistingString, "Remove existing " + GlobalOpC.CurrentProject.MeaningUnitHeader + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+            If MessageBox.Show(Message, "Remove existing " + GlobalOpC.CurrentProject.MeaningUnitHeader + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 Exit Sub
             Else
                 DoDelete = True

@@ -84,21 +84,21 @@ Public Class SeachByCategoryForm
         ' between, the first document gets a second header.
         Dim LastDocumentName As String = "" ' prevents doubles
         Dim LastLineNo As Integer = -1
-        For Each CodeDataRow As DataRow In CategoryDS.Tables(0).Rows
-            If CStr(CodeDataRow("DocumentName")) <> LastDocumentName Then
+        For Each LineRow As DataRow In CategoryDS.Tables(0).Rows
+            If CStr(LineRow("DocumentName")) <> LastDocumentName Then
                 ' Blank row between documents, but none above the first header.
                 If LastDocumentName <> "" Then
                     NewResultRow(DataTable, "", "", "", "")
                 End If
-                NewResultRow(DataTable, "Document: " + CStr(CodeDataRow("DocumentName")), "", "", "")
+                NewResultRow(DataTable, "Document: " + CStr(LineRow("DocumentName")), "", "", "")
                 LastLineNo = -1
-                LastDocumentName = CodeDataRow("DocumentName")
+                LastDocumentName = LineRow("DocumentName")
             End If
-            If CInt(CodeDataRow("LineNo")) <> LastLineNo + 1 Then
+            If CInt(LineRow("LineNo")) <> LastLineNo + 1 Then
                 NewResultRow(DataTable, "", "", "", "")
             End If
-            NewResultRow(DataTable, CodeDataRow("Text"), CodeDataRow("LineNo"), CodeDataRow("Codes"), CodeDataRow("Categories"))
-            LastLineNo = CodeDataRow("LineNo")
+            NewResultRow(DataTable, LineRow("Text"), LineRow("LineNo"), LineRow("Codes"), LineRow("Categories"))
+            LastLineNo = LineRow("LineNo")
         Next
         ResultDGV.DataSource = CategoryLinesDS.Tables("CategoryLines")
         ResultDGV.AutoResizeColumns()

@@ -333,10 +333,10 @@ Public Class SearchByCodeForm
         PrColumns.Add(New PrintColumn("Categories", GlobalOpC.CurrentProject.CategoryHeader))
 
         ' The print title is the project file name without its extension.
-        Dim DocumentName As String = IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim ProjectName As String = IO.Path.GetFileNameWithoutExtension(ProjectPath)
         Dim TitleText As String = SelectionLabel.Text
 
-        Dim TPD As New TablePrintDocument(DocumentName, TitleText, _
+        Dim TPD As New TablePrintDocument(ProjectName, TitleText, _
         CodeLinesDS.Tables(0), ResultDGV, PrColumns, 1.0)
 
         TPD.DefaultPageSettings.Landscape = True

@@ -9,7 +9,7 @@ Public Class CategoryTests
         Dim id As Integer = ImportDocument(p.ProjectPath, "Interview", Enumerable.Range(1, count).Select(Function(n) "line " & n).ToArray())
         For n As Integer = 1 To count
             DB.NewCode(p.ProjectPath, "C" & n)
-            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n), DB.GetCodeIdByName(p.ProjectPath, "C" & n))
+            DB.AddCodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, id, n), DB.GetCodeIdByName(p.ProjectPath, "C" & n))
         Next
         Return id
     End Function
@@ -132,11 +132,11 @@ Public Class CategoryTests
             cores.SelectedIndex = 0
             notIn.SelectedIndices.Add(0)
             notIn.SelectedIndices.Add(1)
-            CallPrivate(manage, "AddCodeToCategoryButton_Click", Nothing, EventArgs.Empty)
+            CallPrivate(manage, "AddCategoryToCoreCategoryButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"Experience", "Experience"}, GridColumn(GetPrivate(form, "DocumentDGV"), "CoreCategories"))
             inCore.ClearSelected()
             inCore.SelectedIndex = 1
-            CallPrivate(manage, "DeleteCodeFromCategoryButton_Click", Nothing, EventArgs.Empty)
+            CallPrivate(manage, "DeleteCategoryFromCoreCategoryButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"Experience", ""}, GridColumn(GetPrivate(form, "DocumentDGV"), "CoreCategories"))
 
             Using rename As New RenameCoreCategoryForm()
@@ -152,7 +152,7 @@ Public Class CategoryTests
                                                     AnswerNextMessageBox(DialogResult.Yes)
                                                     ClickButton(f, "OKButton")
                                                 End Sub)
-            CallPrivate(manage, "RenameCategoryButton_Click", Nothing, EventArgs.Empty)
+            CallPrivate(manage, "RenameCoreCategoryButton_Click", Nothing, EventArgs.Empty)
             Assert.Equal({-1, 0, 0}, {cores.SelectedIndex, notIn.Items.Count, inCore.Items.Count})
             Dim place As Integer = DB.GetCoreCategoryIdByName(p.ProjectPath, "Place")
             Assert.Equal({"Place"}, Names(DB.GetCoreCategories(p.ProjectPath).Tables(0), "CoreCategory"))

@@ -101,8 +101,8 @@ Public Class CodeTests
             Dim one As Integer = ImportDocument(p.ProjectPath, "One", "a", "b")
             Dim two As Integer = ImportDocument(p.ProjectPath, "Two", "c", "d", "e")
             DB.NewCode(p.ProjectPath, "Care")
-            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, one, 2), DB.GetCodeIdByName(p.ProjectPath, "Care"))
-            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, two, 3), DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            DB.AddCodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, one, 2), DB.GetCodeIdByName(p.ProjectPath, "Care"))
+            DB.AddCodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, two, 3), DB.GetCodeIdByName(p.ProjectPath, "Care"))
             Dim list As New CodeListForm(NewMainForm())
             list.InitProject(p.ProjectPath)
             Assert.Equal({"2"}, GridColumn(GetPrivate(list, "ResultDGV"), "Count"))
@@ -159,7 +159,7 @@ Public Class CodeTests
             For Each name As String In {"A", "B"}
                 DB.NewCode(p.ProjectPath, name)
             Next
-            Dim assign = Sub(doc As Integer, n As Integer, name As String) DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, doc, n), DB.GetCodeIdByName(p.ProjectPath, name))
+            Dim assign = Sub(doc As Integer, n As Integer, name As String) DB.AddCodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, doc, n), DB.GetCodeIdByName(p.ProjectPath, name))
             assign(one, 1, "A")
             assign(one, 2, "A")
             assign(one, 2, "B")

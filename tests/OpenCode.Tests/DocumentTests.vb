@@ -112,7 +112,7 @@ Public Class DocumentTests
             SelectRows(form, 0)
             AssignCode(form, "Only")
             AssignCode(form, "Shared")
-            DB.AddcodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, kept, 1), DB.GetCodeIdByName(p.ProjectPath, "Shared"))
+            DB.AddCodeToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, kept, 1), DB.GetCodeIdByName(p.ProjectPath, "Shared"))
             DB.AddCommentToDocLine(p.ProjectPath, DB.GetDocLineIdByDocIdAndLineNo(p.ProjectPath, gone, 1), DB.NewComment(p.ProjectPath, "Memo", "text"))
             form.OpenManageCategories()
 
