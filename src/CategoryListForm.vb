@@ -76,7 +76,6 @@ Public Class CategoryListForm
         printDoc = CreatePrintDocument()
         Preview.Document = printDoc
         Preview.Icon = Me.Icon
-        Preview.Document = printDoc
         Try
             PrintFromPreview(Preview)
             Preview.ShowDialog()

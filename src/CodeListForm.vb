@@ -252,10 +252,6 @@ Public Class CodeListForm
         pPrvwDlg.Document = pd
         pPrvwDlg.Icon = Me.Icon
 
-        ' Assign the printdocument object to 
-        ' the dialog.
-        pPrvwDlg.Document = pd
-
         ' Errors raised while rendering the preview are shown to the user instead of ending the
         ' program.
         Try

@@ -105,7 +105,6 @@ Public Class CoreCategoryList
         tpd = CreatePrintDocument()
         previewDialog.Document = tpd
         previewDialog.Icon = Me.Icon
-        previewDialog.Document = tpd
 
         Try
             PrintFromPreview(previewDialog)

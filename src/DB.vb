@@ -940,14 +940,13 @@ Public Class DB
             retval = lineIn
             lineIn = ""
         Else
-            Dim N As Integer = maxChars
             Dim foundBreak As Boolean = False
             Dim br As Integer
             ' Index 0 is never examined, so a break character in the first position does not count
             ' as a break. The scan runs right to left, so the break chosen is the one nearest the
             ' width limit.
-            For i As Integer = N - 1 To 1 Step -1
-                Dim c As Char = CChar(lineIn.Substring(i, 1))
+            For i As Integer = maxChars - 1 To 1 Step -1
+                Dim c As Char = lineIn(i)
                 If BREAKCHARS.IndexOf(c) >= 0 Then
                     br = i
                     foundBreak = True

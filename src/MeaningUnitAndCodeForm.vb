@@ -153,7 +153,6 @@ Public Class MeaningUnitAndCodeForm
         Dim DP As TablePrintDocument = CreatePrintDocument()
         preview.Document = DP
         preview.Icon = Icon
-        preview.Document = DP
 
         Try
             PrintFromPreview(preview)

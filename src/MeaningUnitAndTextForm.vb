@@ -178,7 +178,6 @@ Public Class MeaningUnitAndTextForm
         printDoc = CreatePrintDocument()
         PrintPreviewDialog.Document = printDoc
         PrintPreviewDialog.Icon = Me.Icon
-        PrintPreviewDialog.Document = printDoc
 
         Try
             PrintFromPreview(PrintPreviewDialog)

@@ -21,7 +21,7 @@ Public Class MemoList
     End Property
 
     Function Add(ByVal Value As Memo) As Integer
-        Return MyBase.Add(CType(Value, Object))
+        Return MyBase.Add(Value)
 
     End Function
 

@@ -510,7 +510,7 @@ Partial Public Class OpenCodeForm
             ToolStripStatusLabel1.Text = String.Format("Find ({0}. Not found after line {1}.", findText, lastSelectedRow + 1)
         Else
             FindMessageLabel.Text = "Not found."
-            ToolStripStatusLabel1.Text = String.Format("Find ({0}. Not found in the document.", findText, 1)
+            ToolStripStatusLabel1.Text = String.Format("Find ({0}. Not found in the document.", findText)
         End If
     End Sub
 
@@ -560,7 +560,7 @@ Partial Public Class OpenCodeForm
             ToolStripStatusLabel1.Text = String.Format("Find All {0}. Found in {1} lines.", findText, Selection.NumberOfRows())
         Else
             FindMessageLabel.Text = "Not found."
-            ToolStripStatusLabel1.Text = String.Format("Find All {0}. Not found.", findText, 1)
+            ToolStripStatusLabel1.Text = String.Format("Find All {0}. Not found.", findText)
         End If
     End Sub
 End Class

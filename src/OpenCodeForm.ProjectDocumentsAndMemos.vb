@@ -114,9 +114,6 @@ Partial Public Class OpenCodeForm
 
         ToolStripStatusLabel1.Text = "Creating new project ..."
 
-        Dim TemplateFile As String
-
-        TemplateFile = Application.StartupPath + "\OpenCode.tpl"
         Try
             CopyTemplate(ProjectFilename)
         Catch ex As Exception

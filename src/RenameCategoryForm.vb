@@ -39,7 +39,7 @@ Public Class RenameCategoryForm
         ' 0 means no category has the name; finding this same category counts as a plain rename,
         ' since Nothing sets an Integer to 0.
         If newCategoryId <> 0 AndAlso newCategoryId = categoryId Then
-            newCategoryId = Nothing
+            newCategoryId = 0
         End If
         If newCategoryId <> 0 Then
             If MessageBox.Show("The category " & NewcategoryTextBox.Text & " does already exists." & Environment.NewLine & _

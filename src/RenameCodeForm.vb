@@ -52,7 +52,7 @@ Public Class RenameCodeForm
         ' 0 means no code has the name; a match on this same code is a plain rename, since Nothing
         ' sets an Integer to 0.
         If newCodeId <> 0 AndAlso newCodeId = codeId Then
-            newCodeId = Nothing
+            newCodeId = 0
         End If
         If newCodeId <> 0 Then
             If MessageBox.Show("The code " & NewCodeTextBox.Text & " does already exists." & Environment.NewLine & _

@@ -43,7 +43,7 @@ Public Class RenameCoreCategoryForm
             Dim questionString As String = "The core category " + NewCorecategoryTextBox.Text.Trim _
                     + " does already exists." + System.Environment.NewLine _
                     + "Do you want to merge " + OldCoreCategoryTextBox.Text + " and " + NewCorecategoryTextBox.Text.Trim + " ?"
-            Dim Result As Integer = MessageBox.Show(questionString, "Merge core categories?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            Dim Result As DialogResult = MessageBox.Show(questionString, "Merge core categories?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             ' Answering No writes nothing to the database.
             If Result = DialogResult.No Then Exit Sub
         End If

@@ -128,7 +128,6 @@ Public Class SeachByCategoryForm
         pvd.Document = Doc
         pvd.Icon = Me.Icon
 
-        pvd.Document = Doc
         Try
             PrintFromPreview(pvd)
             pvd.ShowDialog()

@@ -295,8 +295,6 @@ Public Class SearchByCodeForm
         PPD.Document = TPD
         PPD.Icon = Me.Icon
 
-        PPD.Document = TPD
-
         Try
             PrintFromPreview(PPD)
             PPD.ShowDialog()
