@@ -553,7 +553,6 @@ Public Class DB
         For i As Integer = 0 To Selection.Count - 1
             For DocLineId = Selection(i).StartId To Selection(i).EndId
                 'Try to insert the code for the entire selection, if already assigned the row is kept unchanged
-                cmd.Parameters("@DocLineId").Value = DocLineId
                 ' Each insert is attempted on its own, so a line that already has the code, or any
                 ' other failing insert, does not stop the rest of the selection. The work is not
                 ' wrapped in a transaction.
@@ -1114,22 +1113,22 @@ Public Class DB
         cmd.Parameters.Add("@CodeId", SqlDbType.Int)
         Dim rdr As SqlCeDataReader
         Dim first As Boolean
-        Dim l As String
+        Dim categoryList As String
         For Each r As DataRow In CodeDS.Tables(TableName).Rows
             cmd.Parameters(0).Value = CInt(r("CodeId"))
             rdr = cmd.ExecuteReader()
             first = True
-            l = ""
+            categoryList = ""
             While rdr.Read()
                 If Not first Then
-                    l = l & ", "
+                    categoryList = categoryList & ", "
                 Else
                     first = False
                 End If
-                l = l & CStr(rdr("Category"))
+                categoryList = categoryList & CStr(rdr("Category"))
             End While
             rdr.Close()
-            r("Categories") = l
+            r("Categories") = categoryList
         Next
         conn.Close()
     End Sub

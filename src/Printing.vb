@@ -174,7 +174,7 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
         Dim NumberOfLinesPerPage As Single = 0 'how many lines
         Dim thisColumn As PrintColumn
         Dim left As Single
-        Dim ySpacing As Single
+        Dim columnSpacing As Single
         Dim printfontb As Drawing.SolidBrush
         Dim i, currentpage, Col As Integer
         Dim topmargin As Single
@@ -190,9 +190,9 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
 
         'Set positions
         CheckDocumentColumnWidths(e.Graphics, PrintHeading, printfont, DataTable, PrintColumns)
-        ' ySpacing is the width of "i" in the text font and is used as the horizontal gap between
+        ' columnSpacing is the width of "i" in the text font and is used as the horizontal gap between
         ' columns.
-        ySpacing = g.MeasureString("i", printfont).Width
+        columnSpacing = g.MeasureString("i", printfont).Width
 
         PrintColumns.Item(0).Pos = left
         Dim NormalLineHeight As Single
@@ -200,7 +200,7 @@ Public Class DocumentTablePrintDocument : Inherits Printing.PrintDocument
         For i = 1 To PrintColumns.Count - 1
             ' Columns are packed left to right. For example, column 0 at 100 with width 50 and a
             ' gap of 3 puts column 1 at 153.
-            PrintColumns.Item(i).Pos = (PrintColumns.Item(i - 1).Pos + PrintColumns.Item(i - 1).Width) + ySpacing
+            PrintColumns.Item(i).Pos = (PrintColumns.Item(i - 1).Pos + PrintColumns.Item(i - 1).Width) + columnSpacing
         Next
 
         NumberOfLinesPerPage = e.MarginBounds.Height / NormalLineHeight
@@ -580,7 +580,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
         Dim lastColumn As PrintColumn
 
         Dim LeftMargin As Single
-        Dim ySpacing As Single
+        Dim columnSpacing As Single
         Dim printfontb As Drawing.SolidBrush
         Dim i As Integer
         Dim TopMargin As Single
@@ -600,7 +600,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
 
         'Set column positions
         CheckDocumentColumnWidths(e.Graphics, PrintColumnTitles, PrintText, DataGrid, Me.PrintColumns)
-        ySpacing = g.MeasureString("i", PrintText).Width
+        columnSpacing = g.MeasureString("i", PrintText).Width
 
         Me.PrintColumns(0).Pos = LeftMargin
         For i = 1 To Me.PrintColumns.Count - 1
@@ -608,10 +608,10 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
             ' when drawing, since only Pos > 0 is drawn, and so are the columns after it. A column
             ' that starts inside but runs past is narrowed to end at the margin. At pos 700, width
             ' 150 and right margin 800, the width becomes 100.
-            If Me.PrintColumns(i - 1).Pos < 0 OrElse Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width + ySpacing >= LeftMargin + e.MarginBounds.Width Then
+            If Me.PrintColumns(i - 1).Pos < 0 OrElse Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width + columnSpacing >= LeftMargin + e.MarginBounds.Width Then
                 Me.PrintColumns(i).Pos = -1
             Else
-                Me.PrintColumns(i).Pos = (Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width) + ySpacing
+                Me.PrintColumns(i).Pos = (Me.PrintColumns(i - 1).Pos + Me.PrintColumns(i - 1).Width) + columnSpacing
                 If Me.PrintColumns(i).Pos + Me.PrintColumns(i).Width >= LeftMargin + e.MarginBounds.Width Then
                     Me.PrintColumns(i).Width -= Me.PrintColumns(i).Pos + Me.PrintColumns(i).Width - (LeftMargin + e.MarginBounds.Width)
                 End If
@@ -855,7 +855,7 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
         ' page. A column that would start at the right margin is left out, one that runs past it is
         ' narrowed.
         Dim pos As Single = e.MarginBounds.Left
-        Dim ySpacing As Single = g.MeasureString("i", PrintText).Width
+        Dim columnSpacing As Single = g.MeasureString("i", PrintText).Width
         For Each col As PrintColumn In PrintColumns
             If PrintPageNo = 1 Then
                 col.Width = g.MeasureString(col.Heading, PrintColumnTitles).Width
@@ -865,7 +865,7 @@ Public Class TablePrintDocument : Inherits Printing.PrintDocument
             End If
             col.Pos = If(pos >= RightMargin, -1, pos)
             col.Width = Math.Min(col.Width, RightMargin - pos)
-            pos += col.Width + ySpacing
+            pos += col.Width + columnSpacing
         Next
 
         For Each col As PrintColumn In PrintColumns

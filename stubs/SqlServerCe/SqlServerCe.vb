@@ -53,8 +53,8 @@ Namespace System.Data.SqlServerCe
     Friend Class NoCaseCollation
         Inherits SqliteFunction
 
-        Public Overrides Function Compare(ByVal param1 As String, ByVal param2 As String) As Integer
-            Return String.CompareOrdinal(param1.TrimEnd(" "c).ToLowerInvariant(), param2.TrimEnd(" "c).ToLowerInvariant())
+        Public Overrides Function Compare(ByVal x As String, ByVal y As String) As Integer
+            Return String.CompareOrdinal(x.TrimEnd(" "c).ToLowerInvariant(), y.TrimEnd(" "c).ToLowerInvariant())
         End Function
     End Class
 
