@@ -82,16 +82,16 @@ Public Class SearchByCodeForm
         DocumentCheckedListBox.SelectedIndex = -1
 
 
-        Dim DT As DataSet = DB.GetDocuments(ProjectPath)
+        Dim DocumentsDS As DataSet = DB.GetDocuments(ProjectPath)
 
-        Dim DI As DocumentIdentity
+        Dim Document As DocumentIdentity
 
-        For RowCount = 0 To DT.Tables(0).Rows.Count - 1
-            DI = New DocumentIdentity _
-            (CInt(DT.Tables(0).Rows(RowCount)("DocumentId")), _
-            CStr(DT.Tables(0).Rows(RowCount)("DocumentName")))
+        For RowCount = 0 To DocumentsDS.Tables(0).Rows.Count - 1
+            Document = New DocumentIdentity _
+            (CInt(DocumentsDS.Tables(0).Rows(RowCount)("DocumentId")), _
+            CStr(DocumentsDS.Tables(0).Rows(RowCount)("DocumentName")))
 
-            DocumentCheckedListBox.Items.Add(DI)
+            DocumentCheckedListBox.Items.Add(Document)
         Next
 
     End Sub
@@ -125,15 +125,15 @@ Public Class SearchByCodeForm
         CodesListBox.Items.Clear()
         CodesListBox.SelectedIndex = -1
 
-        Dim C As Code
+        Dim ACode As Code
         For RowCount = 0 To CodesDT.Rows.Count - 1
-            C = New Code( _
+            ACode = New Code( _
             CInt(CodesDT.Rows(RowCount)("CodeId")), _
             CStr(CodesDT.Rows(RowCount)("Code")))
 
             ' Codes already in the selection are left out, so each code can be picked only once.
-            If Not SelectedCodeId.Contains(C.Id) Then
-                CodesListBox.Items.Add(C)
+            If Not SelectedCodeId.Contains(ACode.Id) Then
+                CodesListBox.Items.Add(ACode)
             End If
         Next
 
@@ -151,12 +151,12 @@ Public Class SearchByCodeForm
 
         ' Each chosen code becomes one EXISTS test on DocLineCode, so a line matches when it
         ' carries that code regardless of its other codes.
-        Dim CI As String = " exists ( Select * from DocLineCode where DocLineCode.DocLineID=DocLine.DocLineId AND "
+        Dim CodeExists As String = " exists ( Select * from DocLineCode where DocLineCode.DocLineID=DocLine.DocLineId AND "
 
-        Dim CH As Code
+        Dim SelectedCode As Code
 
-        CH = CType(CodesListBox.SelectedItem, Code)
-        SelectedCodeId.Add(CH.Id)
+        SelectedCode = CType(CodesListBox.SelectedItem, Code)
+        SelectedCodeId.Add(SelectedCode.Id)
 
         ' An empty CodeSelection means this is the first code, which takes no operator prefix.
         If CodeSelection = "" Then
@@ -168,18 +168,18 @@ Public Class SearchByCodeForm
             Caption = Caption & " " & OperatorComboBox.SelectedItem.ToString & " "
         End If
 
-        CodeSelection = CodeSelection & CI
-        CodeSelection = CodeSelection & "CodeID= " & CH.Id & ")"
+        CodeSelection = CodeSelection & CodeExists
+        CodeSelection = CodeSelection & "CodeID= " & SelectedCode.Id & ")"
 
-        Caption = Caption & CH.Name
+        Caption = Caption & SelectedCode.Name
 
-        Dim DT As DataSet
+        Dim LinesDS As DataSet
 
         If ProjectRadioButton.Checked Then
-            DT = DB.GetDocumentLinesWithCode(ProjectPath, CodeSelection)
+            LinesDS = DB.GetDocumentLinesWithCode(ProjectPath, CodeSelection)
         Else
             ' Bracketed, so the documents limit the whole combination and not only its last code.
-            DT = DB.GetDomainLinesWithCode(ProjectPath, DocIdList, "(" & CodeSelection & ") ")
+            LinesDS = DB.GetDomainLinesWithCode(ProjectPath, DocIdList, "(" & CodeSelection & ") ")
         End If
 
         CodeLinesDS = New DataSet
@@ -200,7 +200,7 @@ Public Class SearchByCodeForm
 
         ' Rows must arrive ordered by document and then by line number. The grouping below relies
         ' on that order.
-        For Each DR As DataRow In DT.Tables(0).Rows
+        For Each DR As DataRow In LinesDS.Tables(0).Rows
 
             ' Documents are grouped by name, not by Id.
             If CStr(DR("DocumentName")) <> CurrentDocument Then
@@ -253,15 +253,15 @@ Public Class SearchByCodeForm
 
     Private Sub NewResultRow(ByVal DT As DataTable, ByVal Text As String, ByVal LineNo As String, _
                              ByVal Codes As String, ByVal Categories As String)
-        Dim RI As DataRow
+        Dim Row As DataRow
 
-        RI = DT.NewRow
-        RI(0) = Text
-        RI(1) = LineNo
-        RI(2) = Codes
-        RI(3) = Categories
+        Row = DT.NewRow
+        Row(0) = Text
+        Row(1) = LineNo
+        Row(2) = Codes
+        Row(3) = Categories
 
-        DT.Rows.Add(RI)
+        DT.Rows.Add(Row)
 
     End Sub
 
