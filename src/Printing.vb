@@ -638,7 +638,7 @@ Public Class DataGridPrintDocument : Inherits Printing.PrintDocument
         ' Print Title only on first page
         If PrintPageNo = 1 Then
             Dim layoutsize As New SizeF(e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - TopMargin))
-            Dim area As New RectangleF(LeftMargin, TextStartYpos, e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - CSng(TopMargin)))
+            Dim area As New RectangleF(LeftMargin, TextStartYpos, e.MarginBounds.Width, e.MarginBounds.Height - (TextStartYpos - TopMargin))
             g.MeasureString(Title, PrintTitle, layoutsize, sf, titlechars, titlelines)
             ' Draw Title
             DrawPrintedText(Me, g, Sub() g.DrawString(Title, PrintTitle, printfontb, area, sf))
