@@ -110,7 +110,7 @@ Public Class CategoryListForm
         End With
 
         Dim ProjectName = Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim Title As String = "Project: " & Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim Title As String = "Project: " & ProjectName
         ' CategoryDS is the blanked data, so the printout also shows each category once.
         ' LoadCategories must have run first.
         Dim printDoc = New TablePrintDocument(ProjectName, Title, CategoryDS.Tables(0), Me.ResultDGV, PrintColumns, 1)

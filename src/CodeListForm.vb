@@ -293,7 +293,7 @@ Public Class CodeListForm
         Columns.Add(New PrintColumn("Categories", GlobalOpC.CurrentProject.CategoryHeader))
 
         Dim projectName As String = Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim title As String = "Project: " + Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim title As String = "Project: " + projectName
 
         Dim pd As New DataGridPrintDocument(projectName, title, Me.ResultDGV, Columns, 1.0F)
 

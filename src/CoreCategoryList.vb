@@ -146,7 +146,7 @@ Public Class CoreCategoryList
         newPC.Add(New PrintColumn("Code"))
 
         Dim projectName As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim title As String = "Project: " & Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim title As String = "Project: " & projectName
 
         'create document
         Dim tpd As New TablePrintDocument(projectName, title, CoreCategoryDT, ResultDGV, newPC, 1.0F)

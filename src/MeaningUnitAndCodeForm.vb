@@ -184,7 +184,7 @@ Public Class MeaningUnitAndCodeForm
         columns.Add(New PrintColumn("Category", CurrentProject.CategoryHeader))
         columns.Add(New PrintColumn("CoreCategory", CurrentProject.CoreCategoryHeader))
         Dim ProjectName As String = Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim Title As String = "Project: " & System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim Title As String = "Project: " & ProjectName
         ' MUandCodeDT is Nothing until a grid load has run, so printing depends on InitProject
         ' having been called first.
         Dim DP As New TablePrintDocument(ProjectName, Title, MUandCodeDT, Me.ResultDGV, columns, 1)

@@ -216,7 +216,7 @@ Public Class MeaningUnitAndTextForm
         printColumns.Add(New PrintColumn("Text"))
 
         Dim ProjectName As String = System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
-        Dim Title As String = "Project: " + System.IO.Path.GetFileNameWithoutExtension(ProjectPath)
+        Dim Title As String = "Project: " + ProjectName
         printDoc = New TablePrintDocument(ProjectName, Title, MUandTextDT, ResultDGV, printColumns, 1.0F)
 
         ' Margins are in hundredths of an inch, so 20 is 0.2 inch and 40 is 0.4 inch.
